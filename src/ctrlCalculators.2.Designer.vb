@@ -1,0 +1,66 @@
+Partial Class ctrlCalculators
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents ToolStrip6 As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnImage As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents tPnlConvert As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents cboType As System.Windows.Forms.ComboBox
+    Friend WithEvents cboFrom As System.Windows.Forms.ComboBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents txtNumber As System.Windows.Forms.TextBox
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents txtResults As System.Windows.Forms.TextBox
+    Friend WithEvents cboTo As System.Windows.Forms.ComboBox
+    Friend WithEvents ToolStrip5 As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnMeasureConvert As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnMeasureClear As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnMeasureCopy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnMeasurePrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents grpFin3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents ToolStrip2 As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnFinCalcSavings As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnFinClearSavings As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnFinCopySavings As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnFinPrintSavings As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tPnlSave As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents txtSaveMonthlyAmt As System.Windows.Forms.TextBox
+    Friend WithEvents txtSaveYears As System.Windows.Forms.TextBox
+    Friend WithEvents txtSaveIntRate As System.Windows.Forms.TextBox
+    Friend WithEvents txtSaveAmount As System.Windows.Forms.TextBox
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents grpFin4 As System.Windows.Forms.GroupBox
+    Friend WithEvents ToolStrip4 As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnFinCalcFuture As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnFinClearFuture As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnFinCopyFuture As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnFinPrintFuture As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents tPnlFuture As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents txtFVMonthlyAmt As System.Windows.Forms.TextBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents txtFVAmount As System.Windows.Forms.TextBox
+    Friend WithEvents txtFVYears As System.Windows.Forms.TextBox
+    Friend WithEvents txtFVIntRate As System.Windows.Forms.TextBox
+
+End Class
