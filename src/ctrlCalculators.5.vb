@@ -5,10 +5,6 @@ Imports System.Math
 Partial Class ctrlCalculators
     Inherits System.Windows.Forms.UserControl
 
-    Private Const LENGTH_VALUES As String = "Kilometer(s)|Meter(s)|Decimeter(s)|Centimeter(s)|Millimeter(s)|Micrometer(s)|Nanometer(s)|Mile(s)|Yard(s)|Feet|Inches"
-    Private Const AREA_VALUES As String = "Hectares|Acres|Square Rods|Square Miles|Square Yards|Square Feet|Square Meters|Square Kilometers"
-    Private Const MASS_VALUES As String = "Kilogram(s)|Gram(s)|Milligram(s)|Metric Tonne(s)|Short Ton(s)|Long Ton(s)|Pound(s)|Ounce(s)"
-    Private Const VOLUME_VALUES As String = "Liter(s)|Milliliter(s)|Cubic Centimeter(s)|Cubic Decimeter(s)|Quart(s)|Pint(s)|Gallon(s)|Cup(s)|Cubic Feet|Fluid Ounce(s)|Cubic Inch(es)"
 
 #Region " Future Value Stuff "
 

@@ -6,8 +6,7 @@ Partial Class ctrlCalculators
     ''' three lists, or clicking the convert button. It reads all current texts each time, so the
     ''' same inputs always give the same output however it was triggered.
     ''' </summary>
-    Private Sub CalculateConversion() Handles txtNumber.LostFocus, cboFrom.DropDownClosed, cboTo.DropDownClosed,
-                                              cboType.DropDownClosed, btnMeasureConvert.Click
+    Private Sub CalculateConversion()
         Dim sType As String = ""
         Dim nNumber As Double = 0
         ' Starts at 0 and only a matched Case assigns it. Length and area end every level with

@@ -496,8 +496,9 @@ Friend Class fMain
         Dim i As Integer = 0
 
         Try
-            ' When _lastPanel is empty nothing is created here. The default below is applied only
-            ' to the visibility and highlight loops.
+            ' When _lastPanel is empty (the first start) the utilities panel is created and shown.
+            If _lastPanel.Length = 0 Then _lastPanel = "pnlUtilities"
+
             If _lastPanel.Length > 0 Then
                 If _lastPanel <> "pnlNotes" Then
                     ' Open notes are saved whenever another panel is chosen, before the notes
@@ -819,8 +820,6 @@ Friend Class fMain
                 End If
 
             End If
-
-            If _lastPanel.Length = 0 Then _lastPanel = "pnlUtilities"
 
             ' The same naming rule is applied in reverse to highlight the side-bar button.
             ' pnlSales and pnlSalesSettings have no match in pnlButtons, so every side-bar button

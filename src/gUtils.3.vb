@@ -745,7 +745,7 @@ Partial Friend NotInheritable Class gUtils
       If IsDriveRemoveable(My.Application.Info.DirectoryPath) Then
          retPath = My.Application.Info.DirectoryPath & "\" & appTitle & "\"
       Else
-         retPath = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\" & appTitle & "\"
+         retPath = MyDocumentsFolder() & appTitle & "\"
       End If
 
       Return retPath

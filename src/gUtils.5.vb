@@ -1,9 +1,9 @@
 Imports System.Drawing.Imaging
 Imports System.IO
 
-Partial Friend Module gUtils
+Partial Friend NotInheritable Class gUtils
 
-  Friend Function GenerateMonthList() As ArrayList
+  Friend Shared Function GenerateMonthList() As ArrayList
 
     Dim monthList As ArrayList = New ArrayList()
     Dim monthCounter As Integer = 0
@@ -31,7 +31,7 @@ Partial Friend Module gUtils
 
   End Function
 
-  Friend Function GenerateYearList(Optional yearRange As Integer = 10) As ArrayList
+  Friend Shared Function GenerateYearList(Optional yearRange As Integer = 10) As ArrayList
 
     Dim yearList As New ArrayList
 
@@ -63,7 +63,7 @@ Partial Friend Module gUtils
 
   End Function
 
-  Friend Function GenerateQuarterList(Optional includeQtrText As Boolean = True) As ArrayList
+  Friend Shared Function GenerateQuarterList(Optional includeQtrText As Boolean = True) As ArrayList
 
     Dim qtrList As New ArrayList
     Dim qtrCounter As Integer = 0
@@ -94,7 +94,7 @@ Partial Friend Module gUtils
 
   End Function
 
-  Friend Function MonthNumberByName(ByVal monthName As String) As Integer
+  Friend Shared Function MonthNumberByName(ByVal monthName As String) As Integer
 
     ' Defaults to 1 (January) when no name matches or an error occurs.
     Dim result As Integer = 1
@@ -126,7 +126,7 @@ Partial Friend Module gUtils
 
   End Function
 
-  Friend Function MonthNameByNumber(ByVal monthNumber As Integer) As String
+  Friend Shared Function MonthNameByNumber(ByVal monthNumber As Integer) As String
 
     Dim result As String = ""
 
@@ -149,7 +149,7 @@ Partial Friend Module gUtils
 
   End Function
 
-  Friend Function MonthPreviousByName(ByVal monthName As String) As String
+  Friend Shared Function MonthPreviousByName(ByVal monthName As String) As String
 
     ' Stays "" when the given name matches no month.
     Dim result As String = ""
@@ -199,7 +199,7 @@ Partial Friend Module gUtils
   ''' upper-cased for a two-letter entry, and otherwise proper-cased. A null entry throws inside the
   ''' Try, is logged, and returns False.
   ''' </summary>
-  Friend Function IsStateInUSA(ByRef stateName As String) As Boolean
+  Friend Shared Function IsStateInUSA(ByRef stateName As String) As Boolean
 
     Dim result As Boolean = False
 
@@ -263,7 +263,7 @@ Partial Friend Module gUtils
   ''' <summary>
   ''' Matching ignores case in either direction, and an unknown name returns "".
   ''' </summary>
-  Friend Function StateNameAlternate(ByVal stateName As String, ByVal returnAbbrevState As Boolean) As String
+  Friend Shared Function StateNameAlternate(ByVal stateName As String, ByVal returnAbbrevState As Boolean) As String
 
     Dim result As String = ""
 
@@ -317,94 +317,11 @@ Partial Friend Module gUtils
   End Function
 
   ''' <summary>
-  ''' The first matching branch wins, so branch order matters, and any unrecognized type falls
-  ''' through to FLDTYPE_VARCHAR. "n0" formats 1234.5 as "1,235" and "n2" as "1,234.50".
-  ''' </summary>
-  Friend Function TranslateSystemTypeToCustom(ByVal systemFieldType As String, Optional returnFormatString As Boolean = False) As String
-
-    Dim result As String = ""
-
-    Try
-
-      'translates system data type into custom field type known and used locally;
-      'used to load data from Excel into DB with known types
-      Dim sType As String = systemFieldType.ToUpper
-
-      If {"SYSTEM.INT16", "SQLINT16", "SYSTEM.INT32", "SYSTEM.BYTE", "TINYINT", "SQLINT32", "SYSTEM.INT32"}.Contains(sType) OrElse sType = FLDTYPE_INT Then
-        'integer
-        result = FLDTYPE_INT
-
-        If returnFormatString Then result = "n0"
-
-      ElseIf {"SQLINT64", "SYSTEM.INT64", "BIGINT"}.Contains(sType) OrElse sType = FLDTYPE_BIGINT Then
-        'big integer
-        result = FLDTYPE_BIGINT
-
-        If returnFormatString Then result = "n0"
-
-      ElseIf {"SQLDECIMAL", "SYSTEM.DECIMAL", "SQLMONEY", "SYSTEM.MONEY", "MONEY"}.Contains(sType) OrElse sType = FLDTYPE_NUMERIC Then
-        'decimal
-        result = FLDTYPE_NUMERIC
-
-        If returnFormatString Then result = "n2"
-
-      ElseIf {"SQLDOUBLE", "FLOAT", "SYSTEM.DOUBLE"}.Contains(sType) OrElse sType = FLDTYPE_NUMERIC Then
-        'numeric
-        result = FLDTYPE_NUMERIC
-
-        If returnFormatString Then result = "n2"
-
-      ElseIf sType = "SQLDATETIME" OrElse sType = "TIME" Then
-        'date/time
-        result = FLDTYPE_NUMERIC
-
-        If returnFormatString Then result = "t"
-
-      ElseIf {"SYSTEM.DATETIME", "SYSTEM.DATETIME", "DATE", "DATETIME"}.Contains(sType) OrElse sType = FLDTYPE_DATE Then
-        'date/time
-        result = FLDTYPE_DATE
-
-        If returnFormatString Then result = "d"
-
-      ElseIf {"SYSTEM.BINARY", "TEXT", FLDTYPE_MEMO, "SQLBINARY"}.Contains(sType) OrElse sType = "BINARY" Then
-        'memo/text
-        result = FLDTYPE_MEMO
-
-        If returnFormatString Then result = ""
-
-      ElseIf {"SYSTEM.BYTE[]", "IMAGE", "VARBINARY"}.Contains(sType) OrElse sType = FLDTYPE_IMAGE Then
-        'image
-        result = FLDTYPE_IMAGE
-
-        If returnFormatString Then result = ""
-
-      Else
-
-        'text
-        result = FLDTYPE_VARCHAR
-
-        If returnFormatString Then result = ""
-
-      End If
-
-
-    Catch ex As Exception
-
-      result = ""
-      WriteToLog(ex, False, "")
-
-    End Try
-
-    Return result
-
-  End Function
-
-  ''' <summary>
   ''' FLDTYPE_MEMO and any unknown type both map to SYSTEM.STRING. FLDTYPE_NUMERIC always maps to
   ''' SYSTEM.DOUBLE, so a SYSTEM.DECIMAL that is sent through both translations returns as
   ''' SYSTEM.DOUBLE.
   ''' </summary>
-  Friend Function TranslateCustomTypeToSystem(ByVal customFieldType As String, Optional returnFormatString As Boolean = False) As String
+  Friend Shared Function TranslateCustomTypeToSystem(ByVal customFieldType As String, Optional returnFormatString As Boolean = False) As String
 
     Dim result As String = ""
 
@@ -470,7 +387,7 @@ Partial Friend Module gUtils
   ''' winword.exe. An exception in any folder ends the search and returns False unless Word was
   ''' already found.
   ''' </summary>
-  Friend Function WordExists() As Boolean
+  Friend Shared Function WordExists() As Boolean
 
     Dim result As Boolean = False
 
@@ -524,7 +441,7 @@ Partial Friend Module gUtils
   ''' When a path is given, its extension alone picks the format, and convertToPDF only sets the
   ''' dialog's default extension. Returns "" if the dialog is cancelled or the save fails.
   ''' </summary>
-  Friend Function SaveTextAsWordOrPDF(ByVal textData As String, ByVal targetFilePath As String, convertToPDF As Boolean, textFont As Font, ByVal defaultFileName As String) As String
+  Friend Shared Function SaveTextAsWordOrPDF(ByVal textData As String, ByVal targetFilePath As String, convertToPDF As Boolean, textFont As Font, ByVal defaultFileName As String) As String
 
     Dim result As String = ""
     Dim rawFilePath As String = ""
@@ -568,7 +485,7 @@ Partial Friend Module gUtils
 
   End Function
 
-  Friend Function SaveTextToWord(ByVal textData As String, ByVal docFilePath As String, Optional textFont As Font = Nothing) As Boolean
+  Friend Shared Function SaveTextToWord(ByVal textData As String, ByVal docFilePath As String, Optional textFont As Font = Nothing) As Boolean
 
     ' Every failing statement is skipped silently, so success is judged only by whether the file
     ' exists at the end. GetObject fails when Word is not running, which leaves wrdApp as Nothing.
@@ -693,4 +610,4 @@ Partial Friend Module gUtils
 
   End Function
 
-End Module
+End Class

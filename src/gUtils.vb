@@ -63,16 +63,6 @@ Partial Friend NotInheritable Class gUtils
 	Private Shared _statesNameShort As String = "AL|AK|AZ|AR|CA|CO|CT|DE|FL|GA|HI|ID|IL|IN|IA|KS|KY|LA|ME|MD|MA|MI|MN|MS|MO|MT|NE|NV|NH|NJ|NM|NY|NC|ND|OH|OK|OR|PA|PR|RI|SC|SD|TN|TX|UT|VT|VA|WA|WV|WI|WY|DC"
 	Private Shared _statesNameFull As String = "Alabama|Alaska|Arizona|Arkansas|California|Colorado|Connecticut|Delaware|Florida|Georgia|Hawaii|Idaho|Illinois|Indiana|Iowa|Kansas|Kentucky|Louisiana|Maine|Maryland|Massachusetts|Michigan|Minnesota|Mississippi|Missouri|Montana|Nebraska|Nevada|New Hampshire|New Jersey|New Mexico|New York|North Carolina|North Dakota|Ohio|Oklahoma|Oregon|Pennsylvania|Puerto Rico|Rhode Island|South Carolina|South Dakota|Tennessee|Texas|Utah|Vermont|Virginia|Washington|West Virginia|Wisconsin|Wyoming|Washington DC"
 
-#Region "Field Types"
-	Friend Shared FLDTYPE_INT As String = "INT"
-	Friend Shared FLDTYPE_BIGINT As String = "BIGINT"
-	Friend Shared FLDTYPE_NUMERIC As String = "NUMERIC"
-	Friend Shared FLDTYPE_DATE As String = "DATETIME"
-	Friend Shared FLDTYPE_IMAGE As String = "IMAGE"
-	Friend Shared FLDTYPE_MEMO As String = "TEXT"
-	Friend Shared FLDTYPE_VARCHAR As String = "VARCHAR"
-#End Region
-
 #Region "Dialogs"
 	''' <summary>
 	''' Shared failure count for ShowOpenDialog. After an exception the dialog is retried without

@@ -1,0 +1,11 @@
+''' <summary>
+''' Text constants of gUtils.8.vb. It stands in the root namespace, so "Constants." finds it before
+''' Microsoft.VisualBasic.Constants.
+''' </summary>
+Friend NotInheritable Class Constants
+    Friend Const cEmptyString As String = ""
+    Friend Const cSpace As String = " "
+    Friend Const cCommaSpace As String = ", "
+    Friend Const cSemiColon As String = ";"
+    Friend Const cPipeChar As String = "|"
+End Class

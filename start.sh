@@ -1,0 +1,26 @@
+#!/bin/bash
+# Builds the program and starts it: bash start.sh        (under Xvfb when no DISPLAY is set)
+#                                  bash start.sh --prepare  (build and lay out only; the tests use it)
+# It starts Debian's cupsd with the cups-pdf printer as the default, and lays out the stand-ins of
+# stubs/ where the program looks for the programs they replace, in the working folder run/.
+set -e
+ROOT="$(cd "$(dirname "$0")" && pwd)"
+export MONO_IOMAP=all
+
+dotnet build "$ROOT/src/GalneTec.vbproj" -nologo -v q
+BIN="$ROOT/src/bin/Debug/net48"
+
+# A printer: Mono's print preview hangs without one.
+if ! lpstat -d 2>/dev/null | grep -q PDF; then
+    (pgrep cupsd >/dev/null || cupsd) && sleep 1
+    lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd && lpadmin -d PDF
+fi
+
+# The working folder: relative "C:\..." folders that the program searches are made here.
+RUN="$ROOT/run"
+mkdir -p "$RUN"
+cp -r "$BIN"/. "$RUN"/
+
+[ "$1" = "--prepare" ] && exit 0
+cd "$RUN"
+if [ -n "$DISPLAY" ]; then mono GalneTec.exe; else xvfb-run -a -s "-screen 0 1400x900x24" mono GalneTec.exe; fi

@@ -1,0 +1,122 @@
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The tests' one UI thread: every form of the program is made and used on it, as in the program,
+''' and modal dialogs the code opens are answered from a timer on that thread.
+''' </summary>
+Friend Module UI
+
+    Private _thread As Thread
+    Private _invoker As Form
+    Private ReadOnly _answers As New Queue(Of Action(Of Form))
+    Private _known As New HashSet(Of Form)
+    Private WithEvents _dialogTimer As Windows.Forms.Timer
+
+    ''' <summary>Runs work on the UI thread and waits for it; its exception is thrown here.</summary>
+    Friend Sub Run(work As Action, Optional timeoutSeconds As Integer = 180)
+        Start()
+        Dim failure As Exception = Nothing
+        Dim done As New ManualResetEvent(False)
+        _invoker.BeginInvoke(New Action(Sub()
+                                            Try
+                                                work()
+                                            Catch ex As Exception
+                                                failure = ex
+                                            Finally
+                                                done.Set()
+                                            End Try
+                                        End Sub))
+        If Not done.WaitOne(timeoutSeconds * 1000) Then Throw New TimeoutException("The UI work did not finish.")
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    Friend Function Run(Of T)(work As Func(Of T)) As T
+        Dim result As T = Nothing
+        Run(Sub() result = work())
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' Queues answers for the next dialogs the code shows, one answer each, in order. An answer gets
+    ''' the dialog form (a message box, input box or the program's own dialog) and closes it.
+    ''' </summary>
+    Friend Sub AnswerDialogs(ParamArray answers As Action(Of Form)())
+        Run(Sub()
+                For Each a In answers
+                    _answers.Enqueue(a)
+                Next
+                _known = New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
+                _dialogTimer.Start()
+            End Sub)
+    End Sub
+
+    ''' <summary>Dialogs left unanswered (0 when every queued answer was used).</summary>
+    Friend Function PendingAnswers() As Integer
+        Return Run(Function() _answers.Count)
+    End Function
+
+    Friend Sub ClearAnswers()
+        Run(Sub() _answers.Clear())
+    End Sub
+
+    Private Sub DialogTimer_Tick(sender As Object, e As EventArgs) Handles _dialogTimer.Tick
+        If _answers.Count = 0 Then
+            _dialogTimer.Stop()
+            Return
+        End If
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.Visible AndAlso f.Modal AndAlso Not _known.Contains(f) Then
+                _known.Add(f)
+                Dim answer = _answers.Dequeue()
+                answer(f)
+                Return
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Answers a dialog by pressing its button with this text (OK, Yes, No, Cancel...).</summary>
+    Friend Function Press(buttonText As String) As Action(Of Form)
+        Return Sub(f) FindControls(Of Button)(f).First(Function(b) b.Text.Replace("&", "") = buttonText).PerformClick()
+    End Function
+
+    ''' <summary>Answers an input box: types the text and presses OK.</summary>
+    Friend Function Type(text As String) As Action(Of Form)
+        Return Sub(f)
+                   FindControls(Of TextBox)(f).First().Text = text
+                   FindControls(Of Button)(f).First(Function(b) b.Text.Replace("&", "") = "OK").PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>The dialog's text and every label's text, for checks of a message.</summary>
+    Friend Function TextOf(f As Form) As String
+        Return f.Text & vbLf & String.Join(vbLf, FindControls(Of Control)(f).Select(Function(c) c.Text))
+    End Function
+
+    Friend Function FindControls(Of T As Control)(parent As Control) As List(Of T)
+        Dim found As New List(Of T)
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T Then found.Add(DirectCast(c, T))
+            found.AddRange(FindControls(Of T)(c))
+        Next
+        Return found
+    End Function
+
+    Private Sub Start()
+        If _thread IsNot Nothing Then Return
+        Dim ready As New ManualResetEvent(False)
+        _thread = New Thread(Sub()
+                                 _invoker = New Form With {.ShowInTaskbar = False}
+                                 Dim h = _invoker.Handle
+                                 _dialogTimer = New Windows.Forms.Timer With {.Interval = 200}
+                                 ready.Set()
+                                 Application.Run()
+                             End Sub)
+        _thread.SetApartmentState(ApartmentState.STA)
+        _thread.IsBackground = True
+        _thread.Start()
+        ready.WaitOne()
+    End Sub
+
+End Module
