@@ -89,9 +89,16 @@ Friend Module UI
                End Sub
     End Function
 
-    ''' <summary>The dialog's text and every label's text, for checks of a message.</summary>
+    ''' <summary>Clicks any control, a Label too, as the user's click raises its Click event.</summary>
+    Friend Sub Click(c As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>The dialog's title, a message box's message and every control's text.</summary>
     Friend Function TextOf(f As Form) As String
-        Return f.Text & vbLf & String.Join(vbLf, FindControls(Of Control)(f).Select(Function(c) c.Text))
+        Dim boxText = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return f.Text & vbLf & If(boxText?.GetValue(f), "").ToString & vbLf &
+            String.Join(vbLf, FindControls(Of Control)(f).Select(Function(c) c.Text))
     End Function
 
     Friend Function FindControls(Of T As Control)(parent As Control) As List(Of T)

@@ -1,0 +1,78 @@
+''' <summary>The trial, its expiry, Register, and the key codes Admin and Sales make (gLicense).</summary>
+Public Class LicenseTests
+
+    Private Const OtherApp As String = "KeyTest-App"
+
+    Private Shared Function Main() As fMain
+        Return Global.GalneTec.My.MyProject.Forms.fMain
+    End Function
+
+    <Fact>
+    Public Sub RegisterRefusesAWrongOrEmptyKeyAndStaysATrial()
+        Dim messages As New List(Of String)
+        Try
+            UI.Run(Sub() Main().Show())
+            For Each userKey In {"ABCDE-FGHJK-LMNPQ-RSTUV", ""}
+                UI.AnswerDialogs(UI.Type(userKey), Sub(f)
+                                                       messages.Add(UI.TextOf(f))
+                                                       UI.Press("OK")(f)
+                                                   End Sub)
+                UI.Run(Sub() UI.Click(Main().btnAbout))
+                Assert.Equal(0, UI.PendingAnswers())
+                Assert.True(gLicense.IsTrialVersion)
+                Assert.Equal("Register", UI.Run(Function() Main().btnAbout.Text))
+                Assert.Contains("(TRIAL VERSION)", UI.Run(Function() Main().Text))
+            Next
+            Assert.All(messages, Sub(m) Assert.Contains("not valid", m))
+            Assert.DoesNotContain("[License]", IO.File.ReadAllText(gPrefs.PrefsFilePath))
+        Finally
+            UI.Run(Sub() Main().Close())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ATrialOlderThan30DaysStartsExpiredAndUtilitiesShowsTheExpiryMessage()
+        UI.Run(Sub() gPrefs.InitializePrefsFile())
+        Dim created As String = gPrefs.ReadSetting("UserPrefs", "Created")
+        Dim expiryMessage As String = ""
+        Try
+            gPrefs.SaveSetting("UserPrefs", "Created", Today.AddDays(-31).ToString("MM/dd/yyyy") & " 9:00 AM")
+            gPrefs.SaveSetting("1StepMain", "LastPanel", "pnlUtilities")
+            UI.AnswerDialogs(Sub(f)
+                                 expiryMessage = UI.TextOf(f)
+                                 UI.Press("OK")(f)
+                             End Sub)
+            UI.Run(Sub() Main().Show())
+
+            Assert.Contains("30-Day Trial period has expired", expiryMessage)
+            Assert.True(gLicense.IsExpiredVersion)
+            Assert.False(gLicense.IsTrialVersion)
+            Assert.Contains("(TRIAL EXPIRED)", UI.Run(Function() Main().Text))
+            Assert.Empty(UI.Run(Function() Main().pnlUtilities.Controls.OfType(Of ctrlUtilities)().ToList()))
+        Finally
+            gPrefs.SaveSetting("UserPrefs", "Created", created)
+            UI.Run(Sub() Main().Close())
+            gLicense.RegisterLicense()
+        End Try
+        Assert.True(gLicense.IsTrialVersion)
+    End Sub
+
+    <Fact>
+    Public Sub CreateListMakesKeysThatValidateOnlyForTheirName()
+        UI.AnswerDialogs(UI.Type("3"))
+        UI.Run(Sub() gLicense.GenerateKeyCodes(OtherApp, True))
+
+        Dim listFile = IO.Directory.GetFiles(gUtils.GetTempDirectory(), "KeyCodes*.txt").OrderBy(Function(f) IO.File.GetLastWriteTime(f)).Last()
+        Dim keys = IO.File.ReadAllLines(listFile).Where(Function(k) k.Length > 0).ToList()
+        keys.Add(gLicense.GenerateKeyCodeByName(OtherApp))
+
+        Assert.Equal(4, keys.Distinct().Count())
+        Assert.All(keys, Sub(k)
+                             Assert.True(gLicense.ValidateKeyCode(k, OtherApp))
+                             Assert.False(gLicense.ValidateKeyCode(k, "Another-App"))
+                         End Sub)
+        Assert.False(gLicense.ValidateKeyCode("", OtherApp))
+        Assert.False(gLicense.ValidateKeyCode(gLicense.GenerateKeyCodeByName(""), OtherApp))
+    End Sub
+
+End Class
