@@ -1180,7 +1180,7 @@ checkName:
 
                                             newTargFile = newTargFile + 1
 
-                                        Else
+                                        ElseIf IO.File.Exists(targFile) Then
 
                                             Dim checkSrcTime As DateTime = IO.File.GetLastWriteTime(aFiles(jdx))
                                             Dim checkTargTime As DateTime = IO.File.GetLastWriteTime(targFile)

@@ -1371,9 +1371,9 @@ Friend Class ctrlFileSearch
                 clipText = CopyDataToClipboard()
                 If clipText.Length > 0 Then
 
-                    ' Appends, so saving to an existing file adds to its end. Unlike copy and
-                    ' print, no search-criteria header is written.
-                    File.AppendAllText(filePath, clipText)
+                    ' The save dialog has asked before an existing file is replaced. Unlike copy
+                    ' and print, no search-criteria header is written.
+                    File.WriteAllText(filePath, clipText)
                     Beep()
                 End If
             End If

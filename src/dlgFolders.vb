@@ -48,7 +48,7 @@ Friend Class dlgFolders
         On Error Resume Next
         Dim ret As String = ""
         If _entry1IsFile Then
-            ret = gUtils.ShowOpenDialog("Choose SOURCE File", Me.txtFolder1.Text, "", False)
+            ret = gUtils.ShowOpenDialog("Choose SOURCE File", "*.*", Me.txtFolder1.Text, False)
         Else
             ret = gUtils.ShowOpenFolder("Choose the SOURCE Folder", Me.txtFolder1.Text)
         End If
@@ -60,7 +60,7 @@ Friend Class dlgFolders
         On Error Resume Next
         Dim ret As String = ""
         If _entry2IsFile Then
-            ret = gUtils.ShowOpenDialog("Choose TARGET File", Me.txtFolder2.Text, "", False)
+            ret = gUtils.ShowOpenDialog("Choose TARGET File", "*.*", Me.txtFolder2.Text, False)
         Else
             ret = gUtils.ShowOpenFolder("Choose the TARGET Folder", Me.txtFolder2.Text)
         End If
