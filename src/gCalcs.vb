@@ -71,7 +71,7 @@ Friend NotInheritable Class gCalcs
         Dim fText As Func(Of String, String) = Function(s As String) As String
                                                    s = s.Trim()
                                                    If s = "''" Then s = ""
-                                                   If s.Length > 0 AndAlso s = gApp.NOTFOUNDTEXT.Trim() Then s = gApp.NOTFOUNDTEXT
+                                                   If s = gApp.NOTFOUNDTEXT.Trim() Then s = gApp.NOTFOUNDTEXT
                                                    Return s
                                                End Function
 

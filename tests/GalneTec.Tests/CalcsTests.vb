@@ -58,6 +58,7 @@ Public Class CalcsTests
 
         Dim missing As DataRow = CalcsHelpers.Validate("Desktop_Links", Sub(row) CalcsHelpers.FillLink(row, IO.Path.Combine(folder, "gone.txt"), "gone.txt"))
         Dim found As DataRow = CalcsHelpers.Validate("Desktop_Links", Sub(row) CalcsHelpers.FillLink(row, existing, "here.txt"))
+        IO.Directory.Delete(folder, True)
 
         Assert.Equal("No", missing("Item_Status"))
         Assert.Equal("***MISSING > ", missing("Link_Status"))
