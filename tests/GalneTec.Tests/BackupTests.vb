@@ -1,0 +1,353 @@
+''' <summary>Backup &amp; Sync (ctrlBackup, dlgFolders): projects, folder lines, the backup itself, Print List, colour.</summary>
+Public Class BackupTests
+
+    <Fact>
+    Public Sub BackupBothWaysCopiesOnlyNewAndNewerFilesOfTheTreeAndCountsThem()
+        Dim root = MiscHelpers.NewFolder("bk")
+        Dim src = IO.Path.Combine(root, "src"), dst = IO.Path.Combine(root, "dst")
+        Dim old = Now.AddDays(-2), mid = Now.AddDays(-1)
+        MiscHelpers.Write(IO.Path.Combine(src, "a.txt"), "a", old)
+        MiscHelpers.Write(IO.Path.Combine(src, "sub", "b.txt"), "b", old)
+        MiscHelpers.Write(IO.Path.Combine(src, "c.txt"), "c new", mid)
+        MiscHelpers.Write(IO.Path.Combine(dst, "c.txt"), "c old", old)
+        MiscHelpers.Write(IO.Path.Combine(src, "d.txt"), "d old", old)
+        MiscHelpers.Write(IO.Path.Combine(dst, "d.txt"), "d new", mid)
+        MiscHelpers.Write(IO.Path.Combine(dst, "e.txt"), "e", old)
+        MiscHelpers.Write(IO.Path.Combine(src, "f.txt"), "f src", old)
+        MiscHelpers.Write(IO.Path.Combine(dst, "f.txt"), "f dst", old)
+        Try
+            Dim bk = BackupHelpers.NewProject("Backup " & MiscHelpers.Tag())
+            BackupHelpers.AddLine(bk, src, dst)
+            UI.Run(Sub()
+                       bk.Source_to_Target.Checked = True
+                       bk.Target_to_Source.Checked = True
+                       bk.Copy_New_Files.Checked = True
+                   End Sub)
+
+            Dim report = MiscHelpers.Message(Sub() bk.btnStart.PerformClick())
+
+            Assert.Contains(String.Join(Environment.NewLine, "New Source Files = 1", "Updated Source Files = 1",
+                            "New Target Files = 2", "Updated Target Files = 1"), report)
+            Assert.Equal("a", IO.File.ReadAllText(IO.Path.Combine(dst, "a.txt")))
+            Assert.Equal("b", IO.File.ReadAllText(IO.Path.Combine(dst, "sub", "b.txt")))
+            Assert.Equal("c new", IO.File.ReadAllText(IO.Path.Combine(dst, "c.txt")))
+            Assert.Equal("d new", IO.File.ReadAllText(IO.Path.Combine(src, "d.txt")))
+            Assert.Equal("e", IO.File.ReadAllText(IO.Path.Combine(src, "e.txt")))
+            Assert.Equal("f src", IO.File.ReadAllText(IO.Path.Combine(src, "f.txt")))
+            Assert.Equal("f dst", IO.File.ReadAllText(IO.Path.Combine(dst, "f.txt")))
+            BackupHelpers.DeleteProject(bk)
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WithAlwaysCopyNewFilesOffOnlyNewerFilesAreCopied()
+        Dim root = MiscHelpers.NewFolder("bk")
+        Dim src = IO.Path.Combine(root, "src"), dst = IO.Path.Combine(root, "dst")
+        MiscHelpers.Write(IO.Path.Combine(src, "a.txt"), "a", Now.AddDays(-2))
+        MiscHelpers.Write(IO.Path.Combine(src, "c.txt"), "c new", Now.AddDays(-1))
+        MiscHelpers.Write(IO.Path.Combine(dst, "c.txt"), "c old", Now.AddDays(-2))
+        Try
+            Dim bk = BackupHelpers.NewProject("Backup " & MiscHelpers.Tag())
+            BackupHelpers.AddLine(bk, src, dst)
+            UI.Run(Sub()
+                       bk.Source_to_Target.Checked = True
+                       bk.Copy_New_Files.Checked = False
+                   End Sub)
+
+            Dim report = MiscHelpers.Message(Sub() bk.btnStart.PerformClick())
+
+            Assert.Contains(String.Join(Environment.NewLine, "New Target Files = 0", "Updated Target Files = 1"), report)
+            Assert.False(IO.File.Exists(IO.Path.Combine(dst, "a.txt")))
+            Assert.Equal("c new", IO.File.ReadAllText(IO.Path.Combine(dst, "c.txt")))
+            BackupHelpers.DeleteProject(bk)
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ProjectsAreMadeSavedCopiedRenamedAndDeletedAndTheLastOneComesBack()
+        Dim first = "Proj " & MiscHelpers.Tag(), copied = first & " copy", renamed = first & " renamed"
+        Dim src = MiscHelpers.NewFolder("bks"), dst = MiscHelpers.NewFolder("bkd")
+        Try
+            Dim bk = BackupHelpers.NewProject(first)
+            BackupHelpers.AddLine(bk, src, dst)
+            UI.Run(Sub()
+                       bk.Target_to_Source.Checked = True
+                       bk.btnSave.PerformClick()
+                   End Sub)
+            Assert.False(UI.Run(Function() bk.btnSave.Enabled))
+
+            UI.AnswerDialogs(UI.Type(copied))
+            UI.Run(Sub() bk.btnCopy.PerformClick())
+            Assert.Equal(copied, UI.Run(Function() bk.Project_Name.Text))
+            UI.AnswerDialogs(UI.Type(renamed))
+            UI.Run(Sub() bk.btnRename.PerformClick())
+            Assert.Equal(0, UI.PendingAnswers())
+            MiscHelpers.CloseMain()
+
+            bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+            Dim names = Function() UI.Run(Function() bk.Project_Name.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList())
+            Assert.Contains(first, names())
+            Assert.Contains(renamed, names())
+            Assert.DoesNotContain(copied, names())
+            Assert.Equal(renamed, UI.Run(Function() bk.Project_Name.Text))
+            Assert.True(UI.Run(Function() bk.Target_to_Source.Checked AndAlso Not bk.Source_to_Target.Checked))
+            Dim line = UI.Run(Function() bk.lstSync.CheckedItems(0).ToString)
+            Assert.StartsWith(src & "\", line)
+            Assert.EndsWith(dst & "\", line)
+
+            BackupHelpers.DeleteProject(bk)
+            Assert.DoesNotContain(renamed, names())
+            UI.Run(Sub()
+                       bk.Project_Name.Text = first
+                       MiscHelpers.Raise(bk.Project_Name, "OnDropDownClosed", EventArgs.Empty)
+                   End Sub)
+            Assert.Equal(1, UI.Run(Function() bk.lstSync.Items.Count))
+            BackupHelpers.DeleteProject(bk)
+            Assert.DoesNotContain(first, names())
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FolderLinesAreEditedMovedCheckedAndRemoved()
+        Dim s1 = MiscHelpers.NewFolder("s1"), d1 = MiscHelpers.NewFolder("d1")
+        Dim s2 = MiscHelpers.NewFolder("s2"), d2 = MiscHelpers.NewFolder("d2"), d3 = MiscHelpers.NewFolder("d3")
+        Try
+            Dim bk = BackupHelpers.NewProject("Lines " & MiscHelpers.Tag())
+            BackupHelpers.AddLine(bk, s1, d1)
+            BackupHelpers.AddLine(bk, s2, d2)
+            Dim sources = Function() UI.Run(Function() bk.lstSync.Items.Cast(Of Object).Select(Function(i) i.ToString.Split({"<<-->>"}, StringSplitOptions.None)(0).Trim).ToList())
+
+            BackupHelpers.SelectLine(bk, 0)
+            UI.Run(Sub() bk.btnDown.PerformClick())
+            Assert.Equal({s2 & "\", s1 & "\"}, sources())
+            UI.Run(Sub() bk.btnUp.PerformClick())
+            Assert.Equal({s1 & "\", s2 & "\"}, sources())
+
+            Dim shown As String = ""
+            UI.AnswerDialogs(Sub(f)
+                                 Dim d = DirectCast(f, dlgFolders)
+                                 shown = d.txtFolder1.Text & "|" & d.txtFolder2.Text
+                                 d.txtFolder2.Text = d3
+                                 d.btnOK.PerformClick()
+                             End Sub)
+            UI.Run(Sub() MiscHelpers.Raise(bk.lstSync, "OnDoubleClick", EventArgs.Empty))
+            Assert.Equal(s1 & "\|" & d1 & "\", shown)
+            Assert.EndsWith(d3 & "\", UI.Run(Function() bk.lstSync.Items(0).ToString))
+
+            UI.Run(Sub() bk.btnNoneSync.PerformClick())
+            Assert.Equal(0, UI.Run(Function() bk.lstSync.CheckedItems.Count))
+            UI.Run(Sub() bk.btnAllSync.PerformClick())
+            Assert.Equal(2, UI.Run(Function() bk.lstSync.CheckedItems.Count))
+
+            BackupHelpers.SelectLine(bk, 1)
+            UI.AnswerDialogs(UI.Press("Yes"))
+            UI.Run(Sub() bk.btnDeleteRow.PerformClick())
+            Assert.Equal({s1 & "\"}, sources())
+            BackupHelpers.SelectLine(bk, 0)
+            UI.AnswerDialogs(UI.Press("Yes"))
+            UI.Run(Sub() bk.btnRemove.PerformClick())
+            Assert.Empty(sources())
+            Assert.Equal(0, UI.PendingAnswers())
+            BackupHelpers.DeleteProject(bk)
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PrintListPrintsTheFolderLines()
+        Dim src = MiscHelpers.NewFolder("ps"), dst = MiscHelpers.NewFolder("pd")
+        Try
+            Dim bk = BackupHelpers.NewProject("Print " & MiscHelpers.Tag())
+            BackupHelpers.AddLine(bk, src, dst)
+
+            Dim printed = MiscHelpers.Printed(Sub() bk.btnPrint.PerformClick())
+
+            Assert.Contains("<<<   File Backup & Sync   >>>", printed)
+            Assert.Contains(src & "\", printed)
+            Assert.Contains(dst & "\", printed)
+            BackupHelpers.DeleteProject(bk)
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FoldersDialogBrowsesForAFileInTheFolderOfTheEntryAndForAFolder()
+        Dim folder = MiscHelpers.NewFolder("fd"), other = MiscHelpers.NewFolder("fo")
+        MiscHelpers.Write(IO.Path.Combine(folder, "pick.txt"), "p")
+        Dim f1 = IO.Path.Combine(folder, "old.txt"), f2 = other
+        UI.AnswerDialogs(Sub(f)
+                             Dim d = DirectCast(f, dlgFolders)
+                             d.BeginInvoke(New Action(Sub()
+                                                          d.btnBrowse1.PerformClick()
+                                                          d.btnBrowse2.PerformClick()
+                                                          d.btnOK.PerformClick()
+                                                      End Sub))
+                         End Sub,
+                         MiscHelpers.ChooseFile("pick.txt"),
+                         UI.Press("OK"))
+        Dim ok = UI.Run(Function() Global.GalneTec.My.MyProject.Forms.dlgFolders.ShowFolders(f1, f2, True, False))
+
+        Assert.True(ok)
+        Assert.Equal(0, UI.PendingAnswers())
+        Assert.Equal(IO.Path.Combine(folder, "pick.txt"), f1)
+        Assert.Equal(other & "\", f2)
+    End Sub
+
+    <Fact>
+    Public Sub ColourButtonTurnsTheCustomColourOffAndItStaysOffAfterARestart()
+        Try
+            Dim bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+            UI.Run(Sub() bk.btnColor.PerformClick())
+            MiscHelpers.CloseMain()
+            Assert.Equal("0", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
+            bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+            UI.Run(Sub() bk.btnColor.PerformClick())
+            MiscHelpers.CloseMain()
+            Assert.Equal("1", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+End Class
+
+''' <summary>Making a Backup &amp; Sync project and its folder lines through the panel's buttons.</summary>
+Friend Module BackupHelpers
+
+    ''' <summary>Opens Backup &amp; Sync and presses New with this project name.</summary>
+    Friend Function NewProject(name As String) As ctrlBackup
+        Dim bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+        UI.AnswerDialogs(UI.Type(name))
+        UI.Run(Sub() bk.btnNew.PerformClick())
+        Assert.Equal(name, UI.Run(Function() bk.Project_Name.Text))
+        Return bk
+    End Function
+
+    ''' <summary>Presses Add Folders and fills dlgFolders with the source and target.</summary>
+    Friend Sub AddLine(bk As ctrlBackup, src As String, dst As String)
+        UI.AnswerDialogs(Sub(f)
+                             Dim d = DirectCast(f, dlgFolders)
+                             d.txtFolder1.Text = src
+                             d.txtFolder2.Text = dst
+                             d.btnOK.PerformClick()
+                         End Sub)
+        UI.Run(Sub() bk.btnAdd.PerformClick())
+        Assert.Equal(0, UI.PendingAnswers())
+    End Sub
+
+    ''' <summary>Selects a line as a click does (the buttons follow the selection on mouse-up).</summary>
+    Friend Sub SelectLine(bk As ctrlBackup, index As Integer)
+        UI.Run(Sub()
+                   bk.lstSync.SelectedIndex = index
+                   MiscHelpers.Raise(bk.lstSync, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+               End Sub)
+    End Sub
+
+    ''' <summary>Saves, then deletes the shown project (answering Yes).</summary>
+    Friend Sub DeleteProject(bk As ctrlBackup)
+        UI.Run(Sub() bk.btnSave.PerformClick())
+        UI.AnswerDialogs(UI.Press("Yes"))
+        UI.Run(Sub() bk.btnDelete.PerformClick())
+        Assert.Equal(0, UI.PendingAnswers())
+    End Sub
+
+End Module
+
+''' <summary>Opening panels as fMain does, answering message boxes, files with given dates, printed text.</summary>
+Friend Module MiscHelpers
+
+    Friend Function Tag() As String
+        Return Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    Friend Function Main() As fMain
+        Return Global.GalneTec.My.MyProject.Forms.fMain
+    End Function
+
+    ''' <summary>Shows fMain and presses its side-bar button; returns the control the panel holds.</summary>
+    Friend Function OpenPanel(Of T As Control)(button As String, panelName As String) As T
+        Return UI.Run(Function()
+                          Main().Show()
+                          DirectCast(Main().Controls.Find(button, True).First(), Button).PerformClick()
+                          Application.DoEvents()
+                          Return Main().Controls.Find(panelName, True).First().Controls.OfType(Of T)().Last()
+                      End Function)
+    End Function
+
+    ''' <summary>Closes fMain; a "Close Without Saving?" question left by a failed test is answered OK.</summary>
+    Friend Sub CloseMain()
+        UI.ClearAnswers()
+        UI.AnswerDialogs(UI.Press("OK"))
+        UI.Run(Sub() Main().Close())
+        UI.ClearAnswers()
+    End Sub
+
+    Friend Function NewFolder(prefix As String) As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), prefix & Tag())
+        IO.Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    Friend Sub Write(file As String, text As String, Optional time As Date = Nothing)
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(file))
+        IO.File.WriteAllText(file, text)
+        If time <> Nothing Then IO.File.SetLastWriteTime(file, time)
+    End Sub
+
+    ''' <summary>Runs the work, answers the one message box it shows with OK and returns the box's text.</summary>
+    Friend Function Message(work As Action) As String
+        Dim text As String = ""
+        UI.AnswerDialogs(Sub(f)
+                             text = UI.TextOf(f)
+                             UI.Press("OK")(f)
+                         End Sub)
+        UI.Run(work)
+        Assert.Equal(0, UI.PendingAnswers())
+        Return text
+    End Function
+
+    ''' <summary>
+    ''' Answers a file dialog (Open or Save): types the file's name or path and presses the button,
+    ''' after the answer returns, so that a question the dialog asks then (replace?) gets answered too.
+    ''' </summary>
+    Friend Function ChooseFile(file As String, Optional button As String = "Open") As Action(Of Form)
+        Return Sub(f)
+                   UI.FindControls(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                   f.BeginInvoke(New Action(Sub() UI.Press(button)(f)))
+               End Sub
+    End Function
+
+    Friend Function SaveAs(file As String) As Action(Of Form)
+        Return ChooseFile(file, "Save")
+    End Function
+
+    ''' <summary>Raises a control's event as the user's action does (OnDoubleClick, OnMouseUp...).</summary>
+    Friend Sub Raise(c As Control, method As String, e As EventArgs)
+        c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, {e})
+    End Sub
+
+    ''' <summary>
+    ''' Runs the work, which prints through gPrintText, and returns the text of the print preview
+    ''' (read from the objPrintText that opened it); the preview is closed.
+    ''' </summary>
+    Friend Function Printed(work As Action) As String
+        Dim text As String = Nothing
+        UI.AnswerDialogs(Sub(f)
+                             Dim handler = DirectCast(f.GetType().GetField("MarginsUpdatedEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), [Delegate])
+                             text = DirectCast(handler.Target, objPrintText).RichTextAsText
+                             f.Close()
+                         End Sub)
+        UI.Run(work)
+        Assert.Equal(0, UI.PendingAnswers())
+        Return text
+    End Function
+
+End Module

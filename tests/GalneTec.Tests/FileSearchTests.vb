@@ -1,0 +1,206 @@
+''' <summary>Search Files (ctrlFileSearch) on text files: Start, Clear, Copy, Save, Print, the grid's menu, settings, colour.</summary>
+Public Class FileSearchTests
+
+    <Fact>
+    Public Sub SearchOfThreeTextFilesFindsTheTwoWithTheWordAndTheWordsAroundIt()
+        Dim folder = FileSearchHelpers.ThreeFiles()
+        Try
+            Dim fs = FileSearchHelpers.Open()
+            Dim rows = FileSearchHelpers.Search(fs, folder, "FOX", 2, True)
+
+            Assert.Equal(2, rows.Count)
+            Assert.Equal("one.txt|quick brown fox jumps over", rows(0))
+            Assert.Equal("two.txt|a Fox ran", rows(1))
+            Assert.Equal("Count = 2", UI.Run(Function() fs.lblCount.Text))
+
+            Assert.Equal({"one.txt|quick brown fox jumps over"}, FileSearchHelpers.Search(fs, folder, "fox", 2, False))
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CopyAndSaveGiveTheMatchesSaveReplacesAnExistingFileAndClearEmptiesTheList()
+        Dim folder = FileSearchHelpers.ThreeFiles()
+        Dim saved = IO.Path.Combine(MiscHelpers.NewFolder("fss"), "results.txt")
+        Try
+            Dim fs = FileSearchHelpers.Open()
+            FileSearchHelpers.Search(fs, folder, "fox", 1, True)
+
+            Dim copied = UI.Run(Function()
+                                    fs.btnCopy.PerformClick()
+                                    Return Clipboard.GetText()
+                                End Function)
+            Assert.Contains("Search Text = 'fox' in " & folder, copied)
+            Assert.Contains("Search Includes SubFolders", copied)
+            Assert.Contains("one.txt" & vbCrLf & "brown fox jumps", copied)
+            Assert.Contains("two.txt" & vbCrLf & "a Fox ran", copied)
+
+            For Each answers In {({MiscHelpers.SaveAs(saved)}), ({MiscHelpers.SaveAs(saved), UI.Press("OK")})}
+                UI.AnswerDialogs(answers)
+                UI.Run(Sub() fs.btnSave.PerformClick())
+                Assert.Equal(0, UI.PendingAnswers())
+            Next
+            Dim text = IO.File.ReadAllText(saved)
+            Assert.Equal(1, text.Split({"FILE: "}, StringSplitOptions.None).Length - 2)
+            Assert.Contains("brown fox jumps", text)
+            Assert.Contains("a Fox ran", text)
+
+            UI.Run(Sub() fs.btnClear.PerformClick())
+            Assert.Equal(0, UI.Run(Function() fs.DataGridView1.Rows.Count))
+            Assert.Equal("Count = 0", UI.Run(Function() fs.lblCount.Text))
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PrintPrintsTheSearchAndItsMatches()
+        Dim folder = FileSearchHelpers.ThreeFiles()
+        Try
+            Dim fs = FileSearchHelpers.Open()
+            FileSearchHelpers.Search(fs, folder, "fox", 1, True)
+
+            Dim printed = MiscHelpers.Printed(Sub() fs.btnPrint.PerformClick())
+
+            Assert.Contains("Search Text = 'fox' in " & folder, printed)
+            Assert.Contains("brown fox jumps", printed)
+            Assert.Contains("a Fox ran", printed)
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GridMenuCopiesTheFilePathAndSetsRowHeightAutoHeightAndSelectionColour()
+        Dim folder = FileSearchHelpers.ThreeFiles()
+        Try
+            Dim fs = FileSearchHelpers.Open()
+            FileSearchHelpers.Search(fs, folder, "fox", 1, True)
+            UI.Run(Sub() fs.DataGridView1.CurrentCell = fs.DataGridView1.Rows(1).Cells("File_Path"))
+
+            Dim path = UI.Run(Function()
+                                  fs.miCopyPath.PerformClick()
+                                  Return Clipboard.GetText()
+                              End Function)
+            Assert.EndsWith("two.txt", path)
+            Assert.Equal("a Fox ran", IO.File.ReadAllText(path).Split({vbCrLf}, StringSplitOptions.None)(1))
+
+            UI.Run(Sub()
+                       fs.DataGridView1.Rows(1).Height = 61
+                       fs.miRowHt.PerformClick()
+                   End Sub)
+            Assert.Equal("61", gPrefs.ReadSetting("FileTextSearch", "RowHeightCustom", False))
+            Assert.Equal(61, UI.Run(Function() fs.DataGridView1.Rows(0).Height))
+            UI.Run(Sub() fs.miRowHtAuto.PerformClick())
+            Assert.Equal(DataGridViewAutoSizeRowsMode.AllCells, UI.Run(Function() fs.DataGridView1.AutoSizeRowsMode))
+            UI.Run(Sub() fs.miRowHtAuto.PerformClick())
+            Assert.Equal(DataGridViewAutoSizeRowsMode.None, UI.Run(Function() fs.DataGridView1.AutoSizeRowsMode))
+
+            UI.AnswerDialogs(Sub(f)
+                                 DirectCast(f.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ColorDialog).Color = Color.Orange
+                                 UI.Press("OK")(f)
+                             End Sub)
+            UI.Run(Sub() fs.miSelColor.PerformClick())
+            Assert.Equal(Color.Orange.ToArgb, UI.Run(Function() fs.DataGridView1.DefaultCellStyle.SelectionBackColor.ToArgb))
+            MiscHelpers.CloseMain()
+            Assert.Equal(Color.Orange.ToArgb.ToString, gPrefs.ReadSetting("FileTextSearch", "SelectionBackColor", False))
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BrowseTypesWordsAndSubFoldersComeBackAfterARestart()
+        Dim folder = MiscHelpers.NewFolder("fsb")
+        Try
+            Dim fs = FileSearchHelpers.Open()
+            UI.AnswerDialogs(UI.Press("OK"))
+            UI.Run(Sub()
+                       fs.txtTopFolder.Text = folder
+                       fs.btnBrowse.PerformClick()
+                   End Sub)
+            Assert.Equal(0, UI.PendingAnswers())
+            Assert.Equal(folder & "\", UI.Run(Function() fs.txtTopFolder.Text))
+            UI.Run(Sub()
+                       FileSearchHelpers.CheckOnly(fs, "Comma-Separated Values (.csv)")
+                       fs.txtNum.Text = "7"
+                       fs.chkSubFolders.Checked = False
+                   End Sub)
+            MiscHelpers.CloseMain()
+
+            fs = FileSearchHelpers.Open()
+            Assert.Equal(folder & "\", UI.Run(Function() fs.txtTopFolder.Text))
+            Assert.Equal({"Comma-Separated Values (.csv)"}, UI.Run(Function() fs.lstTypes.CheckedItems.Cast(Of Object).Select(Function(i) i.ToString).ToArray()))
+            Assert.Equal("7", UI.Run(Function() fs.txtNum.Text))
+            Assert.False(UI.Run(Function() fs.chkSubFolders.Checked))
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ColourButtonTurnsTheCustomColourOffAndItStaysOffAfterARestart()
+        Try
+            Dim fs = FileSearchHelpers.Open()
+            UI.Run(Sub() fs.btnColor.PerformClick())
+            MiscHelpers.CloseMain()
+            Assert.Equal("0", gPrefs.ReadSetting("FileTextSearch", "BackgroundColor", False))
+            fs = FileSearchHelpers.Open()
+            UI.Run(Sub() fs.btnColor.PerformClick())
+            MiscHelpers.CloseMain()
+            Assert.Equal("1", gPrefs.ReadSetting("FileTextSearch", "BackgroundColor", False))
+        Finally
+            MiscHelpers.CloseMain()
+        End Try
+    End Sub
+
+End Class
+
+''' <summary>Opening Search Files and running a search of text files.</summary>
+Friend Module FileSearchHelpers
+
+    ''' <summary>
+    ''' Opens Search Files from its side-bar button. The button is enabled only while Word or Excel
+    ''' is on; it is enabled here so the panel opens without those programs' stand-ins.
+    ''' </summary>
+    Friend Function Open() As ctrlFileSearch
+        UI.Run(Sub()
+                   MiscHelpers.Main().Show()
+                   MiscHelpers.Main().btnFileSearch.Enabled = True
+               End Sub)
+        Return MiscHelpers.OpenPanel(Of ctrlFileSearch)("btnFileSearch", "pnlFileSearch")
+    End Function
+
+    ''' <summary>one.txt and sub/two.txt hold "fox", three.txt does not, and four.csv (not searched) does.</summary>
+    Friend Function ThreeFiles() As String
+        Dim folder = MiscHelpers.NewFolder("fs")
+        MiscHelpers.Write(IO.Path.Combine(folder, "one.txt"), "The quick brown fox jumps over the lazy dog")
+        MiscHelpers.Write(IO.Path.Combine(folder, "sub", "two.txt"), "Line one" & vbCrLf & "a Fox ran")
+        MiscHelpers.Write(IO.Path.Combine(folder, "three.txt"), "no such animal here")
+        MiscHelpers.Write(IO.Path.Combine(folder, "four.csv"), "fox,1")
+        Return folder
+    End Function
+
+    Friend Sub CheckOnly(fs As ctrlFileSearch, type As String)
+        For i = 0 To fs.lstTypes.Items.Count - 1
+            fs.lstTypes.SetItemChecked(i, fs.lstTypes.Items(i).ToString = type)
+        Next
+    End Sub
+
+    ''' <summary>Searches the text files of the folder; returns "file name|words around the match" per row.</summary>
+    Friend Function Search(fs As ctrlFileSearch, folder As String, word As String, words As Integer, subFolders As Boolean) As List(Of String)
+        UI.Run(Sub()
+                   fs.txtTopFolder.Text = folder
+                   CheckOnly(fs, "Text (.txt)")
+                   fs.txtNum.Text = words.ToString
+                   fs.chkSubFolders.Checked = subFolders
+               End Sub)
+        UI.AnswerDialogs(UI.Type(word))
+        UI.Run(Sub() fs.btnStart.PerformClick())
+        Assert.Equal(0, UI.PendingAnswers())
+        Return UI.Run(Function() fs.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(
+                          Function(r) IO.Path.GetFileName(r.Cells("File_Path").Value.ToString) & "|" & r.Cells("Text_Content").Value.ToString).ToList())
+    End Function
+
+End Module
