@@ -20,6 +20,8 @@ fi
 RUN="$ROOT/run"
 mkdir -p "$RUN"
 cp -r "$BIN"/. "$RUN"/
+# Excel stand-in (stubs/ExcelApplication.vb): gExcel.ExcelExists looks for excel.exe here; nothing starts it.
+mkdir -p "$RUN"/'C:\Program Files\Microsoft Office\' && touch "$RUN"/'C:\Program Files\Microsoft Office\'/excel.exe
 
 [ "$1" = "--prepare" ] && exit 0
 cd "$RUN"
