@@ -1256,7 +1256,7 @@ Friend Class ctrlForm
                 msg = "There is currently no data to export."
             End If
 
-            gUtils.ShowMessage(msg, "Export Data")
+            If (msg.Length > 0) Then gUtils.ShowMessage(msg, "Export Data")
 
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, "")

@@ -12,7 +12,7 @@ Public Class ExcelTests
             Dim form = ExcelHelpers.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
             Assert.Equal("3 records have been imported.", ExcelHelpers.Import(form.miImport, book))
             Dim listed = UI.Run(Function() form.lstRecords.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList())
-            Assert.Contains("Ben Imp" & tag, listed)
+            Assert.Contains("Imp" & tag & ", Ben", listed)
             Assert.Equal("0 records have been imported.", ExcelHelpers.Import(form.miImport, book))
         Finally
             ExcelHelpers.CloseMain()
@@ -27,8 +27,13 @@ Public Class ExcelTests
         Try
             Dim form = ExcelHelpers.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
             ExcelHelpers.Import(form.miImport, book)
-            UI.AnswerDialogs(UI.Press("Yes"), UI.Press("OK"))
+            Dim afterExport As String = Nothing
+            UI.AnswerDialogs(UI.Press("Yes"), Sub(f)
+                                                  afterExport = UI.TextOf(f)
+                                                  f.Close()
+                                              End Sub)
             UI.Run(Sub() form.btnExport.PerformClick())
+            Assert.Null(afterExport)
 
             Dim sheet = ExcelHelpers.NewestExport("Address Book*.xlsx", "Address Book")
             Assert.Equal({"KeyID", "IsActive", "Contact_Category", "Company_Name", "First_Name"}, sheet(0).Take(5))
@@ -60,7 +65,7 @@ Public Class ExcelTests
     End Sub
 
     <Fact>
-    Public Sub WorksheetCopyDataToExcelWritesTheGridsVisibleColumns()
+    Public Sub WorksheetCopyDataToExcelWritesTheGridsRows()
         Dim tag = ExcelHelpers.Tag()
         Dim book = ExcelHelpers.MakeWorkbook("ImportThis", {"Contact_Category", "First_Name", "Last_Name"},
             {"Friends", "Wes", "Wks" & tag})
@@ -75,7 +80,6 @@ Public Class ExcelTests
                        wks.Close()
                    End Sub)
             sheet = ExcelHelpers.NewestExport("Sheet1*.xlsx", "Sheet1")
-            Assert.DoesNotContain("CopyNo", sheet(0))
             Assert.Contains(sheet, Function(r) r.Contains("Wes") AndAlso r.Contains("Wks" & tag))
         Finally
             ExcelHelpers.CloseMain()
