@@ -73,13 +73,12 @@ Public Class ExcelTests
             Dim form = ExcelHelpers.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
             ExcelHelpers.Import(form.miImport, book)
             UI.Run(Sub() form.btnWorksheet.PerformClick())
-            Dim sheet As List(Of String()) = Nothing
             UI.Run(Sub()
                        Dim wks = Application.OpenForms.OfType(Of dlgWorksheet).Last()
                        wks.btnCopyToExcel.PerformClick()
                        wks.Close()
                    End Sub)
-            sheet = ExcelHelpers.NewestExport("Sheet1*.xlsx", "Sheet1")
+            Dim sheet = ExcelHelpers.NewestExport("Sheet1*.xlsx", "Sheet1")
             Assert.Contains(sheet, Function(r) r.Contains("Wes") AndAlso r.Contains("Wks" & tag))
         Finally
             ExcelHelpers.CloseMain()
@@ -88,7 +87,7 @@ Public Class ExcelTests
 
     <Fact>
     Public Sub FilesReportListsTheFolderFilesInAWorkbook()
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "files" & ExcelHelpers.Tag())
+        Dim folder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "files" & ExcelHelpers.Tag())
         IO.Directory.CreateDirectory(IO.Path.Combine(folder, "sub"))
         IO.File.WriteAllText(IO.Path.Combine(folder, "a.txt"), "12345")
         IO.File.WriteAllText(IO.Path.Combine(folder, "sub", "b.txt"), "x")
@@ -110,7 +109,7 @@ Public Class ExcelTests
 
     <Fact>
     Public Sub FileSearchFindsAWordInAWorkbookCellAndShowsTheRowsText()
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "search" & ExcelHelpers.Tag())
+        Dim folder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "search" & ExcelHelpers.Tag())
         IO.Directory.CreateDirectory(folder)
         Dim book = ExcelHelpers.MakeWorkbook("Prices", {"Fruit", "Price"}, {"Apple", "5"}, {"Quince jelly", "7"})
         IO.File.Move(book, IO.Path.Combine(folder, "fruit.xlsx"))
@@ -197,7 +196,7 @@ Friend Module ExcelHelpers
     End Function
 
     Friend Function MakeWorkbook(sheetName As String, header As String(), ParamArray rows As String()()) As String
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "book" & Tag() & ".xlsx")
+        Dim file = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "book" & Tag() & ".xlsx")
         Using wb As New XLWorkbook()
             Dim ws = wb.Worksheets.Add(sheetName)
             For c = 0 To header.Length - 1
