@@ -168,6 +168,7 @@ Friend Class ctrlUtilities
                 End If
             End If
         End If
+        btnClearPwd.Enabled = EnableClearPassword(txtLinkPwd, False)
 
     End Sub
     Private Sub btnClearPwd_Click(sender As Object, e As EventArgs) Handles btnClearPwd.Click
