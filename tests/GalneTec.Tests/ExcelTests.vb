@@ -15,7 +15,7 @@ Public Class ExcelTests
             Assert.Contains("Imp" & tag & ", Ben", listed)
             Assert.Equal("0 records have been imported.", ExcelHelpers.Import(form.miImport, book))
         Finally
-            ExcelHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -40,7 +40,7 @@ Public Class ExcelTests
             Assert.Contains(sheet, Function(r) r(4) = "Dee" AndAlso r(6) = "Exp" & tag)
             Assert.Equal(UI.Run(Function() form.lstRecords.Items.Count) + 1, sheet.Count)
         Finally
-            ExcelHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -60,7 +60,7 @@ Public Class ExcelTests
             Assert.Contains("Note_Memo", sheet(0))
             Assert.Contains(sheet, Function(r) r.Contains("Note2 " & tag) AndAlso r.Contains("second"))
         Finally
-            ExcelHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -81,7 +81,7 @@ Public Class ExcelTests
             Dim sheet = ExcelHelpers.NewestExport("Sheet1*.xlsx", "Sheet1")
             Assert.Contains(sheet, Function(r) r.Contains("Wes") AndAlso r.Contains("Wks" & tag))
         Finally
-            ExcelHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -103,7 +103,7 @@ Public Class ExcelTests
             Assert.Equal({"1", folder, "a.txt", "5"}, sheet(1).Take(4))
             Assert.Equal("b.txt", sheet(2)(2))
         Finally
-            ExcelHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -126,7 +126,7 @@ Public Class ExcelTests
             Dim found = UI.Run(Function() search.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("Text_Content").Value?.ToString).ToList())
             Assert.Equal({"Prices: Quince jelly|7"}, found)
         Finally
-            ExcelHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -141,7 +141,7 @@ Public Class ExcelTests
             Assert.Contains("ExcelOn=0", IO.File.ReadAllText(gPrefs.PrefsFilePath))
         Finally
             UI.Run(Sub() ExcelHelpers.Panel(Of ctrlUtilities)("pnlUtilities").chkExcel.Checked = True)
-            ExcelHelpers.CloseMain()
+            UI.CloseMain()
         End Try
         Assert.True(gApp.AppExcelActive)
     End Sub
@@ -172,11 +172,6 @@ Friend Module ExcelHelpers
     Friend Function Panel(Of T As Control)(panelName As String) As T
         Return Main().Controls.Find(panelName, True).First().Controls.OfType(Of T)().Last()
     End Function
-
-    Friend Sub CloseMain()
-        UI.ClearAnswers()
-        UI.Run(Sub() Main().Close())
-    End Sub
 
     ''' <summary>Presses Import from Excel: Yes, chooses the workbook in the open dialog, returns the closing message.</summary>
     Friend Function Import(menuItem As ToolStripMenuItem, book As String) As String

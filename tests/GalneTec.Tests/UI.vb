@@ -110,6 +110,19 @@ Friend Module UI
         Return found
     End Function
 
+    ''' <summary>
+    ''' Drops unused answers and closes fMain on the utilities panel, so the next start opens there.
+    ''' </summary>
+    Friend Sub CloseMain()
+        ClearAnswers()
+        Run(Sub()
+                Dim main As fMain = Global.GalneTec.My.MyProject.Forms.fMain
+                main.btnUtilities.PerformClick()
+                main.Close()
+            End Sub)
+        ClearAnswers()
+    End Sub
+
     Private Sub Start()
         If _thread IsNot Nothing Then Return
         Dim ready As New ManualResetEvent(False)

@@ -18,15 +18,6 @@ Friend Module UtilitiesHelpers
                       End Function)
     End Function
 
-    ''' <summary>Closes fMain on the utilities panel, so the next start opens there too.</summary>
-    Friend Sub CloseMain()
-        UI.Run(Sub()
-                   MainForm().btnUtilities.PerformClick()
-                   MainForm().Close()
-               End Sub)
-        UI.ClearAnswers()
-    End Sub
-
     ''' <summary>A new empty folder for one test.</summary>
     Friend Function NewFolder() As String
         Dim folder = Path.Combine(Path.GetTempPath(), "utiltest_" & Guid.NewGuid.ToString("N"))
@@ -129,7 +120,7 @@ Public Class UtilitiesTests
             UI.AnswerDialogs(Note(seen, "Yes"), Note(seen, "OK"), Sub(f) f.Close())
             UI.Run(Sub() panel.btnReportFiles.PerformClick())
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
 
         Assert.Contains("Create File Information Report?", seen(0))
@@ -148,7 +139,7 @@ Public Class UtilitiesTests
             UI.AnswerDialogs(UI.Press("Yes"))
             UI.Run(Sub() panel.btnReportSystem.PerformClick())
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
 
         Dim text = File.ReadAllText(report)
@@ -166,7 +157,7 @@ Public Class UtilitiesTests
             Assert.True(UI.Run(Function() gApp._dlgMail IsNot Nothing AndAlso gApp._dlgMail.Visible))
         Finally
             UI.Run(Sub() gApp.CloseMailbox())
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 #End Region
@@ -196,7 +187,7 @@ Public Class UtilitiesTests
             Assert.Equal("", gPrefs.ReadSetting("NetBIOS", "WinBios", False))
             Assert.Equal("", UI.Run(Function() panel.txtLinkPwd.Text))
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -217,7 +208,7 @@ Public Class UtilitiesTests
         Finally
             gPrefs.SaveSetting("NetBIOS", "WinBios", "", False)
             gPrefs.SaveSetting("NetBIOS", "UserBios", "", False)
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -242,7 +233,7 @@ Public Class UtilitiesTests
         Finally
             gPrefs.SaveSetting("NetBIOS", "WinBios", "", False)
             gPrefs.SaveSetting("NetBIOS", "UserBios", "", False)
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 #End Region
@@ -267,7 +258,7 @@ Public Class UtilitiesTests
             Assert.Equal(gApp.AppDefaultBackColor.ToArgb, gPrefs.PrefsFormBackColor.ToArgb)
             Assert.Equal(gApp.AppDefaultBackColor.ToArgb, UI.Run(Function() MainForm().btnUtilities.BackColor.ToArgb))
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 #End Region
@@ -306,7 +297,7 @@ Public Class UtilitiesTests
             Assert.Equal(firstDB, gData.CurrentDatabase)
         Finally
             gData.CurrentDatabase = firstDB
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 #End Region
@@ -351,7 +342,7 @@ Public Class UtilitiesTests
                        Assert.Equal("0", gPrefs.ReadSetting("AppUtilities", "ExcelOn", False))
                    End Sub)
         Finally
-            CloseMain()
+            UI.CloseMain()
             Environment.CurrentDirectory = oldDir
             outlookPath.SetValue(Nothing, cachedOutlook)
             gPrefs.SaveSetting("AppUtilities", "OutlookOn", saved(0), False)
@@ -367,7 +358,7 @@ Public Class UtilitiesTests
             Assert.True(gLicense.IsTrialVersion)
             Assert.False(UI.Run(Function() panel.btnUpdate.Enabled))
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 #End Region
