@@ -22,6 +22,8 @@ mkdir -p "$RUN"
 cp -r "$BIN"/. "$RUN"/
 # Excel stand-in (stubs/ExcelApplication.vb): gExcel.ExcelExists looks for excel.exe here; nothing starts it.
 mkdir -p "$RUN"/'C:\Program Files\Microsoft Office\' && touch "$RUN"/'C:\Program Files\Microsoft Office\'/excel.exe
+# Word stand-in (stubs/Word.vb): gUtils.WordExists looks for winword.exe here; nothing starts it.
+mkdir -p "$RUN"/'C:\Program Files\Microsoft Office\' && touch "$RUN"/'C:\Program Files\Microsoft Office\'/winword.exe
 
 [ "$1" = "--prepare" ] && exit 0
 cd "$RUN"
