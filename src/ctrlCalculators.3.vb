@@ -326,7 +326,7 @@ Partial Friend Class ctrlCalculators
 
                         For index As Integer = 0 To _fileList.Count - 1
                             strPath = _fileList.Item(index)
-                            If (strPath.EndsWith("\" & strFile)) Then
+                            If (strPath.EndsWith(IO.Path.DirectorySeparatorChar & strFile)) Then
                                 strSetting &= strPath & "|"
                                 Exit For
                             End If

@@ -180,7 +180,7 @@ Partial Class ctrlCalculators
                     ' Removes the first path ending with the shown name. With unique names this is
                     ' the matching one.
                     For ctr = 0 To _fileList.Count - 1
-                        If _fileList(ctr).EndsWith("\" & fileName) Then
+                        If _fileList(ctr).EndsWith(IO.Path.DirectorySeparatorChar & fileName) Then
                             _fileList.RemoveAt(ctr)
                             Exit For
                         End If
@@ -334,7 +334,7 @@ Partial Class ctrlCalculators
                         dataFile = .Items(ctr).ToString
                         For ctrData = 0 To _fileList.Count - 1
                             dataFilePath = _fileList(ctrData)
-                            If dataFilePath.EndsWith("\" & dataFile) Then
+                            If dataFilePath.EndsWith(IO.Path.DirectorySeparatorChar & dataFile) Then
                                 data &= dataFilePath & vbCrLf
                                 Exit For
                             End If
@@ -386,7 +386,7 @@ Partial Class ctrlCalculators
                     fileName = .SelectedItem.ToString
                     For ctr = 0 To _fileList.Count - 1
                         fullFileName = _fileList(ctr)
-                        If fullFileName.EndsWith("\" & fileName) Then
+                        If fullFileName.EndsWith(IO.Path.DirectorySeparatorChar & fileName) Then
 
                             If openFile Then
                                 'Open the file
@@ -429,7 +429,7 @@ Partial Class ctrlCalculators
                     fileName = .SelectedItem.ToString
                     For ctr = 0 To _fileList.Count - 1
                         fullFileName = _fileList(ctr)
-                        If fullFileName.EndsWith("\" & fileName) Then
+                        If fullFileName.EndsWith(IO.Path.DirectorySeparatorChar & fileName) Then
                             gApp.AddFileToMailbox(fullFileName)
                             Exit For
                         End If
@@ -467,7 +467,7 @@ Partial Class ctrlCalculators
                             fileName = lstFiles.Items(ctr).ToString
                             For ctrAdd = 0 To _fileList.Count - 1
                                 Dim filePath As String = _fileList(ctrAdd)
-                                If filePath.EndsWith("\" & fileName) Then
+                                If filePath.EndsWith(IO.Path.DirectorySeparatorChar & fileName) Then
                                     fullFileNames.Add(filePath)
                                     Exit For
                                 End If
