@@ -48,7 +48,7 @@ Public Class WordPdfTests
     ''' SaveTextAsWordOrPDF with no path: the save dialog names the file, Word writes it.
     ''' </summary>
     <Fact>
-    Public Sub SaveAsWordAndSaveAsPdfOfThePrintPreviewWriteFilesHoldingTheText()
+    Public Sub SaveTextAsWordOrPdfWritesThePreviewTextToTheFileChosenInTheSaveDialog()
         Dim folder As String = WordPdfHelpers.NewFolder()
         Dim docxFile As String = IO.Path.Combine(folder, "gadgets.docx")
         Dim pdfFile As String = IO.Path.Combine(folder, "gadgets.pdf")
