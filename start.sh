@@ -20,6 +20,8 @@ fi
 RUN="$ROOT/run"
 mkdir -p "$RUN"
 cp -r "$BIN"/. "$RUN"/
+# Outlook: gOutlook finds outlook.exe here; the stand-in itself is stubs/Outlook.vb, inside the program.
+mkdir -p "$RUN"/'C:\Program Files\Microsoft Office\' && touch "$RUN"/'C:\Program Files\Microsoft Office\'/outlook.exe
 
 [ "$1" = "--prepare" ] && exit 0
 cd "$RUN"

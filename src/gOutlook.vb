@@ -420,7 +420,8 @@ Friend NotInheritable Class gOutlook
                 Dim dateToFind As Date = Nothing
                 Dim dateCriterion As String = ""
                 If dateReceived.Length > 0 Then
-                    If IsDate(dateReceived) Then
+                    ' Only "operator|date" sets a criterion, and its date part is the one tested.
+                    If dateReceived.Contains("|") AndAlso IsDate(dateReceived.Substring(dateReceived.IndexOf("|") + 1)) Then
                         dateCriterion = dateReceived.Substring(0, dateReceived.IndexOf("|"))
                         dateReceived = dateReceived.Substring(dateReceived.IndexOf("|") + 1)
                         If dateCriterion.Length > 0 Then
@@ -956,6 +957,7 @@ Friend NotInheritable Class gOutlook
             nRow("Sender_Name") = mailItemSenderName
             nRow("Sender_Email_Address") = mailItemSenderEmailAddress
             nRow("Subject_Text") = mailItemSubject
+            nRow("Importance_Tag") = msgImportance
             nRow("Received_Date") = mailItemRecdDateTime
             nRow("Email_Message") = mailItemText
             nRow("Attach_Count") = mailAttachments
@@ -1869,9 +1871,9 @@ Friend NotInheritable Class gOutlook
                                                 foundSpamOrJunkRule = Nothing
                                                 For subIdx = 1 To rulesForFolder.Count
                                                     rule = rulesForFolder.Item(subIdx)
-                                                    ' The first rule with type value 1 and a name of
+                                                    ' The first receive rule (type 0, olRuleReceive) named
                                                     ' exactly "Junk E-Mail" or "Spam" is used.
-                                                    If rule.RuleType = 1 AndAlso (rule.Name = "Junk E-Mail" Or rule.name = "Spam") Then
+                                                    If rule.RuleType = 0 AndAlso (rule.Name = "Junk E-Mail" Or rule.name = "Spam") Then
                                                         foundSpamOrJunkRule = rule
                                                         Exit For
                                                     End If
