@@ -112,6 +112,7 @@ Friend Class dlgMailbox
         If Not lstFiles.Items.Contains(filePath) Then
             lstFiles.Items.Add(filePath)
         End If
+        EnableButtons()
         Me.BringToFront()
 
     End Sub
