@@ -10,7 +10,7 @@ Public Class OutlookTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         UI.ClearAnswers()
-        UI.Run(Sub() OutlookHelpers.CloseMain())
+        UI.Run(Sub() OutlookHelpers.OutlookCloseMain())
     End Sub
 
     <Fact>
@@ -99,7 +99,7 @@ Public Class OutlookTests
         Dim files = {Path.GetTempFileName(), Path.GetTempFileName()}
         UI.AnswerDialogs(UI.Press("No"))
         UI.Run(Sub()
-                   Dim utilities = OutlookHelpers.OpenPanel(Of ctrlUtilities)(Function(m) m.btnUtilities)
+                   Dim utilities = OutlookHelpers.OutlookOpenPanel(Of ctrlUtilities)(Function(m) m.btnUtilities)
                    utilities.btnMailbox.PerformClick()
                    gApp.AddFileToMailbox(files(0))
                    gApp.AddFileToMailbox(files(1))
@@ -118,7 +118,7 @@ Public Class OutlookTests
     Public Sub AddressBookEmailDoubleClickMakesADraftToThatAddress()
         Dim address As String = "frank" & Guid.NewGuid.ToString("N").Substring(0, 6) & "@friends.example"
         UI.Run(Sub()
-                   Dim form = OutlookHelpers.OpenPanel(Of ctrlFlds)(Function(m) m.btnAddressBk)
+                   Dim form = OutlookHelpers.OutlookOpenPanel(Of ctrlFlds)(Function(m) m.btnAddressBk)
                    Dim email = UI.FindControls(Of TextBox)(form).First(Function(t) t.Name = "Main_Email_Address")
                    Dim before As String = email.Text
                    email.Text = address
@@ -187,7 +187,7 @@ Friend Module OutlookHelpers
                End Sub
     End Function
 
-    Friend Function OpenPanel(Of T As Control)(sideButton As Func(Of fMain, Button)) As T
+    Friend Function OutlookOpenPanel(Of T As Control)(sideButton As Func(Of fMain, Button)) As T
         Dim main As fMain = Global.GalneTec.My.MyProject.Forms.fMain
         main.Show()
         sideButton(main).PerformClick()
@@ -197,7 +197,7 @@ Friend Module OutlookHelpers
 
     ''' <summary>The Search Outlook panel, its filter boxes emptied (they are kept in the settings).</summary>
     Friend Function OpenOutlookPanel() As ctrlOutlook
-        Dim panel = OpenPanel(Of ctrlOutlook)(Function(m) m.btnOutlookSearch)
+        Dim panel = OutlookOpenPanel(Of ctrlOutlook)(Function(m) m.btnOutlookSearch)
         panel.cboImportance.Text = ""
         panel.cboOps.Text = ""
         panel.txtDate.Text = ""
@@ -210,11 +210,11 @@ Friend Module OutlookHelpers
     End Function
 
     ''' <summary>Leaves the main window as the start left it: on Utilities, with the Search Outlook filters empty, closed.</summary>
-    Friend Sub CloseMain()
+    Friend Sub OutlookCloseMain()
         Dim main As fMain = Global.GalneTec.My.MyProject.Forms.fMain
-        For Each panel In UI.FindControls(Of ctrlOutlook)(main)
-            panel.cboImportance.Text = ""
-            panel.cboOps.Text = ""
+        For Each outlookPanel In UI.FindControls(Of ctrlOutlook)(main)
+            outlookPanel.cboImportance.Text = ""
+            outlookPanel.cboOps.Text = ""
         Next
         main.btnUtilities.PerformClick()
         main.Close()

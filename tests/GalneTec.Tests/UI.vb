@@ -123,6 +123,21 @@ Friend Module UI
         ClearAnswers()
     End Sub
 
+    ''' <summary>A new empty folder for one test.</summary>
+    Friend Function NewFolder() As String
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "t" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        IO.Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>Answers an open or save file dialog: types the path as the file name and presses Open or Save.</summary>
+    Friend Function PickFile(path As String) As Action(Of Form)
+        Return Sub(f)
+                   FindControls(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                   FindControls(Of Button)(f).First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+               End Sub
+    End Function
+
     Private Sub Start()
         If _thread IsNot Nothing Then Return
         Dim ready As New ManualResetEvent(False)

@@ -18,21 +18,6 @@ Friend Module UtilitiesHelpers
                       End Function)
     End Function
 
-    ''' <summary>A new empty folder for one test.</summary>
-    Friend Function NewFolder() As String
-        Dim folder = Path.Combine(Path.GetTempPath(), "utiltest_" & Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
-    ''' <summary>Answers a file dialog (open or save) by typing the path and pressing its button.</summary>
-    Friend Function PickFile(filePath As String, buttonText As String) As Action(Of Form)
-        Return Sub(f)
-                   UI.FindControls(Of ComboBox)(f)(1).Text = filePath
-                   UI.Press(buttonText)(f)
-               End Sub
-    End Function
-
     ''' <summary>Records a dialog's texts (with a message box's message), then presses the button.</summary>
     Friend Function Note(seen As List(Of String), buttonText As String) As Action(Of Form)
         Return Sub(f)
@@ -49,7 +34,7 @@ Public Class UtilitiesTests
 #Region "gFileZip"
     <Fact>
     Public Sub UncompressFileWritesTheEntryToOutFileReplacingAnOlderOneAndKeepsItsDate()
-        Dim folder = NewFolder()
+        Dim folder = UI.NewFolder()
         Dim zipPath = Path.Combine(folder, "Installer.zip")
         Dim outFile = Path.Combine(folder, "Installer.exe")
         Dim entryDate = New DateTime(2031, 5, 6, 7, 8, 10)
@@ -70,11 +55,11 @@ Public Class UtilitiesTests
 
     <Fact>
     Public Sub CompressFolderZipsSubfoldersReplacesTheZipAndSkipsAFileInUse()
-        Dim folder = NewFolder()
+        Dim folder = UI.NewFolder()
         Directory.CreateDirectory(Path.Combine(folder, "sub"))
         File.WriteAllText(Path.Combine(folder, "a.txt"), "A")
         File.WriteAllText(Path.Combine(folder, "sub", "b.txt"), "B")
-        Dim zipPath = Path.Combine(NewFolder(), "folder.zip")
+        Dim zipPath = Path.Combine(UI.NewFolder(), "folder.zip")
         File.WriteAllText(zipPath, "not a zip")
 
         Dim result As Boolean
@@ -91,12 +76,12 @@ Public Class UtilitiesTests
 
     <Fact>
     Public Sub UncompressFolderRestoresSubfoldersOverExistingFiles()
-        Dim source = NewFolder()
+        Dim source = UI.NewFolder()
         Directory.CreateDirectory(Path.Combine(source, "sub"))
         File.WriteAllText(Path.Combine(source, "sub", "c.txt"), "zipped")
-        Dim zipPath = Path.Combine(NewFolder(), "folder.zip")
+        Dim zipPath = Path.Combine(UI.NewFolder(), "folder.zip")
         ZipFile.CreateFromDirectory(source, zipPath)
-        Dim target = NewFolder()
+        Dim target = UI.NewFolder()
         Directory.CreateDirectory(Path.Combine(target, "sub"))
         File.WriteAllText(Path.Combine(target, "sub", "c.txt"), "older")
 
@@ -109,7 +94,7 @@ Public Class UtilitiesTests
 #Region "Reports"
     <Fact>
     Public Sub FilesReportAsksThenListsTheChosenFolderForTheWorkbook()
-        Dim folder = NewFolder()
+        Dim folder = UI.NewFolder()
         Directory.CreateDirectory(Path.Combine(folder, "sub"))
         File.WriteAllText(Path.Combine(folder, "one.txt"), "1")
         File.WriteAllText(Path.Combine(folder, "sub", "two.txt"), "22")
@@ -266,21 +251,21 @@ Public Class UtilitiesTests
 #Region "Database"
     <Fact>
     Public Sub DatabaseCreateNewOpenExistingCopyAndOpenFolder()
-        Dim folder = NewFolder()
+        Dim folder = UI.NewFolder()
         Dim newDB = Path.Combine(folder, "UtilSecond.sdb")
         Dim copyDB = Path.Combine(folder, "UtilCopy.sdb")
         Dim panel = OpenUtilities()
         Dim firstDB = gData.CurrentDatabase
         Dim seen As New List(Of String)
         Try
-            UI.AnswerDialogs(PickFile(newDB, "Save"))
+            UI.AnswerDialogs(UI.PickFile(newDB))
             UI.Run(Sub() panel.btnDBNew.PerformClick())
             Assert.True(File.Exists(newDB))
             Assert.EndsWith("Connected To: UtilSecond.sdb", UI.Run(Function() MainForm().Text))
             panel = UI.Run(Function() MainForm().pnlUtilities.Controls.OfType(Of ctrlUtilities)().First())
             Assert.Equal(newDB, UI.Run(Function() panel.lblDatabase.Text))
 
-            UI.AnswerDialogs(UI.Press("Yes"), PickFile(copyDB, "Save"), Note(seen, "OK"))
+            UI.AnswerDialogs(UI.Press("Yes"), UI.PickFile(copyDB), Note(seen, "OK"))
             UI.Run(Sub() panel.btnDBCopy.PerformClick())
             Assert.Equal(File.ReadAllBytes(newDB), File.ReadAllBytes(copyDB))
             Assert.Contains("successfully copied", seen(0))
@@ -291,7 +276,7 @@ Public Class UtilitiesTests
             UI.Run(Sub() panel.btnDBOpenFolder.PerformClick())
             Assert.Equal(before + 1, launches())
 
-            UI.AnswerDialogs(PickFile(firstDB, "Open"))
+            UI.AnswerDialogs(UI.PickFile(firstDB))
             UI.Run(Sub() panel.btnDBChange.PerformClick())
             Assert.EndsWith("Connected To: " & Path.GetFileName(firstDB), UI.Run(Function() MainForm().Text))
             Assert.Equal(firstDB, gData.CurrentDatabase)
@@ -307,7 +292,7 @@ Public Class UtilitiesTests
     Public Sub OfficeSwitchesAreSavedAndOffWhenTheProgramIsNotFound()
         ' The switches look for the Office programs under relative "C:\..." folders: a working
         ' folder of this test's own holds Outlook and Word but no Excel.
-        Dim work = NewFolder()
+        Dim work = UI.NewFolder()
         Directory.CreateDirectory(Path.Combine(work, "stage", "root"))
         File.WriteAllText(Path.Combine(work, "stage", "root", "outlook.exe"), "")
         File.WriteAllText(Path.Combine(work, "stage", "root", "winword.exe"), "")

@@ -14,7 +14,7 @@ Public Class WordPdfTests
 
     <Fact>
     Public Sub FileSearchFindsAWordInsideADocxAnRtfAndAPdfWithTheWordsAroundIt()
-        Dim folder As String = WordPdfHelpers.NewFolder()
+        Dim folder As String = UI.NewFolder()
         Using doc = WordprocessingDocument.Create(IO.Path.Combine(folder, "notes.docx"), DocumentFormat.OpenXml.WordprocessingDocumentType.Document)
             doc.AddMainDocumentPart().Document = New W.Document(New W.Body(New W.Paragraph(New W.Run(New W.Text("the blue quokkafish swims east")))))
         End Using
@@ -49,13 +49,13 @@ Public Class WordPdfTests
     ''' </summary>
     <Fact>
     Public Sub SaveTextAsWordOrPdfWritesThePreviewTextToTheFileChosenInTheSaveDialog()
-        Dim folder As String = WordPdfHelpers.NewFolder()
+        Dim folder As String = UI.NewFolder()
         Dim docxFile As String = IO.Path.Combine(folder, "gadgets.docx")
         Dim pdfFile As String = IO.Path.Combine(folder, "gadgets.pdf")
         Dim text As String = "Total of the quarter: 512 gadgets" & vbCrLf & "   of which 12 blue"
         Dim saved As New List(Of String)
         For Each target In {docxFile, pdfFile}
-            UI.AnswerDialogs(WordPdfHelpers.PickFile(target))
+            UI.AnswerDialogs(UI.PickFile(target))
             saved.Add(UI.Run(Function() gUtils.SaveTextAsWordOrPDF(text, "", target.EndsWith(".pdf"), New Font("Courier New", 9), "Gadgets")))
         Next
 
@@ -71,7 +71,7 @@ Public Class WordPdfTests
 
     <Fact>
     Public Sub PdfTabMergesThreePdfsInListOrderAddsTheResultAndNeedsTwoFiles()
-        Dim folder As String = WordPdfHelpers.NewFolder()
+        Dim folder As String = UI.NewFolder()
         Dim names() As String = {"kiwi", "lime", "fig"}.Select(Function(n) n & IO.Path.GetFileName(folder)).ToArray()
         For k = 0 To 2
             Dim name As String = names(k)
@@ -86,7 +86,7 @@ Public Class WordPdfTests
                                                   End Function)
             Dim mergeEnabled As New List(Of Boolean)
             For Each n In names
-                UI.AnswerDialogs(WordPdfHelpers.PickFile(IO.Path.Combine(folder, n & ".pdf")))
+                UI.AnswerDialogs(UI.PickFile(IO.Path.Combine(folder, n & ".pdf")))
                 UI.Run(Sub()
                            calcs.btnAdd.PerformClick()
                            mergeEnabled.Add(calcs.btnMerge.Enabled)
@@ -96,7 +96,7 @@ Public Class WordPdfTests
                        calcs.chkAdd.Checked = True
                        calcs.chkOpen.Checked = False
                    End Sub)
-            UI.AnswerDialogs(UI.Press("Yes"), WordPdfHelpers.PickFile(merged))
+            UI.AnswerDialogs(UI.Press("Yes"), UI.PickFile(merged))
             UI.Run(Sub() calcs.btnMerge.PerformClick())
 
             Assert.Equal(0, UI.PendingAnswers())
@@ -115,12 +115,6 @@ End Class
 
 Friend Module WordPdfHelpers
 
-    Friend Function NewFolder() As String
-        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "w" & Guid.NewGuid().ToString("N").Substring(0, 8))
-        IO.Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
     ''' <summary>A PDF with one line of text on each page.</summary>
     Friend Sub WritePdf(path As String, ParamArray pages() As String)
         Using builder As New Writer.PdfDocumentBuilder
@@ -131,13 +125,5 @@ Friend Module WordPdfHelpers
             IO.File.WriteAllBytes(path, builder.Build())
         End Using
     End Sub
-
-    ''' <summary>Answers an open or save file dialog: types the path as the file name and presses Open or Save.</summary>
-    Friend Function PickFile(path As String) As Action(Of Form)
-        Return Sub(f)
-                   UI.FindControls(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-                   UI.FindControls(Of Button)(f).First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
-               End Sub
-    End Function
 
 End Module
