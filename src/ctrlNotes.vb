@@ -332,9 +332,9 @@ Friend Class ctrlNotes
                     Case "Name and Date"
                         sort = "Note_Name ASC, Note_Date ASC"
                 End Select
-                ' This block runs only when a sort is chosen. With '<No Sort>', _dtTbl keeps every
-                ' row as read, in read order.
-                If (sort.Length > 0) Then
+                ' This block runs when a sort is chosen or a search filter is set. With '<No Sort>'
+                ' and no filter, _dtTbl keeps every row as read, in read order.
+                If (sort.Length > 0 Or _dataFilter.Length > 0) Then
                     Dim obj As DataView = _dtTbl.DefaultView
                     obj.Sort = sort
                     If (_dataFilter.Length > 0) Then obj.RowFilter = _dataFilter
@@ -552,7 +552,7 @@ Friend Class ctrlNotes
                     dRow.Item("Note_Memo") = ""
                     dRow.Item("Note_Backcolor") = _curBackcolor
                     dRow.Item("Note_Forecolor") = _curForecolor
-                    dRow.Item("Note_Font") = _curFont
+                    dRow.Item("Note_Font") = _curFont.Name & "|" & _curFont.Size.ToString & "|" & CInt(_curFont.Style).ToString
                     dRow.Item("Note_Height") = _defNoteHeight
 
                     recName = newName : copyNo = ""
@@ -575,6 +575,7 @@ Friend Class ctrlNotes
                             Else
                                 _dtTbl.Rows.Add(dRow)
                                 _navList.Add(recName)
+                                Call Me.ShowRecordCount()
                             End If
                         End If
                     End If
@@ -626,19 +627,19 @@ Friend Class ctrlNotes
 
                 bVal = dRow.Item("Note_Font").ToString
                 If (bVal.Length = 0) Then bVal = _defFont
+                Dim noteFont As Font = _curFont
                 If (bVal.Length > 0 And bVal.Contains("|")) Then
                     Dim p() As String
 
                     p = bVal.Split("|")
-                    ' Parsing a card's font also replaces _curFont. After a rebuild, the last card
-                    ' drawn decides the font given to new notes and the one SaveSettings writes
-                    ' back.
-                    _curFont = New Font(p(0), CSng(p(1)), CType(p(2), FontStyle))
+                    ' The card's font is parsed into its own Font, so _curFont keeps the default
+                    ' font that new notes get and SaveSettings writes back.
+                    noteFont = New Font(p(0), CSng(p(1)), CType(p(2), FontStyle))
                     p = Nothing
                 End If
-                .Font = _curFont
-                .Note_Name.Font = _curFont
-                .Note_Memo.Font = _curFont
+                .Font = noteFont
+                .Note_Name.Font = noteFont
+                .Note_Memo.Font = noteFont
 
                 'fill memo fields
                 For ndx = 0 To flds.GetUpperBound(0)
@@ -1200,6 +1201,21 @@ Friend Class ctrlNotes
 
         Call Me.ShowWorksheet()
 
+    End Sub
+
+    Private Sub _dlgSheet__BatchUpdateComplete() Handles _dlgSheet._BatchUpdateComplete
+        Call Me.InitializeFormData()
+    End Sub
+
+    Private Sub _dlgSheet__RequestSaveRow(ByRef saveOK As Boolean, ByRef dRow As DataRow, ByVal isNewRecord As Boolean) Handles _dlgSheet._RequestSaveRow
+        Try
+            If (gApp.ValidateRowByTable(dRow, _tableName, _fNames, _fLabels, _fTypes, _fFormats, _fCalcs, _fReqs, False)) Then
+                Dim kID As String = _keyFld & " = '" & dRow(_keyFld).ToString & "'"
+                If (gData.SaveDataRow(dRow, _connString, _tableName, _fNames, _fTypes, isNewRecord, kID, False) > 0) Then saveOK = True
+            End If
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, False, "")
+        End Try
     End Sub
 
     Private Sub ShowWorksheet()

@@ -66,6 +66,9 @@ Friend Class dlgWorksheet
       ' Settings are read before SetupDataGrid applies the selection colour and before
       ' LoadDataTable applies the saved column widths.
       ReadSettings()
+      ' Under Mono a grid bound before its window exists is bound again when the form is shown,
+      ' which drops the columns and rows; making its window first keeps them.
+      Dim gridHandle As IntPtr = DataGridView1.Handle
       SetupDataGrid()
       LoadDataTable()
       LocateMe(Me, False, "", False, False)

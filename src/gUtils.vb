@@ -335,10 +335,6 @@ Partial Friend NotInheritable Class gUtils
 					txtBox.Font = .Font
 					txtBox.ForeColor = .Color
 					xReturn = True
-				Else
-					' txtBox is ByRef, so on cancel the caller's own variable becomes Nothing, not
-					' just this copy.
-					txtBox = Nothing
 				End If
 			End With
 		Catch ex As Exception
