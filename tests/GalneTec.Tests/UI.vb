@@ -138,6 +138,19 @@ Friend Module UI
                End Sub
     End Function
 
+    ''' <summary>
+    ''' Ends the UI thread's message loop before the test domain unloads, so Mono's finalizers of the
+    ''' program's controls don't wait on it.
+    ''' </summary>
+    Private Sub StopThread(sender As Object, e As EventArgs)
+        _invoker.BeginInvoke(New Action(Sub()
+                                            GC.Collect()
+                                            GC.WaitForPendingFinalizers()
+                                            Application.ExitThread()
+                                        End Sub))
+        _thread.Join(10000)
+    End Sub
+
     Private Sub Start()
         If _thread IsNot Nothing Then Return
         Dim ready As New ManualResetEvent(False)
@@ -152,6 +165,7 @@ Friend Module UI
         _thread.IsBackground = True
         _thread.Start()
         ready.WaitOne()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf StopThread
     End Sub
 
 End Module
