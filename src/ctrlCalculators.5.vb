@@ -367,7 +367,7 @@ Partial Class ctrlCalculators
 
     End Sub
 
-    Private Sub UpdateMeasurementValues(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboType.TextChanged
+    Private Sub UpdateMeasurementValues(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboType.SelectedIndexChanged
 
         Dim type As String = cboType.Text
         Dim std() As String = Nothing

@@ -3,7 +3,7 @@ Public Class BackupTests
 
     <Fact>
     Public Sub BackupBothWaysCopiesOnlyNewAndNewerFilesOfTheTreeAndCountsThem()
-        Dim root = MiscHelpers.NewFolder("bk")
+        Dim root = UI.NewFolder()
         Dim src = IO.Path.Combine(root, "src"), dst = IO.Path.Combine(root, "dst")
         Dim old = Now.AddDays(-2), mid = Now.AddDays(-1)
         MiscHelpers.Write(IO.Path.Combine(src, "a.txt"), "a", old)
@@ -37,13 +37,13 @@ Public Class BackupTests
             Assert.Equal("f dst", IO.File.ReadAllText(IO.Path.Combine(dst, "f.txt")))
             BackupHelpers.DeleteProject(bk)
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub WithAlwaysCopyNewFilesOffOnlyNewerFilesAreCopied()
-        Dim root = MiscHelpers.NewFolder("bk")
+        Dim root = UI.NewFolder()
         Dim src = IO.Path.Combine(root, "src"), dst = IO.Path.Combine(root, "dst")
         MiscHelpers.Write(IO.Path.Combine(src, "a.txt"), "a", Now.AddDays(-2))
         MiscHelpers.Write(IO.Path.Combine(src, "c.txt"), "c new", Now.AddDays(-1))
@@ -63,14 +63,14 @@ Public Class BackupTests
             Assert.Equal("c new", IO.File.ReadAllText(IO.Path.Combine(dst, "c.txt")))
             BackupHelpers.DeleteProject(bk)
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub ProjectsAreMadeSavedCopiedRenamedAndDeletedAndTheLastOneComesBack()
         Dim first = "Proj " & MiscHelpers.Tag(), copied = first & " copy", renamed = first & " renamed"
-        Dim src = MiscHelpers.NewFolder("bks"), dst = MiscHelpers.NewFolder("bkd")
+        Dim src = UI.NewFolder(), dst = UI.NewFolder()
         Try
             Dim bk = BackupHelpers.NewProject(first)
             BackupHelpers.AddLine(bk, src, dst)
@@ -86,7 +86,7 @@ Public Class BackupTests
             UI.AnswerDialogs(UI.Type(renamed))
             UI.Run(Sub() bk.btnRename.PerformClick())
             Assert.Equal(0, UI.PendingAnswers())
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
 
             bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             Dim names = Function() UI.Run(Function() bk.Project_Name.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList())
@@ -109,14 +109,14 @@ Public Class BackupTests
             BackupHelpers.DeleteProject(bk)
             Assert.DoesNotContain(first, names())
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub FolderLinesAreEditedMovedCheckedAndRemoved()
-        Dim s1 = MiscHelpers.NewFolder("s1"), d1 = MiscHelpers.NewFolder("d1")
-        Dim s2 = MiscHelpers.NewFolder("s2"), d2 = MiscHelpers.NewFolder("d2"), d3 = MiscHelpers.NewFolder("d3")
+        Dim s1 = UI.NewFolder(), d1 = UI.NewFolder()
+        Dim s2 = UI.NewFolder(), d2 = UI.NewFolder(), d3 = UI.NewFolder()
         Try
             Dim bk = BackupHelpers.NewProject("Lines " & MiscHelpers.Tag())
             BackupHelpers.AddLine(bk, s1, d1)
@@ -156,13 +156,13 @@ Public Class BackupTests
             Assert.Equal(0, UI.PendingAnswers())
             BackupHelpers.DeleteProject(bk)
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub PrintListPrintsTheFolderLines()
-        Dim src = MiscHelpers.NewFolder("ps"), dst = MiscHelpers.NewFolder("pd")
+        Dim src = UI.NewFolder(), dst = UI.NewFolder()
         Try
             Dim bk = BackupHelpers.NewProject("Print " & MiscHelpers.Tag())
             BackupHelpers.AddLine(bk, src, dst)
@@ -174,13 +174,13 @@ Public Class BackupTests
             Assert.Contains(dst & "\", printed)
             BackupHelpers.DeleteProject(bk)
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub FoldersDialogBrowsesForAFileInTheFolderOfTheEntryAndForAFolder()
-        Dim folder = MiscHelpers.NewFolder("fd"), other = MiscHelpers.NewFolder("fo")
+        Dim folder = UI.NewFolder(), other = UI.NewFolder()
         MiscHelpers.Write(IO.Path.Combine(folder, "pick.txt"), "p")
         Dim f1 = IO.Path.Combine(folder, "old.txt"), f2 = other
         UI.AnswerDialogs(Sub(f)
@@ -191,7 +191,7 @@ Public Class BackupTests
                                                           d.btnOK.PerformClick()
                                                       End Sub))
                          End Sub,
-                         MiscHelpers.ChooseFile("pick.txt"),
+                         UI.PickFile("pick.txt"),
                          UI.Press("OK"))
         Dim ok = UI.Run(Function() Global.GalneTec.My.MyProject.Forms.dlgFolders.ShowFolders(f1, f2, True, False))
 
@@ -206,14 +206,14 @@ Public Class BackupTests
         Try
             Dim bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             UI.Run(Sub() bk.btnColor.PerformClick())
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
             Assert.Equal("0", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
             bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             UI.Run(Sub() bk.btnColor.PerformClick())
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
             Assert.Equal("1", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -282,20 +282,6 @@ Friend Module MiscHelpers
                       End Function)
     End Function
 
-    ''' <summary>Closes fMain; a "Close Without Saving?" question left by a failed test is answered OK.</summary>
-    Friend Sub CloseMain()
-        UI.ClearAnswers()
-        UI.AnswerDialogs(UI.Press("OK"))
-        UI.Run(Sub() Main().Close())
-        UI.ClearAnswers()
-    End Sub
-
-    Friend Function NewFolder(prefix As String) As String
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), prefix & Tag())
-        IO.Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
     Friend Sub Write(file As String, text As String, Optional time As Date = Nothing)
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(file))
         IO.File.WriteAllText(file, text)
@@ -315,18 +301,14 @@ Friend Module MiscHelpers
     End Function
 
     ''' <summary>
-    ''' Answers a file dialog (Open or Save): types the file's name or path and presses the button,
-    ''' after the answer returns, so that a question the dialog asks then (replace?) gets answered too.
+    ''' Answers a Save dialog with this path and presses Save after the answer returns, so that the
+    ''' dialog's "already exists" question shows as the next dialog and can be answered too.
     ''' </summary>
-    Friend Function ChooseFile(file As String, Optional button As String = "Open") As Action(Of Form)
+    Friend Function SaveOver(file As String) As Action(Of Form)
         Return Sub(f)
                    UI.FindControls(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-                   f.BeginInvoke(New Action(Sub() UI.Press(button)(f)))
+                   f.BeginInvoke(New Action(Sub() UI.Press("Save")(f)))
                End Sub
-    End Function
-
-    Friend Function SaveAs(file As String) As Action(Of Form)
-        Return ChooseFile(file, "Save")
     End Function
 
     ''' <summary>Raises a control's event as the user's action does (OnDoubleClick, OnMouseUp...).</summary>

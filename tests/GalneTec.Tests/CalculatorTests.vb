@@ -10,13 +10,13 @@ Public Class CalculatorTests
             Dim calc = CalculatorHelpers.Open()
             Assert.Equal("3.218688", CalculatorHelpers.Convert(calc, "Length", "Mile(s)", "Kilometer(s)", "2"))
             Assert.Equal("100", CalculatorHelpers.Convert(calc, "Temperature", "Degrees Fahrenheit", "Degrees Centigrade", "212"))
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
 
             calc = CalculatorHelpers.Open()
             Assert.Equal("Temperature|Degrees Fahrenheit|Degrees Centigrade|212|100",
                          UI.Run(Function() String.Join("|", calc.cboType.Text, calc.cboFrom.Text, calc.cboTo.Text, calc.txtNumber.Text, calc.txtResults.Text)))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -41,7 +41,7 @@ Public Class CalculatorTests
             Assert.Contains("Please enter a valid number to convert.", messages.Single())
             Assert.Equal("12", UI.Run(Function() calc.txtResults.Text))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -61,7 +61,7 @@ Public Class CalculatorTests
             UI.Run(Sub() calc.btnMeasureClear.PerformClick())
             Assert.Equal("||||", UI.Run(Function() String.Join("|", calc.cboType.Text, calc.cboFrom.Text, calc.cboTo.Text, calc.txtNumber.Text, calc.txtResults.Text)))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -90,7 +90,7 @@ Public Class CalculatorTests
             UI.Run(Sub() calc.btnFinClearLoan.PerformClick())
             Assert.Equal("", UI.Run(Function() calc.txtLoanPayment.Text & calc.txtLoanAmt.Text))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -109,7 +109,7 @@ Public Class CalculatorTests
             Assert.Contains("Please enter a full year value.", message)
             Assert.Equal("", UI.Run(Function() calc.txtLoanPayment.Text))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -143,7 +143,7 @@ Public Class CalculatorTests
             Assert.Matches("Monthly Amount Needed: +\S*258\.04", UI.Run(Function() Clipboard.GetText()))
             Assert.Contains("Future Value information", MiscHelpers.Message(Sub() calc.btnFinCopyFuture.PerformClick()))
             Assert.Matches("Future Value: +\S*3,623\.53", UI.Run(Function() Clipboard.GetText()))
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
 
             calc = CalculatorHelpers.Open()
             Assert.Equal({"57.7", "4.8"}, results().Take(2))
@@ -153,13 +153,13 @@ Public Class CalculatorTests
             UI.Run(Sub() calc.btnFinClearTime.PerformClick())
             Assert.Equal("", UI.Run(Function() calc.txtTimeAmount.Text & calc.txtTimeMonths.Text))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub ImageConverterSavesTheImageInTheFormatOfTheNameItIsGiven()
-        Dim folder = MiscHelpers.NewFolder("img")
+        Dim folder = UI.NewFolder()
         Dim source = IO.Path.Combine(folder, "source.png")
         Using bmp As New Bitmap(8, 8)
             bmp.SetPixel(1, 1, Color.Red)
@@ -170,7 +170,7 @@ Public Class CalculatorTests
             For Each fmt In {Imaging.ImageFormat.Bmp, Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Gif, Imaging.ImageFormat.Png, Imaging.ImageFormat.Tiff}
                 Dim target = IO.Path.Combine(folder, "out." & If(fmt Is Imaging.ImageFormat.Jpeg, "jpg", fmt.ToString.ToLower))
                 Dim message As String = ""
-                UI.AnswerDialogs(MiscHelpers.ChooseFile(source), MiscHelpers.SaveAs(target), Sub(f)
+                UI.AnswerDialogs(UI.PickFile(source), UI.PickFile(target), Sub(f)
                                                                                                    message = UI.TextOf(f)
                                                                                                    UI.Press("OK")(f)
                                                                                                End Sub)
@@ -182,24 +182,24 @@ Public Class CalculatorTests
                 End Using
             Next
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub PdfListAddsMovesSavesACopyRemovesClearsAndComesBackAfterARestart()
-        Dim folder = MiscHelpers.NewFolder("pdf")
+        Dim folder = UI.NewFolder()
         Dim pdfs = {"a.pdf", "b.pdf", "c.pdf"}.Select(Function(n) IO.Path.Combine(folder, n)).ToArray()
         For Each p In pdfs
             MiscHelpers.Write(p, "%PDF-1.4 " & p)
         Next
-        Dim copy = IO.Path.Combine(MiscHelpers.NewFolder("pdfc"), "copy.pdf")
+        Dim copy = IO.Path.Combine(UI.NewFolder(), "copy.pdf")
         Try
             Dim calc = CalculatorHelpers.Open()
             UI.Run(Sub() calc.chkSave.Checked = True)
             Dim items = Function() UI.Run(Function() String.Join("|", calc.lstFiles.Items.Cast(Of Object)))
             For Each p In pdfs
-                UI.AnswerDialogs(MiscHelpers.ChooseFile(p))
+                UI.AnswerDialogs(UI.PickFile(p))
                 UI.Run(Sub() calc.btnAdd.PerformClick())
             Next
             Assert.Equal("a.pdf|b.pdf|c.pdf", items())
@@ -214,7 +214,7 @@ Public Class CalculatorTests
                    End Sub)
             Assert.Equal("b.pdf|a.pdf|c.pdf", items())
 
-            UI.AnswerDialogs(MiscHelpers.SaveAs(copy))
+            UI.AnswerDialogs(UI.PickFile(copy))
             UI.Run(Sub() calc.btnSave.PerformClick())
             Assert.Equal(0, UI.PendingAnswers())
             Assert.Equal(IO.File.ReadAllText(pdfs(0)), IO.File.ReadAllText(copy))
@@ -229,7 +229,7 @@ Public Class CalculatorTests
                        calc.btnRemove.PerformClick()
                    End Sub)
             Assert.Equal("a.pdf|c.pdf", items())
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
 
             calc = CalculatorHelpers.Open()
             Assert.Equal("a.pdf|c.pdf", items())
@@ -238,7 +238,7 @@ Public Class CalculatorTests
             Assert.Equal("", items())
             Assert.Equal(0, UI.PendingAnswers())
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -247,14 +247,14 @@ Public Class CalculatorTests
         Try
             Dim calc = CalculatorHelpers.Open()
             UI.Run(Sub() UI.Click(calc.btnColor))
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
             Assert.Equal("0", gPrefs.ReadSetting("PDFMerger", "BackgroundColor", False))
             calc = CalculatorHelpers.Open()
             UI.Run(Sub() UI.Click(calc.btnColor))
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
             Assert.Equal("1", gPrefs.ReadSetting("PDFMerger", "BackgroundColor", False))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 

@@ -15,14 +15,14 @@ Public Class FileSearchTests
 
             Assert.Equal({"one.txt|quick brown fox jumps over"}, FileSearchHelpers.Search(fs, folder, "fox", 2, False))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub CopyAndSaveGiveTheMatchesSaveReplacesAnExistingFileAndClearEmptiesTheList()
         Dim folder = FileSearchHelpers.ThreeFiles()
-        Dim saved = IO.Path.Combine(MiscHelpers.NewFolder("fss"), "results.txt")
+        Dim saved = IO.Path.Combine(UI.NewFolder(), "results.txt")
         Try
             Dim fs = FileSearchHelpers.Open()
             FileSearchHelpers.Search(fs, folder, "fox", 1, True)
@@ -36,7 +36,7 @@ Public Class FileSearchTests
             Assert.Contains("one.txt" & vbCrLf & "brown fox jumps", copied)
             Assert.Contains("two.txt" & vbCrLf & "a Fox ran", copied)
 
-            For Each answers In {({MiscHelpers.SaveAs(saved)}), ({MiscHelpers.SaveAs(saved), UI.Press("OK")})}
+            For Each answers In {({UI.PickFile(saved)}), ({MiscHelpers.SaveOver(saved), UI.Press("OK")})}
                 UI.AnswerDialogs(answers)
                 UI.Run(Sub() fs.btnSave.PerformClick())
                 Assert.Equal(0, UI.PendingAnswers())
@@ -50,7 +50,7 @@ Public Class FileSearchTests
             Assert.Equal(0, UI.Run(Function() fs.DataGridView1.Rows.Count))
             Assert.Equal("Count = 0", UI.Run(Function() fs.lblCount.Text))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -67,7 +67,7 @@ Public Class FileSearchTests
             Assert.Contains("brown fox jumps", printed)
             Assert.Contains("a Fox ran", printed)
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -103,16 +103,16 @@ Public Class FileSearchTests
                              End Sub)
             UI.Run(Sub() fs.miSelColor.PerformClick())
             Assert.Equal(Color.Orange.ToArgb, UI.Run(Function() fs.DataGridView1.DefaultCellStyle.SelectionBackColor.ToArgb))
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
             Assert.Equal(Color.Orange.ToArgb.ToString, gPrefs.ReadSetting("FileTextSearch", "SelectionBackColor", False))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub BrowseTypesWordsAndSubFoldersComeBackAfterARestart()
-        Dim folder = MiscHelpers.NewFolder("fsb")
+        Dim folder = UI.NewFolder()
         Try
             Dim fs = FileSearchHelpers.Open()
             UI.AnswerDialogs(UI.Press("OK"))
@@ -127,7 +127,7 @@ Public Class FileSearchTests
                        fs.txtNum.Text = "7"
                        fs.chkSubFolders.Checked = False
                    End Sub)
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
 
             fs = FileSearchHelpers.Open()
             Assert.Equal(folder & "\", UI.Run(Function() fs.txtTopFolder.Text))
@@ -135,7 +135,7 @@ Public Class FileSearchTests
             Assert.Equal("7", UI.Run(Function() fs.txtNum.Text))
             Assert.False(UI.Run(Function() fs.chkSubFolders.Checked))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -144,14 +144,14 @@ Public Class FileSearchTests
         Try
             Dim fs = FileSearchHelpers.Open()
             UI.Run(Sub() fs.btnColor.PerformClick())
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
             Assert.Equal("0", gPrefs.ReadSetting("FileTextSearch", "BackgroundColor", False))
             fs = FileSearchHelpers.Open()
             UI.Run(Sub() fs.btnColor.PerformClick())
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
             Assert.Equal("1", gPrefs.ReadSetting("FileTextSearch", "BackgroundColor", False))
         Finally
-            MiscHelpers.CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -160,21 +160,14 @@ End Class
 ''' <summary>Opening Search Files and running a search of text files.</summary>
 Friend Module FileSearchHelpers
 
-    ''' <summary>
-    ''' Opens Search Files from its side-bar button. The button is enabled only while Word or Excel
-    ''' is on; it is enabled here so the panel opens without those programs' stand-ins.
-    ''' </summary>
+    ''' <summary>Opens Search Files from its side-bar button (enabled while Word or Excel is on).</summary>
     Friend Function Open() As ctrlFileSearch
-        UI.Run(Sub()
-                   MiscHelpers.Main().Show()
-                   MiscHelpers.Main().btnFileSearch.Enabled = True
-               End Sub)
         Return MiscHelpers.OpenPanel(Of ctrlFileSearch)("btnFileSearch", "pnlFileSearch")
     End Function
 
     ''' <summary>one.txt and sub/two.txt hold "fox", three.txt does not, and four.csv (not searched) does.</summary>
     Friend Function ThreeFiles() As String
-        Dim folder = MiscHelpers.NewFolder("fs")
+        Dim folder = UI.NewFolder()
         MiscHelpers.Write(IO.Path.Combine(folder, "one.txt"), "The quick brown fox jumps over the lazy dog")
         MiscHelpers.Write(IO.Path.Combine(folder, "sub", "two.txt"), "Line one" & vbCrLf & "a Fox ran")
         MiscHelpers.Write(IO.Path.Combine(folder, "three.txt"), "no such animal here")
