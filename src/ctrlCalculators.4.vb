@@ -256,7 +256,7 @@ Partial Friend Class ctrlCalculators
             ' Indexes 0 to 7 must match the order of the eight labels above.
             sAry(1) = (sAry(1) & txtLoanIntRate.Text)
             sAry(2) = (sAry(2) & txtLoanYears.Text)
-            sAry(3) = (sAry(3) & txtLoanMonths.Text)
+            sAry(3) = (sAry(3) & FormatNumber(_intNumPayments, 0))
             sAry(4) = (sAry(4) & FormatCurrency(_dblTotPrincipal + _dblTotInterest, 2))
             sAry(5) = (sAry(5) & FormatCurrency(_dblTotInterest, 2))
             sAry(6) = (sAry(6) & FormatCurrency(_dblPayment, 2))
@@ -430,7 +430,7 @@ Partial Friend Class ctrlCalculators
 
 
             'Calculate number of months
-            _timeNumMonths = VB.Financial.NPer(_timeIntRate / 12, _timeMonthlyPymt, _timeLoanAmount)
+            _timeNumMonths = VB.Financial.NPer(_timeIntRate / 12, -_timeMonthlyPymt, _timeLoanAmount)
             ' The month count is always reported as positive, whatever sign NPer returns.
             If _timeNumMonths < 0 Then
                 _timeNumMonths = _timeNumMonths * -1

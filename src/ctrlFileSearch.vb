@@ -94,8 +94,10 @@ Friend Class ctrlFileSearch
 
         On Error Resume Next
 
-        ' Rebuilding clears lstTypes, so all type checks are lost until ReadSettings runs again.
+        ' Rebuilding clears lstTypes, so the checks are saved first and read back after.
+        SaveSettings()
         SetupInterface()
+        ReadSettings()
 
     End Sub
 

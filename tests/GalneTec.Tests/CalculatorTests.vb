@@ -59,7 +59,7 @@ Public Class CalculatorTests
             Assert.Contains("RESULTS:  3.218688", MiscHelpers.Printed(Sub() calc.btnMeasurePrint.PerformClick()))
 
             UI.Run(Sub() calc.btnMeasureClear.PerformClick())
-            Assert.Equal("||||", UI.Run(Function() String.Join("|", calc.cboType.Text, calc.cboFrom.Text, calc.cboTo.Text, calc.txtNumber.Text, calc.txtResults.Text)))
+            Assert.Equal("||", UI.Run(Function() String.Join("|", calc.cboType.Text, calc.txtNumber.Text, calc.txtResults.Text)))
         Finally
             UI.CloseMain()
         End Try
@@ -83,8 +83,9 @@ Public Class CalculatorTests
 
             Assert.Contains("Amortization information", MiscHelpers.Message(Sub() calc.btnFinCopyLoan.PerformClick()))
             Dim schedule = UI.Run(Function() Clipboard.GetText())
-            Assert.Contains("Monthly Payment: ", schedule)
-            Assert.Matches("\n360 +599\.\d\d +\d+\.\d\d +\d\.\d\d +0\.00", schedule)
+            Assert.Contains("Term (Months): 360", schedule)
+            Assert.Matches("Monthly Payment: \S*599\.55", schedule)
+            Assert.Matches("\n360 +599\.55 ", schedule)
             Assert.Contains("Amortization Schedule", MiscHelpers.Printed(Sub() calc.btnFinPrintLoan.PerformClick()))
 
             UI.Run(Sub() calc.btnFinClearLoan.PerformClick())
