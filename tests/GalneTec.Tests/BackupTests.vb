@@ -37,7 +37,7 @@ Public Class BackupTests
             Assert.Equal("f dst", IO.File.ReadAllText(IO.Path.Combine(dst, "f.txt")))
             BackupHelpers.DeleteProject(bk)
         Finally
-            UI.CloseMain()
+            BackupHelpers.CloseMain()
         End Try
     End Sub
 
@@ -63,7 +63,7 @@ Public Class BackupTests
             Assert.Equal("c new", IO.File.ReadAllText(IO.Path.Combine(dst, "c.txt")))
             BackupHelpers.DeleteProject(bk)
         Finally
-            UI.CloseMain()
+            BackupHelpers.CloseMain()
         End Try
     End Sub
 
@@ -86,7 +86,7 @@ Public Class BackupTests
             UI.AnswerDialogs(UI.Type(renamed))
             UI.Run(Sub() bk.btnRename.PerformClick())
             Assert.Equal(0, UI.PendingAnswers())
-            UI.CloseMain()
+            BackupHelpers.CloseMain()
 
             bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             Dim names = Function() UI.Run(Function() bk.Project_Name.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList())
@@ -109,7 +109,7 @@ Public Class BackupTests
             BackupHelpers.DeleteProject(bk)
             Assert.DoesNotContain(first, names())
         Finally
-            UI.CloseMain()
+            BackupHelpers.CloseMain()
         End Try
     End Sub
 
@@ -156,7 +156,7 @@ Public Class BackupTests
             Assert.Equal(0, UI.PendingAnswers())
             BackupHelpers.DeleteProject(bk)
         Finally
-            UI.CloseMain()
+            BackupHelpers.CloseMain()
         End Try
     End Sub
 
@@ -174,7 +174,7 @@ Public Class BackupTests
             Assert.Contains(dst & "\", printed)
             BackupHelpers.DeleteProject(bk)
         Finally
-            UI.CloseMain()
+            BackupHelpers.CloseMain()
         End Try
     End Sub
 
@@ -182,7 +182,7 @@ Public Class BackupTests
     Public Sub FoldersDialogBrowsesForAFileInTheFolderOfTheEntryAndForAFolder()
         Dim folder = UI.NewFolder(), other = UI.NewFolder()
         MiscHelpers.Write(IO.Path.Combine(folder, "pick.txt"), "p")
-        Dim f1 = IO.Path.Combine(folder, "old.txt"), f2 = other
+        Dim f1 = IO.Path.Combine(folder, "old.txt"), f2 = other, listed = ""
         UI.AnswerDialogs(Sub(f)
                              Dim d = DirectCast(f, dlgFolders)
                              d.BeginInvoke(New Action(Sub()
@@ -191,12 +191,16 @@ Public Class BackupTests
                                                           d.btnOK.PerformClick()
                                                       End Sub))
                          End Sub,
-                         UI.PickFile("pick.txt"),
+                         Sub(f)
+                             listed = String.Join("|", UI.FindControls(Of ListView)(f).SelectMany(Function(l) l.Items.Cast(Of ListViewItem)).Select(Function(i) i.Text))
+                             UI.PickFile(IO.Path.Combine(folder, "pick.txt"))(f)
+                         End Sub,
                          UI.Press("OK"))
         Dim ok = UI.Run(Function() Global.GalneTec.My.MyProject.Forms.dlgFolders.ShowFolders(f1, f2, True, False))
 
         Assert.True(ok)
         Assert.Equal(0, UI.PendingAnswers())
+        Assert.Equal("pick.txt", listed)
         Assert.Equal(IO.Path.Combine(folder, "pick.txt"), f1)
         Assert.Equal(other & "\", f2)
     End Sub
@@ -206,14 +210,14 @@ Public Class BackupTests
         Try
             Dim bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             UI.Run(Sub() bk.btnColor.PerformClick())
-            UI.CloseMain()
+            BackupHelpers.CloseMain()
             Assert.Equal("0", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
             bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             UI.Run(Sub() bk.btnColor.PerformClick())
-            UI.CloseMain()
+            BackupHelpers.CloseMain()
             Assert.Equal("1", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
         Finally
-            UI.CloseMain()
+            BackupHelpers.CloseMain()
         End Try
     End Sub
 
@@ -249,6 +253,20 @@ Friend Module BackupHelpers
                    bk.lstSync.SelectedIndex = index
                    MiscHelpers.Raise(bk.lstSync, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' UI.CloseMain for these tests: when a failed check has left a project unsaved, fMain asks
+    ''' "Close Without Saving?"; that is answered OK so the close does not wait on it.
+    ''' </summary>
+    Friend Sub CloseMain()
+        UI.ClearAnswers()
+        UI.AnswerDialogs(UI.Press("OK"))
+        UI.Run(Sub()
+                   MiscHelpers.Main().btnUtilities.PerformClick()
+                   MiscHelpers.Main().Close()
+               End Sub)
+        UI.ClearAnswers()
     End Sub
 
     ''' <summary>Saves, then deletes the shown project (answering Yes).</summary>
