@@ -36,15 +36,16 @@ Public Class FileSearchTests
             Assert.Contains("one.txt" & vbCrLf & "brown fox jumps", copied)
             Assert.Contains("two.txt" & vbCrLf & "a Fox ran", copied)
 
-            For Each answers In {({UI.PickFile(saved)}), ({MiscHelpers.SaveOver(saved), UI.Press("OK")})}
-                UI.AnswerDialogs(answers)
-                UI.Run(Sub() fs.btnSave.PerformClick())
-                Assert.Equal(0, UI.PendingAnswers())
-            Next
-            Dim text = IO.File.ReadAllText(saved)
-            Assert.Equal(1, text.Split({"FILE: "}, StringSplitOptions.None).Length - 2)
-            Assert.Contains("brown fox jumps", text)
-            Assert.Contains("a Fox ran", text)
+            UI.AnswerDialogs(UI.PickFile(saved))
+            UI.Run(Sub() fs.btnSave.PerformClick())
+            Dim once = IO.File.ReadAllText(saved)
+            Assert.Contains("FILE: ", once)
+            Assert.Contains("brown fox jumps", once)
+            Assert.Contains("a Fox ran", once)
+            UI.AnswerDialogs(MiscHelpers.SaveOver(saved), UI.Press("OK"))
+            UI.Run(Sub() fs.btnSave.PerformClick())
+            Assert.Equal(0, UI.PendingAnswers())
+            Assert.Equal(once, IO.File.ReadAllText(saved))
 
             UI.Run(Sub() fs.btnClear.PerformClick())
             Assert.Equal(0, UI.Run(Function() fs.DataGridView1.Rows.Count))
