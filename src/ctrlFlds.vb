@@ -811,10 +811,10 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
         Dim settings As String = ""
         Try
             If _isLoaded Then
-                ' Collapsed fields are kept per table through GetSetting, under the assembly name
-                ' and section "CollapsedFields", keyed by _tblName. Forms for tables with the same
-                ' name share the entry.
-                settings = GetSetting(My.Application.Info.AssemblyName, "CollapsedFields", _tblName, "")
+                ' Collapsed fields are kept per table through gPrefs, in section
+                ' "CollapsedFields", keyed by _tblName. Forms for tables with the same name share
+                ' the entry.
+                settings = gPrefs.ReadSetting("CollapsedFields", _tblName, False)
                 If settings.Length > 0 Then CollapsedFields = settings
             End If
         Catch ex As Exception
@@ -826,7 +826,7 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
         Try
             If _isLoaded Then
                 settings = CollapsedFields
-                SaveSetting(My.Application.Info.AssemblyName, "CollapsedFields", _tblName, settings)
+                gPrefs.SaveSetting("CollapsedFields", _tblName, settings, False)
             End If
         Catch ex As Exception
             gLogs.WriteToLog(ex, False, "")

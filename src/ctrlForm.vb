@@ -1531,8 +1531,8 @@ Friend Class ctrlForm
                             _dataFilter = tempFilter
                         Else
                             ' With no match the list comes up empty unless a record has the key
-                            ' "x".
-                            _dataFilter = "KeyID = 'x'"
+                            ' "x"; as a key list it is dropped by Reload and at the next start.
+                            _dataFilter = "KeyID IN ('x')"
                         End If
 
                         ' _isLoaded is dropped so unchecking Active Only does not run ApplyFilter
