@@ -1,0 +1,239 @@
+''' <summary>
+''' The record forms (ctrlForm with ctrlFlds) that fMain's side-bar opens: Address Book, Label Maker,
+''' Desktop Links and Timekeeper, each job through the buttons the user presses.
+''' </summary>
+Public Class FormsTests
+
+    Private ReadOnly _tag As String = Guid.NewGuid().ToString("N").Substring(0, 6)
+
+    <Fact>
+    Public Sub AddressBookOpensWithItsTableListAndLastRecord()
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            Assert.True(gData.TableExists(gData.CurrentConnectionString, "Address_Book"))
+            NewRecord(frm, "Contact_Category", "Friends", "First_Name", "Ann" & _tag, "Last_Name", "Lee")
+            NewRecord(frm, "Contact_Category", "Work", "First_Name", "Bob" & _tag, "Last_Name", "Ray")
+            CloseMain()
+
+            frm = OpenPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            UI.Run(Sub()
+                       Assert.Contains("Ray, Bob" & _tag, frm.lstRecords.Items.Cast(Of String))
+                       Assert.Equal("Ray, Bob" & _tag, frm.lstRecords.SelectedItem)
+                       Assert.Equal("Bob" & _tag, Field(frm, "First_Name").Text)
+                       Assert.Equal("Count = " & frm.lstRecords.Items.Count, frm.lblCount.Text)
+                   End Sub)
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LabelMakerRefusesAnEmptyRequiredFieldThenSavesEditsCopiesCancelsAndDeletes()
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim refusal As String = ""
+            UI.AnswerDialogs(Sub(f)
+                                 refusal = UI.TextOf(f)
+                                 UI.Press("OK")(f)
+                             End Sub)
+            NewRecord(frm, "Label_Category", "Home", "Line_1", "1 Main St")
+            Assert.Contains("'Label Name' is a required field.", refusal)
+            Assert.True(UI.Run(Function() Flds(frm).btnSave.Enabled))
+
+            UI.Run(Sub()
+                       SetFields(frm, "Label_Name", "Ann" & _tag)
+                       Flds(frm).btnSave.PerformClick()
+                   End Sub)
+            Dim name As String = "Home - Ann" & _tag
+            Assert.Equal(name, UI.Run(Function() frm.lstRecords.SelectedItem))
+
+            UI.Run(Sub()
+                       Flds(frm).btnEdit.PerformClick()
+                       SetFields(frm, "Line_2", "Springfield")
+                       Flds(frm).btnSave.PerformClick()
+                   End Sub)
+            Dim saved = gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "RecordID = '" & name & "'", "")
+            Assert.Equal("Springfield", saved.Rows(0)("Line_2"))
+
+            UI.AnswerDialogs(UI.Press("Yes"))
+            UI.Run(Sub() Flds(frm).btnCopy.PerformClick())
+            Assert.Equal(name & " 1", UI.Run(Function() frm.lstRecords.SelectedItem))
+
+            UI.Run(Sub()
+                       Flds(frm).btnEdit.PerformClick()
+                       SetFields(frm, "Line_3", "unsaved")
+                       Flds(frm).btnCancel.PerformClick()
+                   End Sub)
+            Assert.Equal("", UI.Run(Function() Field(frm, "Line_3").Text))
+
+            UI.AnswerDialogs(UI.Press("Yes"))
+            UI.Run(Sub() Flds(frm).btnDelete.PerformClick())
+            UI.Run(Sub()
+                       Assert.DoesNotContain(name & " 1", frm.lstRecords.Items.Cast(Of String))
+                       Assert.Contains(name, frm.lstRecords.Items.Cast(Of String))
+                   End Sub)
+            Assert.Equal(0, gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "RecordID = '" & name & " 1'", "").Rows.Count)
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ListSearchFilterComboAndActiveOnlyNarrowTheList()
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            NewRecord(frm, "Label_Category", "Cat" & _tag, "Label_Name", "One")
+            NewRecord(frm, "Label_Category", "Cat" & _tag, "Label_Name", "Two", "IsActive", "No")
+            NewRecord(frm, "Label_Category", "Other" & _tag, "Label_Name", "Three")
+
+            UI.Run(Sub()
+                       frm.lstRecords.SelectedIndex = 0
+                       frm.txtSearch.Text = _tag & " - two"
+                       KeyDown(frm.txtSearch, Keys.Enter)
+                       Assert.Equal("Cat" & _tag & " - Two", frm.lstRecords.SelectedItem)
+                       Assert.Equal("No", Flds(frm).GetFieldValue("IsActive"))
+                   End Sub)
+
+            UI.Run(Sub() frm.chkActive.Checked = True)
+            UI.Run(Sub()
+                       Assert.Contains("Cat" & _tag & " - One", frm.lstRecords.Items.Cast(Of String))
+                       Assert.DoesNotContain("Cat" & _tag & " - Two", frm.lstRecords.Items.Cast(Of String))
+                       frm.chkActive.Checked = False
+                   End Sub)
+
+            UI.AnswerDialogs(PickFromList("Cat" & _tag))
+            UI.Run(Sub() ChooseFilter(frm, "Label Category"))
+            Assert.Equal({"Cat" & _tag & " - One", "Cat" & _tag & " - Two"}, UI.Run(Function() frm.lstRecords.Items.Cast(Of String).ToArray()))
+
+            UI.Run(Sub() ChooseFilter(frm, ""))
+            Assert.Contains("Other" & _tag & " - Three", UI.Run(Function() frm.lstRecords.Items.Cast(Of String).ToArray()))
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TextSearchFindsAcrossFieldsAndAFruitlessSearchIsDroppedByReloadAndARestart()
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            NewRecord(frm, "Label_Category", "Search", "Label_Name", "A" & _tag, "Line_4", "zebra" & _tag)
+            NewRecord(frm, "Label_Category", "Search", "Label_Name", "B" & _tag)
+            Dim all As Integer = UI.Run(Function() frm.lstRecords.Items.Count)
+
+            UI.AnswerDialogs(UI.Type("ZEBRA" & _tag))
+            UI.Run(Sub() frm.btnSearch.PerformClick())
+            Assert.Equal({"Search - A" & _tag}, UI.Run(Function() frm.lstRecords.Items.Cast(Of String).ToArray()))
+
+            UI.AnswerDialogs(UI.Type("nothing like it " & _tag))
+            UI.Run(Sub() frm.btnSearch.PerformClick())
+            Assert.Equal(0, UI.Run(Function() frm.lstRecords.Items.Count))
+            UI.Run(Sub() frm.btnReload.PerformClick())
+            Assert.Equal(all, UI.Run(Function() frm.lstRecords.Items.Count))
+
+            UI.AnswerDialogs(UI.Type("nothing like it " & _tag))
+            UI.Run(Sub() frm.btnSearch.PerformClick())
+            CloseMain()
+            frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Assert.Equal(all, UI.Run(Function() frm.lstRecords.Items.Count))
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CollapsedFieldsComeBackAfterARestartThroughTheSettingsFile()
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            UI.Run(Sub()
+                       Flds(frm).btnExpand.PerformClick()
+                       Flds(frm).ExpandCollapseField("Comments", True)
+                   End Sub)
+            CloseMain()
+            Assert.Equal("Comments", gPrefs.ReadSetting("CollapsedFields", "Timekeeper"))
+
+            frm = OpenPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            Assert.Equal("Comments", UI.Run(Function() Flds(frm).CollapsedFields))
+            UI.Run(Sub() Flds(frm).btnExpand.PerformClick())
+            CloseMain()
+            Assert.Equal("", gPrefs.ReadSetting("CollapsedFields", "Timekeeper"))
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+End Class
+
+''' <summary>Opens the record panels as fMain does and works their fields and toolbar.</summary>
+Friend Module FormsHelpers
+
+    Friend Function Main() As fMain
+        Return Global.GalneTec.My.MyProject.Forms.fMain
+    End Function
+
+    ''' <summary>Shows fMain, clicks a side-bar button and returns the ctrlForm in its panel.</summary>
+    Friend Function OpenPanel(button As Func(Of fMain, Button), panel As Func(Of fMain, Panel)) As ctrlForm
+        Return UI.Run(Function()
+                          If Not Main().Visible Then Main().Show()
+                          button(Main()).PerformClick()
+                          Return panel(Main()).Controls.OfType(Of ctrlForm)().Single()
+                      End Function)
+    End Function
+
+    ''' <summary>Closes fMain on the Utilities panel, the panel the start test expects.</summary>
+    Friend Sub CloseMain()
+        UI.ClearAnswers()
+        UI.Run(Sub()
+                   If Not Main().Visible Then Return
+                   Main().btnUtilities.PerformClick()
+                   Main().Close()
+               End Sub)
+    End Sub
+
+    Friend Function Flds(frm As ctrlForm) As ctrlFlds
+        Return frm.pnlFields.Controls.OfType(Of ctrlFlds)().Single()
+    End Function
+
+    Friend Function Field(frm As ctrlForm, name As String) As Control
+        Return Flds(frm).FindMyControl(name)
+    End Function
+
+    ''' <summary>Presses New, fills the fields (name, value pairs) and presses Save.</summary>
+    Friend Sub NewRecord(frm As ctrlForm, ParamArray values() As String)
+        UI.Run(Sub()
+                   Flds(frm).btnNew.PerformClick()
+                   SetFields(frm, values)
+                   Flds(frm).btnSave.PerformClick()
+               End Sub)
+    End Sub
+
+    ''' <summary>Sends a key to a control as the user's key press does.</summary>
+    Friend Sub KeyDown(c As Control, key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New KeyEventArgs(key)})
+    End Sub
+
+    ''' <summary>Clicks a tool-strip button or menu item as the user's click does.</summary>
+    Friend Sub ClickItem(item As ToolStripItem)
+        GetType(ToolStripItem).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Answers a dlgList: selects the item and presses Continue.</summary>
+    Friend Function PickFromList(item As String) As Action(Of Form)
+        Return Sub(f)
+                   DirectCast(f, dlgList).lstOpts.SelectedItem = item
+                   ClickItem(DirectCast(f, dlgList).btnOK)
+               End Sub
+    End Function
+
+    ''' <summary>Picks an entry of the filter combo and closes its drop-down, as the user does.</summary>
+    Friend Sub ChooseFilter(frm As ctrlForm, entry As String)
+        frm.cboFilter.SelectedItem = entry
+        GetType(ComboBox).GetMethod("OnDropDownClosed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.cboFilter, {EventArgs.Empty})
+    End Sub
+
+    Friend Sub SetFields(frm As ctrlForm, ParamArray values() As String)
+        For i As Integer = 0 To values.Length - 1 Step 2
+            Flds(frm).SetFieldValue(values(i), values(i + 1))
+        Next
+    End Sub
+
+End Module
