@@ -67,7 +67,6 @@ Friend Class dlgWorksheet
       ' LoadDataTable applies the saved column widths.
       ReadSettings()
       SetupDataGrid()
-      LoadDataTable()
       LocateMe(Me, False, "", False, False)
 
       ' Until this point, column width changes are not saved.
@@ -75,6 +74,9 @@ Friend Class dlgWorksheet
 
       Me.Show()
       Me.BringToFront()
+      ' The grid is bound once the form is shown: Mono rebinds a grid when its window is made, and
+      ' with AutoGenerateColumns off by then the generated columns would be dropped.
+      LoadDataTable()
       ' This only applies with a single monitor; the form is moved back if the restored location
       ' left it off the primary screen.
       If Screen.AllScreens.Count = 1 Then
