@@ -161,6 +161,110 @@ Public Class FormsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub CopyAllPutsTheListedRecordsReportOnTheClipboard()
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            NewRecord(frm, "Task_Category", "Rep" & _tag, "Task_Name", "Write", "Task_Date", "08/03/2026", "Total_Hours", "2", "Time_Text", "02:00:00")
+            Dim report As String = UI.Run(Function()
+                                              frm.btnCopyAll.PerformClick()
+                                              Return Clipboard.GetText()
+                                          End Function)
+            Assert.StartsWith("---------------" & vbCrLf & "Timekeeper" & vbCrLf, report)
+            Assert.Contains("CATEGORY:     Rep" & _tag & vbCrLf & "TASK NAME:    Write   08/03/2026 (2026-08, Quarter 3)", report)
+            Assert.Contains("TOTAL TIME:", report)
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WorksheetFiltersACellValueBatchEditsAColumnResavesWrapsAndDeletes()
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            NewRecord(frm, "Label_Category", "WS" & _tag, "Label_Name", "One")
+            NewRecord(frm, "Label_Category", "WS" & _tag, "Label_Name", "Two")
+            NewRecord(frm, "Label_Category", "Else" & _tag, "Label_Name", "Three")
+            UI.Run(Sub() frm.btnWorksheet.PerformClick())
+            Dim sheet = UI.Run(Function() Application.OpenForms.OfType(Of dlgWorksheet)().Single())
+            Dim grid = sheet.DataGridView1
+            Dim rowOf = Function(name As String) grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells("Label_Name").Value.ToString = name AndAlso r.Cells("Label_Category").Value.ToString.EndsWith(_tag))
+
+            UI.Run(Sub()
+                       CellClick(grid, rowOf("One").Cells("Label_Category"))
+                       ClickItem(sheet.miFilterValue)
+                       Assert.Equal(2, grid.Rows.Count)
+                       Assert.Contains("Label Category = 'WS" & _tag & "'", sheet.lblFilter.Text)
+                       grid.ClearSelection()
+                       For Each r As DataGridViewRow In grid.Rows
+                           r.Selected = True
+                       Next
+                       CellClick(grid, rowOf("One").Cells("Line_5"))
+                   End Sub)
+            UI.AnswerDialogs(PickFromList("Line 5"), PickFromList("<Add New Value>"), UI.Type("Batch " & _tag))
+            UI.Run(Sub() ClickItem(sheet.miEditRows))
+            Dim rows = gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "Line_5 = 'Batch " & _tag & "'", "")
+            Assert.Equal(2, rows.Rows.Count)
+
+            UI.AnswerDialogs(UI.Press("Yes"))
+            UI.Run(Sub()
+                       For Each r As DataGridViewRow In grid.Rows
+                           r.Selected = True
+                       Next
+                       ClickItem(sheet.miResave)
+                   End Sub)
+            Assert.Equal(0, UI.PendingAnswers())
+
+            UI.Run(Sub() ClickItem(sheet.btnWordWrap))
+            Assert.Equal(DataGridViewTriState.True, UI.Run(Function() grid.DefaultCellStyle.WrapMode))
+            Assert.Equal("1", gPrefs.ReadSetting("Worksheet", "WordWrap"))
+            UI.Run(Sub() ClickItem(sheet.btnWordWrap))
+            Assert.Equal("0", gPrefs.ReadSetting("Worksheet", "WordWrap"))
+
+            UI.AnswerDialogs(UI.Press("Yes"))
+            UI.Run(Sub()
+                       grid.ClearSelection()
+                       rowOf("Two").Selected = True
+                       ClickItem(sheet.miDeleteRows)
+                   End Sub)
+            Assert.Equal(1, gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "Line_5 = 'Batch " & _tag & "'", "").Rows.Count)
+            UI.Run(Sub() Assert.DoesNotContain("WS" & _tag & " - Two", frm.lstRecords.Items.Cast(Of String)))
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BatchEditWritesTheEnteredValuesIntoEveryListedRecord()
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            NewRecord(frm, "Label_Category", "BE" & _tag, "Label_Name", "One", "Line_1", "keep")
+            NewRecord(frm, "Label_Category", "BE" & _tag, "Label_Name", "Two", "Line_1", "keep")
+            UI.AnswerDialogs(UI.Type("BE" & _tag))
+            UI.Run(Sub() frm.btnSearch.PerformClick())
+
+            Dim done As String = ""
+            UI.AnswerDialogs(UI.Press("Yes"))
+            UI.Run(Sub() frm.btnBatch.PerformClick())
+            UI.AnswerDialogs(Sub(f)
+                                 done = UI.TextOf(f)
+                                 UI.Press("OK")(f)
+                             End Sub)
+            UI.Run(Sub()
+                       SetFields(frm, "Line_2", "batched")
+                       Flds(frm).btnSave.PerformClick()
+                   End Sub)
+            Assert.Contains("2 record(s) updated!", done)
+            Dim rows = gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "Label_Category = 'BE" & _tag & "'", "")
+            Assert.All(rows.Rows.Cast(Of DataRow), Sub(r)
+                                                       Assert.Equal("batched", r("Line_2"))
+                                                       Assert.Equal("keep", r("Line_1"))
+                                                   End Sub)
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
 End Class
 
 ''' <summary>Opens the record panels as fMain does and works their fields and toolbar.</summary>
@@ -182,11 +286,13 @@ Friend Module FormsHelpers
     ''' <summary>Closes fMain on the Utilities panel, the panel the start test expects.</summary>
     Friend Sub CloseMain()
         UI.ClearAnswers()
+        UI.AnswerDialogs(UI.Press("OK"))
         UI.Run(Sub()
                    If Not Main().Visible Then Return
                    Main().btnUtilities.PerformClick()
                    Main().Close()
                End Sub)
+        UI.ClearAnswers()
     End Sub
 
     Friend Function Flds(frm As ctrlForm) As ctrlFlds
@@ -228,6 +334,12 @@ Friend Module FormsHelpers
     Friend Sub ChooseFilter(frm As ctrlForm, entry As String)
         frm.cboFilter.SelectedItem = entry
         GetType(ComboBox).GetMethod("OnDropDownClosed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.cboFilter, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Clicks a grid cell (mouse down, up and click) and makes it the current cell.</summary>
+    Friend Sub CellClick(grid As DataGridView, cell As DataGridViewCell)
+        Dim args As New DataGridViewCellMouseEventArgs(cell.ColumnIndex, cell.RowIndex, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        GetType(DataGridView).GetMethod("OnCellMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {args})
     End Sub
 
     Friend Sub SetFields(frm As ctrlForm, ParamArray values() As String)
