@@ -265,6 +265,217 @@ Public Class FormsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub FieldDoubleClicksOpenTheCalendarTextEditorAndCalculator()
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            UI.Run(Sub() Flds(frm).btnNew.PerformClick())
+            UI.AnswerDialogs(Sub(f)
+                                 UI.FindControls(Of MonthCalendar)(f).Single().SetDate(New Date(1980, 3, 14))
+                                 UI.Press("OK")(f)
+                             End Sub,
+                             Sub(f)
+                                 UI.FindControls(Of TextBox)(f).Single().Text = "Met at the fair"
+                                 UI.Press("OK")(f)
+                             End Sub)
+            UI.Run(Sub()
+                       DoubleClick(Field(frm, "Contact_Birthday"))
+                       DoubleClick(Field(frm, "Comments"))
+                       Assert.Equal("03/14/1980", Field(frm, "Contact_Birthday").Text)
+                       Assert.Equal("Met at the fair", Field(frm, "Comments").Text)
+                       Flds(frm).btnCancel.PerformClick()
+                   End Sub)
+            Assert.Equal(0, UI.PendingAnswers())
+            Assert.NotEqual("", gPrefs.ReadSetting("TextEditor", "FontStyle"))
+
+            Dim press = Function(keys As String()) Sub(f As Form)
+                                                       For Each k In keys
+                                                           UI.Press(k)(f)
+                                                       Next
+                                                   End Sub
+            UI.AnswerDialogs(press({"*", "3", "+", "1", "OK"}), press({"9", "Cancel"}))
+            Assert.Equal("31", UI.Run(Function() gUtils.ShowStdCalculator("10")))
+            Assert.Equal("10", UI.Run(Function() gUtils.ShowStdCalculator("10")))
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AddressBookAddsCategoryAndStateAndUpdatesNextBirthdays()
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            UI.Run(Sub() Flds(frm).btnNew.PerformClick())
+            UI.AnswerDialogs(UI.Type("Club" & _tag), UI.Type("Z" & _tag))
+            UI.Run(Sub()
+                       DirectCast(Field(frm, "Contact_Category_0"), Button).PerformClick()
+                       DirectCast(Field(frm, "State_Name_0"), Button).PerformClick()
+                       SetFields(frm, "First_Name", "Cy" & _tag, "Last_Name", "Doe", "Contact_Birthday", "03/14/1980")
+                       Flds(frm).btnSave.PerformClick()
+                   End Sub)
+            Dim row = gData.ReadDataTable(gData.CurrentConnectionString, "Address_Book", "*", "", False, "First_Name = 'Cy" & _tag & "'", "").Rows(0)
+            Assert.Equal("Club" & _tag, row("Contact_Category"))
+            Assert.Equal("Z" & _tag, row("State_Name"))
+
+            Dim fNames = String.Join("|", row.Table.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+            Dim fTypes = String.Join("|", row.Table.Columns.Cast(Of DataColumn).Select(Function(c) gData.TranslateSystemTypeToCustom(c.DataType.ToString)))
+            row("Contact_Next_Birthday") = New Date(2000, 3, 14)
+            gData.SaveDataRow(row, gData.CurrentConnectionString, "Address_Book", fNames, fTypes, False, "KeyID = '" & row("KeyID").ToString & "'", False)
+
+            UI.AnswerDialogs(UI.Press("Yes"))
+            UI.Run(Sub() ClickItem(Flds(frm).btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Update Next Birthdays")))
+            row = gData.ReadDataTable(gData.CurrentConnectionString, "Address_Book", "*", "", False, "First_Name = 'Cy" & _tag & "'", "").Rows(0)
+            Assert.True(CDate(row("Contact_Next_Birthday")) >= Today, row("Contact_Next_Birthday").ToString)
+            Assert.Equal(Today.ToShortDateString, gPrefs.ReadSetting("Address_Book", "BirthdaysUpdated"))
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TimekeeperStartAndEndTimerFillDateTimesAndTotalsAndClearEmptiesThem()
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            UI.Run(Sub()
+                       Flds(frm).btnNew.PerformClick()
+                       SetFields(frm, "Task_Category", "T" & _tag, "Task_Name", "Timed")
+                       DirectCast(Field(frm, "Start_Time_0"), Button).PerformClick()
+                       Assert.True(frm.pnlTimer.Visible)
+                   End Sub)
+            Threading.Thread.Sleep(1200)
+            UI.Run(Sub()
+                       DirectCast(Field(frm, "Start_Time_1"), Button).PerformClick()
+                       Assert.False(frm.pnlTimer.Visible)
+                       Assert.Equal(Today.ToShortDateString, Field(frm, "Task_Date").Text)
+                       Assert.Equal(Today.ToString("yyyy-MM-dd"), Field(frm, "Date_Text").Text)
+                       Assert.True(IsDate(Field(frm, "Start_Time").Text) And IsDate(Field(frm, "End_Time").Text))
+                       Assert.Equal("0", Field(frm, "Total_Hours").Text)
+                       Assert.InRange(CInt(Field(frm, "Total_Seconds").Text), 1, 3)
+                       Assert.StartsWith("00:00:0", Field(frm, "Time_Text").Text)
+                   End Sub)
+            UI.AnswerDialogs(UI.Press("Yes"))
+            UI.Run(Sub()
+                       DirectCast(Field(frm, "Start_Time_2"), Button).PerformClick()
+                       Assert.Equal("", Field(frm, "Start_Time").Text & Field(frm, "Total_Seconds").Text & Field(frm, "Time_Text").Text)
+                       Flds(frm).btnSave.PerformClick()
+                   End Sub)
+            Assert.Contains("T" & _tag & " - Timed", UI.Run(Function() frm.lstRecords.Items.Cast(Of String).ToArray()))
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DesktopLinksAskForTheLinksPasswordAndRefuseAWrongOne()
+        Dim refusal As String = ""
+        Try
+            UI.Run(Sub() Main().Show())
+            gPrefs.SaveSetting("NetBIOS", "WinBios", gPrefs.EncryptText("pw" & _tag))
+            UI.AnswerDialogs(UI.Type("wrong"), Sub(f)
+                                                   refusal = UI.TextOf(f)
+                                                   UI.Press("OK")(f)
+                                               End Sub)
+            UI.Run(Sub() Main().btnLinks.PerformClick())
+            Assert.Contains("wrong is not the Desktop Links password.", refusal)
+            Assert.Empty(UI.Run(Function() Main().pnlLinks.Controls.OfType(Of ctrlForm)().ToList()))
+
+            UI.AnswerDialogs(UI.Type("pw" & _tag))
+            UI.Run(Sub() Main().btnLinks.PerformClick())
+            Assert.Single(UI.Run(Function() Main().pnlLinks.Controls.OfType(Of ctrlForm)().ToList()))
+        Finally
+            gPrefs.DeleteSetting("NetBIOS", "WinBios")
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DesktopLinksPasswordButtonsAndADoubleClickOpenTheTargetAndCopyThePassword()
+        Dim target As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Doc" & _tag & ".txt")
+        IO.File.WriteAllText(target, "x")
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
+            NewRecord(frm, "Link_Type", "File", "Link_Category", "Docs", "Link_Name", "Doc" & _tag, "Link_Path", target, "Link_Login_Password", "secret")
+            Assert.Equal("Doc" & _tag & " (File)", UI.Run(Function() frm.lstRecords.SelectedItem))
+            UI.Run(Sub()
+                       Dim pwd = DirectCast(Field(frm, "Link_Login_Password"), TextBox)
+                       DirectCast(Field(frm, "Link_Login_Password_2"), Button).PerformClick()
+                       Assert.Equal("secret", Clipboard.GetText())
+
+                       Clipboard.SetText("other")
+                       DoubleClick(frm.lstRecords)
+                       Assert.Equal("secret", Clipboard.GetText())
+
+                       Flds(frm).btnEdit.PerformClick()
+                       DirectCast(Field(frm, "Link_Login_Password_0"), Button).PerformClick()
+                       Assert.Equal(ChrW(0), pwd.PasswordChar)
+                       DirectCast(Field(frm, "Link_Login_Password_0"), Button).PerformClick()
+                       Assert.Equal("*"c, pwd.PasswordChar)
+                       DirectCast(Field(frm, "Link_Login_Password_1"), Button).PerformClick()
+                       Assert.Equal(20, pwd.Text.Length)
+                       Assert.Equal(pwd.Text, Clipboard.GetText())
+                       Flds(frm).btnCancel.PerformClick()
+                   End Sub)
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DesktopLinksShowOnlyFilesOrInternetLinksAndVerifyMarksMissingFiles()
+        Dim target As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Gone" & _tag & ".txt")
+        IO.File.WriteAllText(target, "x")
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
+            NewRecord(frm, "Link_Type", "File", "Link_Category", "V" & _tag, "Link_Name", "Gone" & _tag, "Link_Path", target)
+            NewRecord(frm, "Link_Type", "Internet Link", "Link_Category", "V" & _tag, "Link_Name", "Site" & _tag, "Link_Path", "https://localhost/" & _tag)
+            Dim items = Function() UI.Run(Function() frm.lstRecords.Items.Cast(Of String).Where(Function(i) i.Contains(_tag)).ToArray())
+            Dim chooseOption = Sub(text As String) UI.Run(Sub() ClickItem(Flds(frm).btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = text)))
+
+            chooseOption("Show Only Files/Folders")
+            Assert.Equal({"Gone" & _tag & " (File)"}, items())
+            UI.Run(Sub() ChooseFilter(frm, ""))
+            chooseOption("Show Only Internet Links")
+            Assert.Equal({"Site" & _tag & " (Internet Link)"}, items())
+            UI.Run(Sub() ChooseFilter(frm, ""))
+
+            IO.File.Delete(target)
+            UI.AnswerDialogs(UI.Press("Yes"))
+            chooseOption("Verify Files/Folders")
+            Assert.Equal({"***MISSING > Gone" & _tag & " (File)", "Site" & _tag & " (Internet Link)"}, items())
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DesktopLinksImportTheDesktopShortcutsAndClearThem()
+        Dim desktop As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+        Dim target As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Plan" & _tag & ".pdf")
+        IO.Directory.CreateDirectory(desktop)
+        IO.File.WriteAllText(target, "x")
+        IO.File.WriteAllText(IO.Path.Combine(desktop, "Site.url"), "[InternetShortcut]" & vbCrLf & "URL=https://www.example" & _tag & ".com/start" & vbCrLf)
+        WriteShellLink(IO.Path.Combine(desktop, "Plan.lnk"), target, "My plan")
+        Dim done As String = ""
+        Try
+            Dim frm = OpenPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
+            UI.AnswerDialogs(PickFromList("Import All Links from my Desktop AND CLEAR THE DESKTOP"), Sub(f)
+                                                                                                   done = UI.TextOf(f)
+                                                                                                   UI.Press("OK")(f)
+                                                                                               End Sub)
+            UI.Run(Sub() ClickItem(frm.miImportLinks))
+            Assert.Contains("2 new records have been added.", done)
+            Assert.Empty(IO.Directory.GetFiles(desktop))
+            Dim rows = gData.ReadDataTable(gData.CurrentConnectionString, "Desktop_Links", "*", "", False, "RecordID LIKE '%" & _tag & "%'", "RecordID")
+            Assert.Equal({"Plan" & _tag & ".pdf (File)", "example" & _tag & ".com (Internet Link)"}, rows.Rows.Cast(Of DataRow).Select(Function(r) r("RecordID").ToString).ToArray())
+            Assert.Equal(target, rows.Rows(0)("Link_Path"))
+            Assert.Equal("My plan", rows.Rows(0)("Link_Description"))
+            Assert.Equal("PDF Files", rows.Rows(0)("Link_Category"))
+            Assert.Contains("Plan" & _tag & ".pdf (File)", UI.Run(Function() frm.lstRecords.Items.Cast(Of String).ToArray()))
+        Finally
+            CloseMain()
+        End Try
+    End Sub
+
 End Class
 
 ''' <summary>Opens the record panels as fMain does and works their fields and toolbar.</summary>
@@ -340,6 +551,36 @@ Friend Module FormsHelpers
     Friend Sub CellClick(grid As DataGridView, cell As DataGridViewCell)
         Dim args As New DataGridViewCellMouseEventArgs(cell.ColumnIndex, cell.RowIndex, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
         GetType(DataGridView).GetMethod("OnCellMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {args})
+    End Sub
+
+    ''' <summary>Double-clicks a control as the user does.</summary>
+    Friend Sub DoubleClick(c As Control)
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Writes a Windows shortcut (.lnk, the shell-link format): the 76-byte header, a LinkInfo whose
+    ''' local base path is the target, and the description as its Unicode name string.
+    ''' </summary>
+    Friend Sub WriteShellLink(linkFile As String, targetPath As String, description As String)
+        Dim path As Byte() = Text.Encoding.Default.GetBytes(targetPath)
+        Using w As New IO.BinaryWriter(IO.File.Create(linkFile))
+            w.Write(&H4C)
+            w.Write(New Guid("00021401-0000-0000-C000-000000000046").ToByteArray())
+            w.Write(&H86)
+            w.Write(New Byte(35) {})
+            w.Write(1)
+            w.Write(New Byte(11) {})
+            w.Write(45 + path.Length + 2)
+            For Each value In {28, 1, 28, 45, 0, 45 + path.Length + 1, 17, 3, 0, 16}
+                w.Write(value)
+            Next
+            w.Write(CByte(0))
+            w.Write(path)
+            w.Write(New Byte(1) {})
+            w.Write(CShort(description.Length))
+            w.Write(Text.Encoding.Unicode.GetBytes(description))
+        End Using
     End Sub
 
     Friend Sub SetFields(frm As ctrlForm, ParamArray values() As String)
