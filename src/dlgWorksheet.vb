@@ -70,6 +70,7 @@ Friend Class dlgWorksheet
       ' which drops the columns and rows; making its window first keeps them.
       Dim gridHandle As IntPtr = DataGridView1.Handle
       SetupDataGrid()
+      LoadDataTable()
       LocateMe(Me, False, "", False, False)
 
       ' Until this point, column width changes are not saved.
@@ -77,9 +78,6 @@ Friend Class dlgWorksheet
 
       Me.Show()
       Me.BringToFront()
-      ' The grid is bound once the form is shown: Mono rebinds a grid when its window is made, and
-      ' with AutoGenerateColumns off by then the generated columns would be dropped.
-      LoadDataTable()
       ' This only applies with a single monitor; the form is moved back if the restored location
       ' left it off the primary screen.
       If Screen.AllScreens.Count = 1 Then
