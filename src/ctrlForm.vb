@@ -1888,6 +1888,7 @@ Friend Class ctrlForm
                             End If
                         Else
                             BatchEditRecords(dRow)
+                            fMain.OpenFormRequest(_tableName, True)
                         End If
                     End If
 
