@@ -9,28 +9,28 @@ Public Class FormsTests
     <Fact>
     Public Sub AddressBookOpensWithItsTableListAndLastRecord()
         Try
-            Dim frm = OpenPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            Dim frm = OpenRecordPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
             Assert.True(gData.TableExists(gData.CurrentConnectionString, "Address_Book"))
             NewRecord(frm, "Contact_Category", "Friends", "First_Name", "Ann" & _tag, "Last_Name", "Lee")
             NewRecord(frm, "Contact_Category", "Work", "First_Name", "Bob" & _tag, "Last_Name", "Ray")
-            CloseMain()
+            UI.CloseMain()
 
-            frm = OpenPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            frm = OpenRecordPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
             UI.Run(Sub()
                        Assert.Contains("Ray, Bob" & _tag, frm.lstRecords.Items.Cast(Of String))
                        Assert.Equal("Ray, Bob" & _tag, frm.lstRecords.SelectedItem)
-                       Assert.Equal("Bob" & _tag, Field(frm, "First_Name").Text)
+                       Assert.Equal("Bob" & _tag, RecordField(frm, "First_Name").Text)
                        Assert.Equal("Count = " & frm.lstRecords.Items.Count, frm.lblCount.Text)
                    End Sub)
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub LabelMakerRefusesAnEmptyRequiredFieldThenSavesEditsCopiesCancelsAndDeletes()
         Try
-            Dim frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
             Dim refusal As String = ""
             UI.AnswerDialogs(Sub(f)
                                  refusal = UI.TextOf(f)
@@ -38,50 +38,50 @@ Public Class FormsTests
                              End Sub)
             NewRecord(frm, "Label_Category", "Home", "Line_1", "1 Main St")
             Assert.Contains("'Label Name' is a required field.", refusal)
-            Assert.True(UI.Run(Function() Flds(frm).btnSave.Enabled))
+            Assert.True(UI.Run(Function() RecordFields(frm).btnSave.Enabled))
 
             UI.Run(Sub()
-                       SetFields(frm, "Label_Name", "Ann" & _tag)
-                       Flds(frm).btnSave.PerformClick()
+                       SetRecordFields(frm, "Label_Name", "Ann" & _tag)
+                       RecordFields(frm).btnSave.PerformClick()
                    End Sub)
             Dim name As String = "Home - Ann" & _tag
             Assert.Equal(name, UI.Run(Function() frm.lstRecords.SelectedItem))
 
             UI.Run(Sub()
-                       Flds(frm).btnEdit.PerformClick()
-                       SetFields(frm, "Line_2", "Springfield")
-                       Flds(frm).btnSave.PerformClick()
+                       RecordFields(frm).btnEdit.PerformClick()
+                       SetRecordFields(frm, "Line_2", "Springfield")
+                       RecordFields(frm).btnSave.PerformClick()
                    End Sub)
             Dim saved = gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "RecordID = '" & name & "'", "")
             Assert.Equal("Springfield", saved.Rows(0)("Line_2"))
 
             UI.AnswerDialogs(UI.Press("Yes"))
-            UI.Run(Sub() Flds(frm).btnCopy.PerformClick())
+            UI.Run(Sub() RecordFields(frm).btnCopy.PerformClick())
             Assert.Equal(name & " 1", UI.Run(Function() frm.lstRecords.SelectedItem))
 
             UI.Run(Sub()
-                       Flds(frm).btnEdit.PerformClick()
-                       SetFields(frm, "Line_3", "unsaved")
-                       Flds(frm).btnCancel.PerformClick()
+                       RecordFields(frm).btnEdit.PerformClick()
+                       SetRecordFields(frm, "Line_3", "unsaved")
+                       RecordFields(frm).btnCancel.PerformClick()
                    End Sub)
-            Assert.Equal("", UI.Run(Function() Field(frm, "Line_3").Text))
+            Assert.Equal("", UI.Run(Function() RecordField(frm, "Line_3").Text))
 
             UI.AnswerDialogs(UI.Press("Yes"))
-            UI.Run(Sub() Flds(frm).btnDelete.PerformClick())
+            UI.Run(Sub() RecordFields(frm).btnDelete.PerformClick())
             UI.Run(Sub()
                        Assert.DoesNotContain(name & " 1", frm.lstRecords.Items.Cast(Of String))
                        Assert.Contains(name, frm.lstRecords.Items.Cast(Of String))
                    End Sub)
             Assert.Equal(0, gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "RecordID = '" & name & " 1'", "").Rows.Count)
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub ListSearchFilterComboAndActiveOnlyNarrowTheList()
         Try
-            Dim frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
             NewRecord(frm, "Label_Category", "Cat" & _tag, "Label_Name", "One")
             NewRecord(frm, "Label_Category", "Cat" & _tag, "Label_Name", "Two", "IsActive", "No")
             NewRecord(frm, "Label_Category", "Other" & _tag, "Label_Name", "Three")
@@ -89,9 +89,9 @@ Public Class FormsTests
             UI.Run(Sub()
                        frm.lstRecords.SelectedIndex = 0
                        frm.txtSearch.Text = _tag & " - two"
-                       KeyDown(frm.txtSearch, Keys.Enter)
+                       PressKey(frm.txtSearch, Keys.Enter)
                        Assert.Equal("Cat" & _tag & " - Two", frm.lstRecords.SelectedItem)
-                       Assert.Equal("No", Flds(frm).GetFieldValue("IsActive"))
+                       Assert.Equal("No", RecordFields(frm).GetFieldValue("IsActive"))
                    End Sub)
 
             UI.Run(Sub() frm.chkActive.Checked = True)
@@ -101,21 +101,21 @@ Public Class FormsTests
                        frm.chkActive.Checked = False
                    End Sub)
 
-            UI.AnswerDialogs(PickFromList("Cat" & _tag))
-            UI.Run(Sub() ChooseFilter(frm, "Label Category"))
+            UI.AnswerDialogs(PickListItem("Cat" & _tag))
+            UI.Run(Sub() ChooseRecordFilter(frm, "Label Category"))
             Assert.Equal({"Cat" & _tag & " - One", "Cat" & _tag & " - Two"}, UI.Run(Function() frm.lstRecords.Items.Cast(Of String).ToArray()))
 
-            UI.Run(Sub() ChooseFilter(frm, ""))
+            UI.Run(Sub() ChooseRecordFilter(frm, ""))
             Assert.Contains("Other" & _tag & " - Three", UI.Run(Function() frm.lstRecords.Items.Cast(Of String).ToArray()))
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub TextSearchFindsAcrossFieldsAndAFruitlessSearchIsDroppedByReloadAndARestart()
         Try
-            Dim frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
             NewRecord(frm, "Label_Category", "Search", "Label_Name", "A" & _tag, "Line_4", "zebra" & _tag)
             NewRecord(frm, "Label_Category", "Search", "Label_Name", "B" & _tag)
             Dim all As Integer = UI.Run(Function() frm.lstRecords.Items.Count)
@@ -132,39 +132,39 @@ Public Class FormsTests
 
             UI.AnswerDialogs(UI.Type("nothing like it " & _tag))
             UI.Run(Sub() frm.btnSearch.PerformClick())
-            CloseMain()
-            frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            UI.CloseMain()
+            frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
             Assert.Equal(all, UI.Run(Function() frm.lstRecords.Items.Count))
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub CollapsedFieldsComeBackAfterARestartThroughTheSettingsFile()
         Try
-            Dim frm = OpenPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            Dim frm = OpenRecordPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
             UI.Run(Sub()
-                       Flds(frm).btnExpand.PerformClick()
-                       Flds(frm).ExpandCollapseField("Comments", True)
+                       RecordFields(frm).btnExpand.PerformClick()
+                       RecordFields(frm).ExpandCollapseField("Comments", True)
                    End Sub)
-            CloseMain()
+            UI.CloseMain()
             Assert.Equal("Comments", gPrefs.ReadSetting("CollapsedFields", "Timekeeper"))
 
-            frm = OpenPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
-            Assert.Equal("Comments", UI.Run(Function() Flds(frm).CollapsedFields))
-            UI.Run(Sub() Flds(frm).btnExpand.PerformClick())
-            CloseMain()
+            frm = OpenRecordPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            Assert.Equal("Comments", UI.Run(Function() RecordFields(frm).CollapsedFields))
+            UI.Run(Sub() RecordFields(frm).btnExpand.PerformClick())
+            UI.CloseMain()
             Assert.Equal("", gPrefs.ReadSetting("CollapsedFields", "Timekeeper"))
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub CopyAllPutsTheListedRecordsReportOnTheClipboard()
         Try
-            Dim frm = OpenPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            Dim frm = OpenRecordPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
             NewRecord(frm, "Task_Category", "Rep" & _tag, "Task_Name", "Write", "Task_Date", "08/03/2026", "Total_Hours", "2", "Time_Text", "02:00:00")
             Dim report As String = UI.Run(Function()
                                               frm.btnCopyAll.PerformClick()
@@ -174,14 +174,14 @@ Public Class FormsTests
             Assert.Contains("CATEGORY:     Rep" & _tag & vbCrLf & "TASK NAME:    Write   08/03/2026 (2026-08, Quarter 3)", report)
             Assert.Contains("TOTAL TIME:", report)
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub WorksheetFiltersACellValueBatchEditsAColumnResavesWrapsAndDeletes()
         Try
-            Dim frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
             NewRecord(frm, "Label_Category", "WS" & _tag, "Label_Name", "One")
             NewRecord(frm, "Label_Category", "WS" & _tag, "Label_Name", "Two")
             NewRecord(frm, "Label_Category", "Else" & _tag, "Label_Name", "Three")
@@ -191,18 +191,18 @@ Public Class FormsTests
             Dim rowOf = Function(name As String) grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells("Label_Name").Value.ToString = name AndAlso r.Cells("Label_Category").Value.ToString.EndsWith(_tag))
 
             UI.Run(Sub()
-                       CellClick(grid, rowOf("One").Cells("Label_Category"))
-                       ClickItem(sheet.miFilterValue)
+                       ClickCell(grid, rowOf("One").Cells("Label_Category"))
+                       ClickToolItem(sheet.miFilterValue)
                        Assert.Equal(2, grid.Rows.Count)
                        Assert.Contains("Label Category = 'WS" & _tag & "'", sheet.lblFilter.Text)
                        grid.ClearSelection()
                        For Each r As DataGridViewRow In grid.Rows
                            r.Selected = True
                        Next
-                       CellClick(grid, rowOf("One").Cells("Line_5"))
+                       ClickCell(grid, rowOf("One").Cells("Line_5"))
                    End Sub)
-            UI.AnswerDialogs(PickFromList("Line 5"), PickFromList("<Add New Value>"), UI.Type("Batch " & _tag))
-            UI.Run(Sub() ClickItem(sheet.miEditRows))
+            UI.AnswerDialogs(PickListItem("Line 5"), PickListItem("<Add New Value>"), UI.Type("Batch " & _tag))
+            UI.Run(Sub() ClickToolItem(sheet.miEditRows))
             Dim rows = gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "Line_5 = 'Batch " & _tag & "'", "")
             Assert.Equal(2, rows.Rows.Count)
 
@@ -211,33 +211,33 @@ Public Class FormsTests
                        For Each r As DataGridViewRow In grid.Rows
                            r.Selected = True
                        Next
-                       ClickItem(sheet.miResave)
+                       ClickToolItem(sheet.miResave)
                    End Sub)
             Assert.Equal(0, UI.PendingAnswers())
 
-            UI.Run(Sub() ClickItem(sheet.btnWordWrap))
+            UI.Run(Sub() ClickToolItem(sheet.btnWordWrap))
             Assert.Equal(DataGridViewTriState.True, UI.Run(Function() grid.DefaultCellStyle.WrapMode))
             Assert.Equal("1", gPrefs.ReadSetting("Worksheet", "WordWrap"))
-            UI.Run(Sub() ClickItem(sheet.btnWordWrap))
+            UI.Run(Sub() ClickToolItem(sheet.btnWordWrap))
             Assert.Equal("0", gPrefs.ReadSetting("Worksheet", "WordWrap"))
 
             UI.AnswerDialogs(UI.Press("Yes"))
             UI.Run(Sub()
                        grid.ClearSelection()
                        rowOf("Two").Selected = True
-                       ClickItem(sheet.miDeleteRows)
+                       ClickToolItem(sheet.miDeleteRows)
                    End Sub)
             Assert.Equal(1, gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "Line_5 = 'Batch " & _tag & "'", "").Rows.Count)
             UI.Run(Sub() Assert.DoesNotContain("WS" & _tag & " - Two", frm.lstRecords.Items.Cast(Of String)))
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
-    Public Sub BatchEditWritesTheEnteredValuesIntoEveryListedRecord()
+    Public Sub BatchEditWritesTheEnteredValuesIntoEveryListedRecordAndLeavesNothingUnsaved()
         Try
-            Dim frm = OpenPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
             NewRecord(frm, "Label_Category", "BE" & _tag, "Label_Name", "One", "Line_1", "keep")
             NewRecord(frm, "Label_Category", "BE" & _tag, "Label_Name", "Two", "Line_1", "keep")
             UI.AnswerDialogs(UI.Type("BE" & _tag))
@@ -251,8 +251,8 @@ Public Class FormsTests
                                  UI.Press("OK")(f)
                              End Sub)
             UI.Run(Sub()
-                       SetFields(frm, "Line_2", "batched")
-                       Flds(frm).btnSave.PerformClick()
+                       SetRecordFields(frm, "Line_2", "batched")
+                       RecordFields(frm).btnSave.PerformClick()
                    End Sub)
             Assert.Contains("2 record(s) updated!", done)
             Dim rows = gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "Label_Category = 'BE" & _tag & "'", "")
@@ -260,16 +260,28 @@ Public Class FormsTests
                                                        Assert.Equal("batched", r("Line_2"))
                                                        Assert.Equal("keep", r("Line_1"))
                                                    End Sub)
+
+            Dim prompt As String = ""
+            UI.AnswerDialogs(Sub(f)
+                                 prompt = UI.TextOf(f)
+                                 UI.Press("OK")(f)
+                             End Sub)
+            UI.Run(Sub()
+                       FormsMain().btnUtilities.PerformClick()
+                       FormsMain().Close()
+                   End Sub)
+            Assert.DoesNotContain("Some changes have not been saved", prompt)
         Finally
-            CloseMain()
+            If UI.Run(Function() FormsMain().Visible) Then UI.CloseMain()
+            UI.ClearAnswers()
         End Try
     End Sub
 
     <Fact>
     Public Sub FieldDoubleClicksOpenTheCalendarTextEditorAndCalculator()
         Try
-            Dim frm = OpenPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
-            UI.Run(Sub() Flds(frm).btnNew.PerformClick())
+            Dim frm = OpenRecordPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            UI.Run(Sub() RecordFields(frm).btnNew.PerformClick())
             UI.AnswerDialogs(Sub(f)
                                  UI.FindControls(Of MonthCalendar)(f).Single().SetDate(New Date(1980, 3, 14))
                                  UI.Press("OK")(f)
@@ -279,11 +291,11 @@ Public Class FormsTests
                                  UI.Press("OK")(f)
                              End Sub)
             UI.Run(Sub()
-                       DoubleClick(Field(frm, "Contact_Birthday"))
-                       DoubleClick(Field(frm, "Comments"))
-                       Assert.Equal("03/14/1980", Field(frm, "Contact_Birthday").Text)
-                       Assert.Equal("Met at the fair", Field(frm, "Comments").Text)
-                       Flds(frm).btnCancel.PerformClick()
+                       DoubleClickOn(RecordField(frm, "Contact_Birthday"))
+                       DoubleClickOn(RecordField(frm, "Comments"))
+                       Assert.Equal("03/14/1980", RecordField(frm, "Contact_Birthday").Text)
+                       Assert.Equal("Met at the fair", RecordField(frm, "Comments").Text)
+                       RecordFields(frm).btnCancel.PerformClick()
                    End Sub)
             Assert.Equal(0, UI.PendingAnswers())
             Assert.NotEqual("", gPrefs.ReadSetting("TextEditor", "FontStyle"))
@@ -297,21 +309,21 @@ Public Class FormsTests
             Assert.Equal("31", UI.Run(Function() gUtils.ShowStdCalculator("10")))
             Assert.Equal("10", UI.Run(Function() gUtils.ShowStdCalculator("10")))
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub AddressBookAddsCategoryAndStateAndUpdatesNextBirthdays()
         Try
-            Dim frm = OpenPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
-            UI.Run(Sub() Flds(frm).btnNew.PerformClick())
+            Dim frm = OpenRecordPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            UI.Run(Sub() RecordFields(frm).btnNew.PerformClick())
             UI.AnswerDialogs(UI.Type("Club" & _tag), UI.Type("Z" & _tag))
             UI.Run(Sub()
-                       DirectCast(Field(frm, "Contact_Category_0"), Button).PerformClick()
-                       DirectCast(Field(frm, "State_Name_0"), Button).PerformClick()
-                       SetFields(frm, "First_Name", "Cy" & _tag, "Last_Name", "Doe", "Contact_Birthday", "03/14/1980")
-                       Flds(frm).btnSave.PerformClick()
+                       DirectCast(RecordField(frm, "Contact_Category_0"), Button).PerformClick()
+                       DirectCast(RecordField(frm, "State_Name_0"), Button).PerformClick()
+                       SetRecordFields(frm, "First_Name", "Cy" & _tag, "Last_Name", "Doe", "Contact_Birthday", "03/14/1980")
+                       RecordFields(frm).btnSave.PerformClick()
                    End Sub)
             Dim row = gData.ReadDataTable(gData.CurrentConnectionString, "Address_Book", "*", "", False, "First_Name = 'Cy" & _tag & "'", "").Rows(0)
             Assert.Equal("Club" & _tag, row("Contact_Category"))
@@ -323,45 +335,45 @@ Public Class FormsTests
             gData.SaveDataRow(row, gData.CurrentConnectionString, "Address_Book", fNames, fTypes, False, "KeyID = '" & row("KeyID").ToString & "'", False)
 
             UI.AnswerDialogs(UI.Press("Yes"))
-            UI.Run(Sub() ClickItem(Flds(frm).btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Update Next Birthdays")))
+            UI.Run(Sub() ClickToolItem(RecordFields(frm).btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Update Next Birthdays")))
             row = gData.ReadDataTable(gData.CurrentConnectionString, "Address_Book", "*", "", False, "First_Name = 'Cy" & _tag & "'", "").Rows(0)
             Assert.True(CDate(row("Contact_Next_Birthday")) >= Today, row("Contact_Next_Birthday").ToString)
             Assert.Equal(Today.ToShortDateString, gPrefs.ReadSetting("Address_Book", "BirthdaysUpdated"))
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub TimekeeperStartAndEndTimerFillDateTimesAndTotalsAndClearEmptiesThem()
         Try
-            Dim frm = OpenPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            Dim frm = OpenRecordPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
             UI.Run(Sub()
-                       Flds(frm).btnNew.PerformClick()
-                       SetFields(frm, "Task_Category", "T" & _tag, "Task_Name", "Timed")
-                       DirectCast(Field(frm, "Start_Time_0"), Button).PerformClick()
+                       RecordFields(frm).btnNew.PerformClick()
+                       SetRecordFields(frm, "Task_Category", "T" & _tag, "Task_Name", "Timed")
+                       DirectCast(RecordField(frm, "Start_Time_0"), Button).PerformClick()
                        Assert.True(frm.pnlTimer.Visible)
                    End Sub)
             Threading.Thread.Sleep(1200)
             UI.Run(Sub()
-                       DirectCast(Field(frm, "Start_Time_1"), Button).PerformClick()
+                       DirectCast(RecordField(frm, "Start_Time_1"), Button).PerformClick()
                        Assert.False(frm.pnlTimer.Visible)
-                       Assert.Equal(Today.ToShortDateString, Field(frm, "Task_Date").Text)
-                       Assert.Equal(Today.ToString("yyyy-MM-dd"), Field(frm, "Date_Text").Text)
-                       Assert.True(IsDate(Field(frm, "Start_Time").Text) And IsDate(Field(frm, "End_Time").Text))
-                       Assert.Equal("0", Field(frm, "Total_Hours").Text)
-                       Assert.InRange(CInt(Field(frm, "Total_Seconds").Text), 1, 3)
-                       Assert.StartsWith("00:00:0", Field(frm, "Time_Text").Text)
+                       Assert.Equal(Today.ToShortDateString, RecordField(frm, "Task_Date").Text)
+                       Assert.Equal(Today.ToString("yyyy-MM-dd"), RecordField(frm, "Date_Text").Text)
+                       Assert.True(IsDate(RecordField(frm, "Start_Time").Text) And IsDate(RecordField(frm, "End_Time").Text))
+                       Assert.Equal("0", RecordField(frm, "Total_Hours").Text)
+                       Assert.InRange(CInt(RecordField(frm, "Total_Seconds").Text), 1, 3)
+                       Assert.StartsWith("00:00:0", RecordField(frm, "Time_Text").Text)
                    End Sub)
             UI.AnswerDialogs(UI.Press("Yes"))
             UI.Run(Sub()
-                       DirectCast(Field(frm, "Start_Time_2"), Button).PerformClick()
-                       Assert.Equal("", Field(frm, "Start_Time").Text & Field(frm, "Total_Seconds").Text & Field(frm, "Time_Text").Text)
-                       Flds(frm).btnSave.PerformClick()
+                       DirectCast(RecordField(frm, "Start_Time_2"), Button).PerformClick()
+                       Assert.Equal("", RecordField(frm, "Start_Time").Text & RecordField(frm, "Total_Seconds").Text & RecordField(frm, "Time_Text").Text)
+                       RecordFields(frm).btnSave.PerformClick()
                    End Sub)
             Assert.Contains("T" & _tag & " - Timed", UI.Run(Function() frm.lstRecords.Items.Cast(Of String).ToArray()))
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -369,22 +381,22 @@ Public Class FormsTests
     Public Sub DesktopLinksAskForTheLinksPasswordAndRefuseAWrongOne()
         Dim refusal As String = ""
         Try
-            UI.Run(Sub() Main().Show())
+            UI.Run(Sub() FormsMain().Show())
             gPrefs.SaveSetting("NetBIOS", "WinBios", gPrefs.EncryptText("pw" & _tag))
             UI.AnswerDialogs(UI.Type("wrong"), Sub(f)
                                                    refusal = UI.TextOf(f)
                                                    UI.Press("OK")(f)
                                                End Sub)
-            UI.Run(Sub() Main().btnLinks.PerformClick())
+            UI.Run(Sub() FormsMain().btnLinks.PerformClick())
             Assert.Contains("wrong is not the Desktop Links password.", refusal)
-            Assert.Empty(UI.Run(Function() Main().pnlLinks.Controls.OfType(Of ctrlForm)().ToList()))
+            Assert.Empty(UI.Run(Function() FormsMain().pnlLinks.Controls.OfType(Of ctrlForm)().ToList()))
 
             UI.AnswerDialogs(UI.Type("pw" & _tag))
-            UI.Run(Sub() Main().btnLinks.PerformClick())
-            Assert.Single(UI.Run(Function() Main().pnlLinks.Controls.OfType(Of ctrlForm)().ToList()))
+            UI.Run(Sub() FormsMain().btnLinks.PerformClick())
+            Assert.Single(UI.Run(Function() FormsMain().pnlLinks.Controls.OfType(Of ctrlForm)().ToList()))
         Finally
             gPrefs.DeleteSetting("NetBIOS", "WinBios")
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -393,30 +405,30 @@ Public Class FormsTests
         Dim target As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Doc" & _tag & ".txt")
         IO.File.WriteAllText(target, "x")
         Try
-            Dim frm = OpenPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
+            Dim frm = OpenRecordPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
             NewRecord(frm, "Link_Type", "File", "Link_Category", "Docs", "Link_Name", "Doc" & _tag, "Link_Path", target, "Link_Login_Password", "secret")
             Assert.Equal("Doc" & _tag & " (File)", UI.Run(Function() frm.lstRecords.SelectedItem))
             UI.Run(Sub()
-                       Dim pwd = DirectCast(Field(frm, "Link_Login_Password"), TextBox)
-                       DirectCast(Field(frm, "Link_Login_Password_2"), Button).PerformClick()
+                       Dim pwd = DirectCast(RecordField(frm, "Link_Login_Password"), TextBox)
+                       DirectCast(RecordField(frm, "Link_Login_Password_2"), Button).PerformClick()
                        Assert.Equal("secret", Clipboard.GetText())
 
                        Clipboard.SetText("other")
-                       DoubleClick(frm.lstRecords)
+                       DoubleClickOn(frm.lstRecords)
                        Assert.Equal("secret", Clipboard.GetText())
 
-                       Flds(frm).btnEdit.PerformClick()
-                       DirectCast(Field(frm, "Link_Login_Password_0"), Button).PerformClick()
+                       RecordFields(frm).btnEdit.PerformClick()
+                       DirectCast(RecordField(frm, "Link_Login_Password_0"), Button).PerformClick()
                        Assert.Equal(ChrW(0), pwd.PasswordChar)
-                       DirectCast(Field(frm, "Link_Login_Password_0"), Button).PerformClick()
+                       DirectCast(RecordField(frm, "Link_Login_Password_0"), Button).PerformClick()
                        Assert.Equal("*"c, pwd.PasswordChar)
-                       DirectCast(Field(frm, "Link_Login_Password_1"), Button).PerformClick()
+                       DirectCast(RecordField(frm, "Link_Login_Password_1"), Button).PerformClick()
                        Assert.Equal(20, pwd.Text.Length)
                        Assert.Equal(pwd.Text, Clipboard.GetText())
-                       Flds(frm).btnCancel.PerformClick()
+                       RecordFields(frm).btnCancel.PerformClick()
                    End Sub)
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -425,25 +437,25 @@ Public Class FormsTests
         Dim target As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Gone" & _tag & ".txt")
         IO.File.WriteAllText(target, "x")
         Try
-            Dim frm = OpenPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
+            Dim frm = OpenRecordPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
             NewRecord(frm, "Link_Type", "File", "Link_Category", "V" & _tag, "Link_Name", "Gone" & _tag, "Link_Path", target)
             NewRecord(frm, "Link_Type", "Internet Link", "Link_Category", "V" & _tag, "Link_Name", "Site" & _tag, "Link_Path", "https://localhost/" & _tag)
             Dim items = Function() UI.Run(Function() frm.lstRecords.Items.Cast(Of String).Where(Function(i) i.Contains(_tag)).ToArray())
-            Dim chooseOption = Sub(text As String) UI.Run(Sub() ClickItem(Flds(frm).btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = text)))
+            Dim chooseOption = Sub(text As String) UI.Run(Sub() ClickToolItem(RecordFields(frm).btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = text)))
 
             chooseOption("Show Only Files/Folders")
             Assert.Equal({"Gone" & _tag & " (File)"}, items())
-            UI.Run(Sub() ChooseFilter(frm, ""))
+            UI.Run(Sub() ChooseRecordFilter(frm, ""))
             chooseOption("Show Only Internet Links")
             Assert.Equal({"Site" & _tag & " (Internet Link)"}, items())
-            UI.Run(Sub() ChooseFilter(frm, ""))
+            UI.Run(Sub() ChooseRecordFilter(frm, ""))
 
             IO.File.Delete(target)
             UI.AnswerDialogs(UI.Press("Yes"))
             chooseOption("Verify Files/Folders")
             Assert.Equal({"***MISSING > Gone" & _tag & " (File)", "Site" & _tag & " (Internet Link)"}, items())
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -457,12 +469,12 @@ Public Class FormsTests
         WriteShellLink(IO.Path.Combine(desktop, "Plan.lnk"), target, "My plan")
         Dim done As String = ""
         Try
-            Dim frm = OpenPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
-            UI.AnswerDialogs(PickFromList("Import All Links from my Desktop AND CLEAR THE DESKTOP"), Sub(f)
+            Dim frm = OpenRecordPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
+            UI.AnswerDialogs(PickListItem("Import All Links from my Desktop AND CLEAR THE DESKTOP"), Sub(f)
                                                                                                    done = UI.TextOf(f)
                                                                                                    UI.Press("OK")(f)
                                                                                                End Sub)
-            UI.Run(Sub() ClickItem(frm.miImportLinks))
+            UI.Run(Sub() ClickToolItem(frm.miImportLinks))
             Assert.Contains("2 new records have been added.", done)
             Assert.Empty(IO.Directory.GetFiles(desktop))
             Dim rows = gData.ReadDataTable(gData.CurrentConnectionString, "Desktop_Links", "*", "", False, "RecordID LIKE '%" & _tag & "%'", "RecordID")
@@ -472,7 +484,7 @@ Public Class FormsTests
             Assert.Equal("PDF Files", rows.Rows(0)("Link_Category"))
             Assert.Contains("Plan" & _tag & ".pdf (File)", UI.Run(Function() frm.lstRecords.Items.Cast(Of String).ToArray()))
         Finally
-            CloseMain()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -481,80 +493,68 @@ End Class
 ''' <summary>Opens the record panels as fMain does and works their fields and toolbar.</summary>
 Friend Module FormsHelpers
 
-    Friend Function Main() As fMain
+    Friend Function FormsMain() As fMain
         Return Global.GalneTec.My.MyProject.Forms.fMain
     End Function
 
     ''' <summary>Shows fMain, clicks a side-bar button and returns the ctrlForm in its panel.</summary>
-    Friend Function OpenPanel(button As Func(Of fMain, Button), panel As Func(Of fMain, Panel)) As ctrlForm
+    Friend Function OpenRecordPanel(button As Func(Of fMain, Button), panel As Func(Of fMain, Panel)) As ctrlForm
         Return UI.Run(Function()
-                          If Not Main().Visible Then Main().Show()
-                          button(Main()).PerformClick()
-                          Return panel(Main()).Controls.OfType(Of ctrlForm)().Single()
+                          If Not FormsMain().Visible Then FormsMain().Show()
+                          button(FormsMain()).PerformClick()
+                          Return panel(FormsMain()).Controls.OfType(Of ctrlForm)().Single()
                       End Function)
     End Function
 
-    ''' <summary>Closes fMain on the Utilities panel, the panel the start test expects.</summary>
-    Friend Sub CloseMain()
-        UI.ClearAnswers()
-        UI.AnswerDialogs(UI.Press("OK"))
-        UI.Run(Sub()
-                   If Not Main().Visible Then Return
-                   Main().btnUtilities.PerformClick()
-                   Main().Close()
-               End Sub)
-        UI.ClearAnswers()
-    End Sub
-
-    Friend Function Flds(frm As ctrlForm) As ctrlFlds
+    Friend Function RecordFields(frm As ctrlForm) As ctrlFlds
         Return frm.pnlFields.Controls.OfType(Of ctrlFlds)().Single()
     End Function
 
-    Friend Function Field(frm As ctrlForm, name As String) As Control
-        Return Flds(frm).FindMyControl(name)
+    Friend Function RecordField(frm As ctrlForm, name As String) As Control
+        Return RecordFields(frm).FindMyControl(name)
     End Function
 
     ''' <summary>Presses New, fills the fields (name, value pairs) and presses Save.</summary>
     Friend Sub NewRecord(frm As ctrlForm, ParamArray values() As String)
         UI.Run(Sub()
-                   Flds(frm).btnNew.PerformClick()
-                   SetFields(frm, values)
-                   Flds(frm).btnSave.PerformClick()
+                   RecordFields(frm).btnNew.PerformClick()
+                   SetRecordFields(frm, values)
+                   RecordFields(frm).btnSave.PerformClick()
                End Sub)
     End Sub
 
     ''' <summary>Sends a key to a control as the user's key press does.</summary>
-    Friend Sub KeyDown(c As Control, key As Keys)
+    Friend Sub PressKey(c As Control, key As Keys)
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New KeyEventArgs(key)})
     End Sub
 
     ''' <summary>Clicks a tool-strip button or menu item as the user's click does.</summary>
-    Friend Sub ClickItem(item As ToolStripItem)
+    Friend Sub ClickToolItem(item As ToolStripItem)
         GetType(ToolStripItem).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item, {EventArgs.Empty})
     End Sub
 
     ''' <summary>Answers a dlgList: selects the item and presses Continue.</summary>
-    Friend Function PickFromList(item As String) As Action(Of Form)
+    Friend Function PickListItem(item As String) As Action(Of Form)
         Return Sub(f)
                    DirectCast(f, dlgList).lstOpts.SelectedItem = item
-                   ClickItem(DirectCast(f, dlgList).btnOK)
+                   ClickToolItem(DirectCast(f, dlgList).btnOK)
                End Sub
     End Function
 
     ''' <summary>Picks an entry of the filter combo and closes its drop-down, as the user does.</summary>
-    Friend Sub ChooseFilter(frm As ctrlForm, entry As String)
+    Friend Sub ChooseRecordFilter(frm As ctrlForm, entry As String)
         frm.cboFilter.SelectedItem = entry
         GetType(ComboBox).GetMethod("OnDropDownClosed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.cboFilter, {EventArgs.Empty})
     End Sub
 
     ''' <summary>Clicks a grid cell (mouse down, up and click) and makes it the current cell.</summary>
-    Friend Sub CellClick(grid As DataGridView, cell As DataGridViewCell)
+    Friend Sub ClickCell(grid As DataGridView, cell As DataGridViewCell)
         Dim args As New DataGridViewCellMouseEventArgs(cell.ColumnIndex, cell.RowIndex, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
         GetType(DataGridView).GetMethod("OnCellMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {args})
     End Sub
 
     ''' <summary>Double-clicks a control as the user does.</summary>
-    Friend Sub DoubleClick(c As Control)
+    Friend Sub DoubleClickOn(c As Control)
         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
@@ -583,9 +583,9 @@ Friend Module FormsHelpers
         End Using
     End Sub
 
-    Friend Sub SetFields(frm As ctrlForm, ParamArray values() As String)
+    Friend Sub SetRecordFields(frm As ctrlForm, ParamArray values() As String)
         For i As Integer = 0 To values.Length - 1 Step 2
-            Flds(frm).SetFieldValue(values(i), values(i + 1))
+            RecordFields(frm).SetFieldValue(values(i), values(i + 1))
         Next
     End Sub
 
