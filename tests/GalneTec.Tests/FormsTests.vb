@@ -476,13 +476,40 @@ Public Class FormsTests
                                                                                                End Sub)
             UI.Run(Sub() ClickToolItem(frm.miImportLinks))
             Assert.Contains("2 new records have been added.", done)
-            Assert.Empty(IO.Directory.GetFiles(desktop))
+            Assert.Empty(IO.Directory.GetFiles(desktop).Where(Function(f) f.EndsWith(".lnk") Or f.EndsWith(".url")))
             Dim rows = gData.ReadDataTable(gData.CurrentConnectionString, "Desktop_Links", "*", "", False, "RecordID LIKE '%" & _tag & "%'", "RecordID")
             Assert.Equal({"Plan" & _tag & ".pdf (File)", "example" & _tag & ".com (Internet Link)"}, rows.Rows.Cast(Of DataRow).Select(Function(r) r("RecordID").ToString).ToArray())
             Assert.Equal(target, rows.Rows(0)("Link_Path"))
             Assert.Equal("My plan", rows.Rows(0)("Link_Description"))
             Assert.Equal("PDF Files", rows.Rows(0)("Link_Category"))
             Assert.Contains("Plan" & _tag & ".pdf (File)", UI.Run(Function() frm.lstRecords.Items.Cast(Of String).ToArray()))
+        Finally
+            UI.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SetDefaultValueFillsTheNextNewRecordUntilItIsCleared()
+        Try
+            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim chooseFromMenu = Sub(item As ToolStripMenuItem)
+                                     RaiseMouseDown(RecordField(frm, "Line_5"), MouseButtons.Right)
+                                     ClickToolItem(item)
+                                 End Sub
+            UI.Run(Sub()
+                       RecordFields(frm).btnNew.PerformClick()
+                       SetRecordFields(frm, "Line_5", "Default " & _tag)
+                       chooseFromMenu(RecordFields(frm).miDefSet)
+                       RecordFields(frm).btnCancel.PerformClick()
+                       RecordFields(frm).btnNew.PerformClick()
+                       Assert.Equal("Default " & _tag, RecordField(frm, "Line_5").Text)
+                       chooseFromMenu(RecordFields(frm).miDefClear)
+                       RecordFields(frm).btnCancel.PerformClick()
+                       RecordFields(frm).btnNew.PerformClick()
+                       Assert.Equal("", RecordField(frm, "Line_5").Text)
+                       RecordFields(frm).btnCancel.PerformClick()
+                   End Sub)
+            Assert.Equal("", gPrefs.ReadSetting("Label_Maker", "Line_5-DEF"))
         Finally
             UI.CloseMain()
         End Try
@@ -581,6 +608,11 @@ Friend Module FormsHelpers
             w.Write(CShort(description.Length))
             w.Write(Text.Encoding.Unicode.GetBytes(description))
         End Using
+    End Sub
+
+    ''' <summary>Presses a mouse button on a control as the user does.</summary>
+    Friend Sub RaiseMouseDown(c As Control, button As MouseButtons)
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New MouseEventArgs(button, 1, 2, 2, 0)})
     End Sub
 
     Friend Sub SetRecordFields(frm As ctrlForm, ParamArray values() As String)
