@@ -278,7 +278,7 @@ Public Class FormsTests
     End Sub
 
     <Fact>
-    Public Sub FieldDoubleClicksOpenTheCalendarTextEditorAndCalculator()
+    Public Sub FieldDoubleClicksOpenTheCalendarTextEditorCalculatorAndANewMail()
         Try
             Dim frm = OpenRecordPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
             UI.Run(Sub() RecordFields(frm).btnNew.PerformClick())
@@ -299,6 +299,16 @@ Public Class FormsTests
                    End Sub)
             Assert.Equal(0, UI.PendingAnswers())
             Assert.NotEqual("", gPrefs.ReadSetting("TextEditor", "FontStyle"))
+
+            Dim outlookOn As Boolean = gApp.AppOutlookActive
+            gApp.AppOutlookActive = True
+            UI.Run(Sub()
+                       SetRecordFields(frm, "Main_Email_Address", "ann" & _tag & "@example.com")
+                       DoubleClickOn(RecordField(frm, "Main_Email_Address"))
+                   End Sub)
+            gApp.AppOutlookActive = outlookOn
+            Dim mail = IO.Path.Combine(IO.Path.GetDirectoryName(gPrefs.PrefsFilePath), "Outlook")
+            Assert.Contains(IO.Directory.GetFiles(mail, "*.txt", IO.SearchOption.AllDirectories), Function(f) IO.File.ReadAllText(f).Contains("To: ann" & _tag & "@example.com"))
 
             Dim press = Function(keys As String()) Sub(f As Form)
                                                        For Each k In keys
