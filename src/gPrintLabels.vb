@@ -1,8 +1,161 @@
+''' <summary>
+''' Prints a record form's rows as labels: dlgPrintLabels gives the options, each row fills the template's
+''' [Field] placeholders as the dialog's preview does, and the labels are laid out on the chosen sheet, in a
+''' preview or straight to the printer.
+''' </summary>
 Friend NotInheritable Class gPrintLabels
+
+    ''' <summary>
+    ''' Shows the label options and prints the labels of filteredTbl (or of currentRow alone when the dialog
+    ''' asks for the current record only), starting on the chosen position of the first sheet.
+    ''' </summary>
     Friend Shared Sub PrintLabelsFromForm(ByVal filteredTbl As DataTable, ByVal currentRow As DataRow, ByVal font As Font, ByVal fldNames As Object, ByVal fldTypes As Object, ByVal fldFormats As Object, ByVal tableName As String, ByVal defaultTemplate As String)
-        Throw New NotImplementedException("PLACEHOLDER")
+        Dim dlg As New dlgPrintLabels
+        Dim params() As Object = Nothing
+        Dim labelDoc As New Printing.PrintDocument
+
+        Try
+            If dlg.ShowPrintOptions(currentRow, params, tableName, CStr(fldNames), CStr(fldTypes), CStr(fldFormats), defaultTemplate) Then
+                ' params: margins (Right|Left|Top|Bottom), preview, template, copies, label type, start
+                ' position, font, ARGB colour, unique labels, current record only.
+                Dim margins() As String = CStr(params(0)).Split("|"c)
+                Dim labelFont As Font = CType(params(6), Font)
+                If labelFont Is Nothing Then labelFont = font
+                Dim labelColor As Color = Color.FromArgb(CInt(params(7)))
+                Dim labels As List(Of String) = FillLabels(filteredTbl, currentRow, CStr(fldNames), CStr(fldTypes), CStr(params(2)), CInt(params(3)), CBool(params(8)), CBool(params(9)))
+
+                ' Columns, rows and label size (hundredths of an inch) of the sheets dlgPrintLabels offers.
+                Dim sheet() As Single
+                Select Case CStr(params(4)).ToLower
+                    Case "return address (80)"
+                        sheet = {4, 20, 175, 50}
+                    Case "return address (60)"
+                        sheet = {4, 15, 175, 66.7F}
+                    Case "shipping (10)"
+                        sheet = {2, 5, 400, 200}
+                    Case "shipping (6)"
+                        sheet = {2, 3, 400, 350}
+                    Case "price tags"
+                        sheet = {5, 10, 250, 100}
+                    Case Else
+                        sheet = {3, 10, 262.5F, 100}
+                End Select
+
+                Dim nextLabel As Integer = 0
+                Dim position As Integer = 0
+                labelDoc.DocumentName = tableName.Replace("_", " ") & " Labels"
+                labelDoc.DefaultPageSettings.Landscape = False
+                labelDoc.DefaultPageSettings.Margins = New Printing.Margins(CInt(margins(1)), CInt(margins(0)), CInt(margins(2)), CInt(margins(3)))
+
+                AddHandler labelDoc.BeginPrint, Sub()
+                                                    nextLabel = 0
+                                                    position = CInt(params(5)) - 1
+                                                End Sub
+                AddHandler labelDoc.PrintPage,
+                    Sub(sender As Object, e As Printing.PrintPageEventArgs)
+                        ' The first and last labels sit on the margin corners; the others are spread
+                        ' evenly between them.
+                        Dim cols As Integer = CInt(sheet(0))
+                        Dim rows As Integer = CInt(sheet(1))
+                        Dim stepX As Single = (e.MarginBounds.Width - sheet(2)) / (cols - 1)
+                        Dim stepY As Single = (e.MarginBounds.Height - sheet(3)) / (rows - 1)
+                        ' Not clipped to the label: libgdiplus misplaces that clip on a scaled printer page.
+                        Dim format As New StringFormat(StringFormatFlags.NoClip) With {.LineAlignment = StringAlignment.Center}
+
+                        Using ink As New SolidBrush(labelColor)
+                            While nextLabel < labels.Count AndAlso position < cols * rows
+                                Dim box As New RectangleF(e.MarginBounds.Left + (position Mod cols) * stepX + 8,
+                                                          e.MarginBounds.Top + (position \ cols) * stepY,
+                                                          Math.Min(sheet(2), stepX) - 16, Math.Min(sheet(3), stepY))
+                                e.Graphics.DrawString(labels(nextLabel), labelFont, ink, box, format)
+                                nextLabel += 1
+                                position += 1
+                            End While
+                        End Using
+
+                        position = 0
+                        e.HasMorePages = (nextLabel < labels.Count)
+                    End Sub
+
+                If CBool(params(1)) Then
+                    Dim preview As New dlgPrintPreview
+                    preview.Document = labelDoc
+                    preview.WindowState = FormWindowState.Maximized
+                    preview.OpenPage()
+                    preview.Dispose()
+                Else
+                    labelDoc.PrintController = New PrinterPageController
+                    labelDoc.Print()
+                End If
+            End If
+
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        Finally
+            labelDoc.Dispose()
+            dlg.Dispose()
+        End Try
     End Sub
-    Friend Shared Function FormatValueForReplacement(ByVal value As String, ByVal fieldType As String) As String
-        Throw New NotImplementedException("PLACEHOLDER")
+
+    ''' <summary>
+    ''' One text per label: the template filled from each row, each repeated copies times; with
+    ''' uniqueLabels a text already listed is skipped.
+    ''' </summary>
+    Private Shared Function FillLabels(ByVal filteredTbl As DataTable, ByVal currentRow As DataRow, ByVal fldNames As String, ByVal fldTypes As String, ByVal template As String, ByVal copies As Integer, ByVal uniqueLabels As Boolean, ByVal currentOnly As Boolean) As List(Of String)
+        Dim labels As New List(Of String)
+        Dim flds() As String = fldNames.Split("|"c)
+        Dim typs() As String = fldTypes.Split("|"c)
+        Dim rows As New List(Of DataRow)
+
+        Try
+            If currentOnly Then
+                rows.Add(currentRow)
+            Else
+                rows.AddRange(filteredTbl.Rows.Cast(Of DataRow))
+            End If
+
+            For Each row As DataRow In rows
+                Dim s As String = template
+                For i As Integer = 0 To flds.GetUpperBound(0)
+                    If row.Table.Columns.Contains(flds(i)) Then
+                        Dim line As String = row(flds(i)).ToString
+                        If line.Length > 0 Then line = FormatValueForReplacement(line, typs(i))
+                        s = s.Replace("[" & flds(i) & "]", line)
+                    End If
+                Next
+                ' As in the dialog's preview: an empty line or blank field leaves no gap.
+                s = s.Replace(vbCrLf & vbCrLf, vbCrLf)
+                s = s.TrimEnd(CChar(vbCrLf))
+
+                If Not (uniqueLabels AndAlso labels.Contains(s)) Then
+                    For copy As Integer = 1 To copies
+                        labels.Add(s)
+                    Next
+                End If
+            Next
+
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, True, "")
+        End Try
+
+        Return labels
     End Function
+
+    ''' <summary>
+    ''' Formats a field's value for a label by its field type: dates as short dates, whole numbers with
+    ''' "n0" and decimals with "n2" (gData.TranslateSystemTypeToCustom); text is left as it is.
+    ''' </summary>
+    Friend Shared Function FormatValueForReplacement(ByVal value As String, ByVal fieldType As String) As String
+        Dim result As String = value
+
+        Try
+            result = gUtils.FormatDisplayText(value, gData.TranslateSystemTypeToCustom(fieldType, True))
+
+        Catch ex As Exception
+            gLogs.WriteToLog(ex, False, "")
+        End Try
+
+        Return result
+    End Function
+
 End Class

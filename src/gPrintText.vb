@@ -253,8 +253,8 @@ Friend Class objPrintText
             ' throws, and the catch then skips the orientation and control setup below.
             If tmpStr.Length > 0 Then
                 Dim myMargins() As String = tmpStr.Split("|"c)
-                _leftMargin = CInt(myMargins(0))
-                _rightMargin = CInt(myMargins(1))
+                _rightMargin = CInt(myMargins(0))
+                _leftMargin = CInt(myMargins(1))
                 _topMargin = CInt(myMargins(2))
                 _btmMargin = CInt(myMargins(3))
                 myMargins = Nothing

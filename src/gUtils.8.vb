@@ -50,7 +50,6 @@ Friend Class CtrlRTFI
 
 #Region " Printing "
 
-    Private Declare Function SendMessage Lib "USER32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wp As IntPtr, ByVal lp As IntPtr) As IntPtr
 
     Private Const AnInch As Double = 14.4 'MS-Windows renders at 1440 twips to the inch
 
