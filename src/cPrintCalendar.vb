@@ -65,8 +65,7 @@ Friend Class cPrintCalendar
             Dim area As Rectangle = e.MarginBounds
             Dim pageMonth As Date = DateSerial(StartYear, StartMonth + _pageIndex, 1)
             Dim weeks As List(Of DataGridViewRow) = _months(_pageIndex)
-            ' Text is not clipped to its box: libgdiplus misplaces that clip on a scaled printer page.
-            Dim centred As New StringFormat(StringFormatFlags.NoClip) With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
+            Dim centred As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
 
             ' Title
             Dim title As String = (ReportTitlePrePend & " " & Format(pageMonth, "MMMM yyyy") & " " & ReportTitleAppend).Trim
@@ -80,7 +79,7 @@ Friend Class cPrintCalendar
             Dim footerBox As New RectangleF(area.Left, area.Bottom - footerHeight, area.Width, footerHeight)
             For i As Integer = 0 To 2
                 Dim text As String = footer(i).Replace("pageno", "Page " & (_pageIndex + 1).ToString).Replace("shortdate", Date.Today.ToShortDateString)
-                Dim place As New StringFormat(StringFormatFlags.NoClip) With {.Alignment = CType(i, StringAlignment), .LineAlignment = StringAlignment.Center}
+                Dim place As New StringFormat With {.Alignment = CType(i, StringAlignment), .LineAlignment = StringAlignment.Center}
                 g.DrawString(text, GridFont, Brushes.Black, footerBox, place)
             Next
 
@@ -110,16 +109,17 @@ Friend Class cPrintCalendar
             ' a Sunday), as gPrintCalendar fills them.
             Dim day As Date = pageMonth.AddDays(-Weekday(pageMonth, FirstDayOfWeek.Sunday) + 1)
             If day = pageMonth Then day = day.AddDays(-7)
+            Dim pageRowHeight As Single = (area.Bottom - footerHeight - top) / weeks.Count
             Using otherBrush As New SolidBrush(OtherMonthColor)
                 For Each row As DataGridViewRow In weeks
-                    Dim rowHeight As Single = If(CompressToPage, (area.Bottom - footerHeight - top) / weeks.Count, row.Height)
+                    Dim rowHeight As Single = If(CompressToPage, pageRowHeight, row.Height)
                     Dim left As Single = area.Left
                     For c As Integer = 0 To _grid.ColumnCount - 1
                         Dim cell As New RectangleF(left, top, widths(c), rowHeight)
                         If day.Month <> pageMonth.Month Then g.FillRectangle(otherBrush, cell)
                         If PrintGridLines Then g.DrawRectangle(Pens.Black, cell.X, cell.Y, cell.Width, cell.Height)
                         cell.Inflate(-4, -2)
-                        g.DrawString(CStr(row.Cells(c).Value), GridFont, Brushes.Black, cell, New StringFormat(StringFormatFlags.NoClip))
+                        g.DrawString(CStr(row.Cells(c).Value), GridFont, Brushes.Black, cell)
                         left += widths(c)
                         day = day.AddDays(1)
                     Next

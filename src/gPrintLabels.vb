@@ -59,8 +59,7 @@ Friend NotInheritable Class gPrintLabels
                         Dim rows As Integer = CInt(sheet(1))
                         Dim stepX As Single = (e.MarginBounds.Width - sheet(2)) / (cols - 1)
                         Dim stepY As Single = (e.MarginBounds.Height - sheet(3)) / (rows - 1)
-                        ' Not clipped to the label: libgdiplus misplaces that clip on a scaled printer page.
-                        Dim format As New StringFormat(StringFormatFlags.NoClip) With {.LineAlignment = StringAlignment.Center}
+                        Dim format As New StringFormat With {.LineAlignment = StringAlignment.Center}
 
                         Using ink As New SolidBrush(labelColor)
                             While nextLabel < labels.Count AndAlso position < cols * rows

@@ -2,8 +2,7 @@
 ''' STAND-IN for the one user32 call of CtrlRTFI.Print (gUtils.8.vb), SendMessage(hWnd, EM_FORMATRANGE, 1,
 ''' FORMATRANGE), in which Windows' rich-edit control draws its text from chrg.cpMin into rc (twips) on the
 ''' page's device context and returns the index of the first character that did not fit. Here the control's
-''' plain text is drawn in the font and colour of its first character, word-wrapped, whole lines only (not
-''' clipped: libgdiplus misplaces the clip of a layout rectangle on a scaled printer page).
+''' plain text is drawn in the font and colour of its first character, word-wrapped, whole lines only.
 ''' Under Mono the hdc from e.Graphics.GetHdc is the page's libgdiplus Graphics itself, held busy: it is let go
 ''' for the drawing and held again afterwards, so the caller's ReleaseHdc works as written.
 ''' </summary>
@@ -41,7 +40,7 @@ Friend Module user32FormatRange
 
         ' The page units are hundredths of an inch, as for MarginBounds; rc is in twips (1440 to the inch).
         Dim area As New RectangleF(fr.rc.Left / 14.4F, fr.rc.Top / 14.4F, (fr.rc.Right - fr.rc.Left) / 14.4F, (fr.rc.Bottom - fr.rc.Top) / 14.4F)
-        Dim format As New StringFormat(StringFormatFlags.LineLimit Or StringFormatFlags.NoClip)
+        Dim format As New StringFormat(StringFormatFlags.LineLimit)
         Dim fitted As Integer = 0
         Dim lines As Integer = 0
 

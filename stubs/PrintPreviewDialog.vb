@@ -1,16 +1,42 @@
 ''' <summary>
-''' STAND-IN for the toolbar of the .NET Framework's PrintPreviewDialog: a ToolStrip whose items
-''' dlgPrintPreview.SetupInterface looks up by name, spelt as it spells them (ToolStrip1, PrintToolStripButton,
-''' zoomToolStripSplitButton, onepage/twopages/threepages/fourpages/sixpagesToolStripButton,
+''' STAND-IN for two things of the .NET Framework's PrintPreviewDialog that Mono's lacks. (1) Its toolbar: a
+''' ToolStrip whose items dlgPrintPreview.SetupInterface looks up by name, spelt as it spells them (ToolStrip1,
+''' PrintToolStripButton, zoomToolStripSplitButton, onepage/twopages/threepages/fourpages/sixpagesToolStripButton,
 ''' CloseToolStripButton). Mono's PrintPreviewDialog has an unnamed ToolBar instead: it is hidden and this
-''' ToolStrip takes its place with the same actions (print the document, auto zoom or a percentage, 1 to 6
-''' pages at once, the page shown, close).
+''' ToolStrip takes its place with the same actions (print the document, auto zoom or a percentage, 1 to 6 pages
+''' at once, the page shown, close). (2) Landscape pages: Mono's preview draws every page on a portrait sheet,
+''' so each landscape page is handed over as a portrait page of the turned paper size; and a document shown
+''' in a second preview (after Page Settings) is given a fresh controller.
 ''' </summary>
 Partial Class dlgPrintPreview
 
     Friend Sub New()
         InitializeComponent()
         If Controls("ToolStrip1") Is Nothing Then AddFrameworkToolStrip()
+    End Sub
+
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        If Document IsNot Nothing Then
+            AddHandler Document.QueryPageSettings, AddressOf TurnLandscapePaper
+            ' Mono's preview keeps using a controller an earlier preview left on the document and then
+            ' shows no page; a plain one makes it set its own.
+            Document.PrintController = New Printing.StandardPrintController
+        End If
+        MyBase.OnLoad(e)
+    End Sub
+
+    Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
+        If Document IsNot Nothing Then RemoveHandler Document.QueryPageSettings, AddressOf TurnLandscapePaper
+        MyBase.OnFormClosed(e)
+    End Sub
+
+    ''' <summary>Each page gets its own copy of the page settings: a landscape one becomes the turned paper.</summary>
+    Private Sub TurnLandscapePaper(ByVal sender As Object, ByVal e As Printing.QueryPageSettingsEventArgs)
+        Dim page As Printing.PageSettings = e.PageSettings
+        If page.Landscape Then
+            page.PaperSize = New Printing.PaperSize(page.PaperSize.PaperName, page.PaperSize.Height, page.PaperSize.Width)
+            page.Landscape = False
+        End If
     End Sub
 
     Private Sub AddFrameworkToolStrip()
