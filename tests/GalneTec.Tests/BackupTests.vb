@@ -37,7 +37,7 @@ Public Class BackupTests
             Assert.Equal("f dst", IO.File.ReadAllText(IO.Path.Combine(dst, "f.txt")))
             BackupHelpers.DeleteProject(bk)
         Finally
-            BackupHelpers.CloseMain()
+            BackupHelpers.BackupCloseMain()
         End Try
     End Sub
 
@@ -63,7 +63,7 @@ Public Class BackupTests
             Assert.Equal("c new", IO.File.ReadAllText(IO.Path.Combine(dst, "c.txt")))
             BackupHelpers.DeleteProject(bk)
         Finally
-            BackupHelpers.CloseMain()
+            BackupHelpers.BackupCloseMain()
         End Try
     End Sub
 
@@ -86,7 +86,7 @@ Public Class BackupTests
             UI.AnswerDialogs(UI.Type(renamed))
             UI.Run(Sub() bk.btnRename.PerformClick())
             Assert.Equal(0, UI.PendingAnswers())
-            BackupHelpers.CloseMain()
+            BackupHelpers.BackupCloseMain()
 
             bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             Dim names = Function() UI.Run(Function() bk.Project_Name.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList())
@@ -109,7 +109,7 @@ Public Class BackupTests
             BackupHelpers.DeleteProject(bk)
             Assert.DoesNotContain(first, names())
         Finally
-            BackupHelpers.CloseMain()
+            BackupHelpers.BackupCloseMain()
         End Try
     End Sub
 
@@ -156,7 +156,7 @@ Public Class BackupTests
             Assert.Equal(0, UI.PendingAnswers())
             BackupHelpers.DeleteProject(bk)
         Finally
-            BackupHelpers.CloseMain()
+            BackupHelpers.BackupCloseMain()
         End Try
     End Sub
 
@@ -174,7 +174,7 @@ Public Class BackupTests
             Assert.Contains(dst & "\", printed)
             BackupHelpers.DeleteProject(bk)
         Finally
-            BackupHelpers.CloseMain()
+            BackupHelpers.BackupCloseMain()
         End Try
     End Sub
 
@@ -210,14 +210,14 @@ Public Class BackupTests
         Try
             Dim bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             UI.Run(Sub() bk.btnColor.PerformClick())
-            BackupHelpers.CloseMain()
+            BackupHelpers.BackupCloseMain()
             Assert.Equal("0", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
             bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             UI.Run(Sub() bk.btnColor.PerformClick())
-            BackupHelpers.CloseMain()
+            BackupHelpers.BackupCloseMain()
             Assert.Equal("1", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
         Finally
-            BackupHelpers.CloseMain()
+            BackupHelpers.BackupCloseMain()
         End Try
     End Sub
 
@@ -259,7 +259,7 @@ Friend Module BackupHelpers
     ''' UI.CloseMain for these tests: when a failed check has left a project unsaved, fMain asks
     ''' "Close Without Saving?"; that is answered OK so the close does not wait on it.
     ''' </summary>
-    Friend Sub CloseMain()
+    Friend Sub BackupCloseMain()
         UI.ClearAnswers()
         UI.AnswerDialogs(UI.Press("OK"))
         UI.Run(Sub()

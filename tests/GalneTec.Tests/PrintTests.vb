@@ -17,7 +17,7 @@ Public Class PrintTests
         UI.AnswerDialogs(Sub(f) pages = PrintFromPreview(f))
         UI.Run(Sub() form.miReport.PerformClick())
         Dim pdf As String = PrintedPdf(since, tag)
-        CloseMain()
+        UI.CloseMain()
 
         Assert.True(pages >= 2, "pages: " & pages)
         Assert.Contains(tag & "-line-1" & vbLf, PdfText(pdf, 1))
@@ -64,7 +64,7 @@ Public Class PrintTests
                    options.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Print Birthday Calendar").PerformClick()
                End Sub)
         Dim pdf As String = PrintedPdf(since, tag & "Ann")
-        CloseMain()
+        UI.CloseMain()
 
         Assert.Equal(2, pages)
         Assert.Contains("Birthday Calendar March 2031", PdfText(pdf, 1))
@@ -106,7 +106,7 @@ Public Class PrintTests
                          End Sub)
         UI.Run(Sub() form.miLabels.PerformClick())
         Dim pdf As String = PrintedPdf(since, tag)
-        CloseMain()
+        UI.CloseMain()
 
         Assert.Equal(1, pages)
         Dim labels As RectangleF() = Enumerable.Range(1, 3).Select(Function(i) PdfWords(pdf, 1, tag & "L" & i).Single()).ToArray()
@@ -134,14 +134,6 @@ Friend Module PrintHelpers
     End Function
 
     ''' <summary>Goes back to the start panel (the one a fresh start shows) and closes fMain.</summary>
-    Friend Sub CloseMain()
-        UI.Run(Sub()
-                   Dim main As fMain = Global.GalneTec.My.MyProject.Forms.fMain
-                   UI.FindControls(Of Button)(main).First(Function(b) b.Name = "btnUtilities").PerformClick()
-                   main.Close()
-               End Sub)
-    End Sub
-
     ''' <summary>Saves the records (field values by name) to the form's table and reloads the form.</summary>
     Friend Sub AddRecords(form As ctrlForm, tableName As String, records As IEnumerable(Of Dictionary(Of String, Object)))
         UI.Run(Sub()

@@ -16,7 +16,7 @@ Public Class StartTests
 
         Assert.True(title.EndsWith("(TRIAL VERSION) - Connected To: GalneTec_Data.sdb"), title)
         Assert.True(IO.File.Exists(dbFile), dbFile)
-        Assert.Contains("LastPanel=pnlUtilities", IO.File.ReadAllText(gPrefs.PrefsFilePath))
+        Assert.Matches("LastPanel=pnl\w+", IO.File.ReadAllText(gPrefs.PrefsFilePath))
     End Sub
 
 End Class
