@@ -22,6 +22,15 @@ mkdir -p "$RUN"
 cp -r "$BIN"/. "$RUN"/
 # Excel stand-in (stubs/ExcelApplication.vb): gExcel.ExcelExists looks for excel.exe here; nothing starts it.
 mkdir -p "$RUN"/'C:\Program Files\Microsoft Office\' && touch "$RUN"/'C:\Program Files\Microsoft Office\'/excel.exe
+# powershell.exe and signtool.exe stand-ins (stubs/powershell, stubs/signtool): on the PATH from run/bin, signtool also
+# at dlgCodeSign's default path. Mono starts a relative path with backslashes only when the name as written exists and
+# the file is at the path with slashes too: a link of that name points to the folders made there.
+for t in powershell signtool; do
+    dotnet build "$ROOT/stubs/$t/$t.vbproj" -nologo -v q && install -D -m 755 "$ROOT/stubs/$t/bin/Debug/net48/$t.exe" "$RUN/bin/$t.exe"
+done
+SIGNTOOL='C:\Program Files (x86)\Windows Kits\10\bin\10.0.26100.0\x86\Signtool.exe'
+install -D -m 755 "$RUN/bin/signtool.exe" "$RUN/${SIGNTOOL//\\//}" && ln -sfn "${SIGNTOOL//\\//}" "$RUN/$SIGNTOOL"
+export PATH="$RUN/bin:$PATH"
 
 [ "$1" = "--prepare" ] && exit 0
 cd "$RUN"

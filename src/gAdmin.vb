@@ -137,6 +137,9 @@ Friend NotInheritable Class gAdmin
         Case "UnZip Folder"
           ZipUnzipFolder(False)
 
+        Case "Export Internet Links to Text File"
+          gApp.ExportInternetLinks()
+
         Case "Read All Table Names"
           ReadTableNames()
 
@@ -646,6 +649,8 @@ Friend NotInheritable Class gAdmin
         'The user did not choose folders to copy.
         Exit Sub
       End If
+      gPrefs.SaveSetting(_locateKey, "BackupFolder1", f1, False)
+      gPrefs.SaveSetting(_locateKey, "BackupFolder2", f2, False)
 
       'If the zip file exists, delete it.
       If IO.File.Exists(zip1) = True Then
