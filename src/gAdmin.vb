@@ -73,10 +73,10 @@ Friend NotInheritable Class gAdmin
           CreateKeyIDs()
 
         Case "Drop Table from this Database"
-          DropTableFromDB(True)
+          DropTableFromDB(False)
 
         Case "Clear Table in this Database"
-          DropTableFromDB(False)
+          DropTableFromDB(True)
 
         Case "Execute Update Statement"
           ExecuteCommandQuery()
@@ -471,8 +471,8 @@ Friend NotInheritable Class gAdmin
         ' as single arguments.
         srcPath = """" & srcPath & """"
         targPath = """" & targPath & """"
-        cmd = String.Format("""Copy-Item -Path """ & srcPath & """"" -Destination " &
-                            targPath & """"" -Force""")
+        cmd = String.Format("""Copy-Item -Path """ & srcPath & """ -Destination """ &
+                            targPath & """ -Force""")
         proc.StartInfo.FileName = "powershell.exe"
         proc.StartInfo.Arguments = cmd
         proc.StartInfo.RedirectStandardOutput = True
