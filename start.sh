@@ -22,6 +22,10 @@ mkdir -p "$RUN"
 cp -r "$BIN"/. "$RUN"/
 # Excel stand-in (stubs/ExcelApplication.vb): gExcel.ExcelExists looks for excel.exe here; nothing starts it.
 mkdir -p "$RUN"/'C:\Program Files\Microsoft Office\' && touch "$RUN"/'C:\Program Files\Microsoft Office\'/excel.exe
+# Word stand-in (stubs/Word.vb): gUtils.WordExists looks for winword.exe here; nothing starts it.
+mkdir -p "$RUN"/'C:\Program Files\Microsoft Office\' && touch "$RUN"/'C:\Program Files\Microsoft Office\'/winword.exe
+# Outlook: gOutlook finds outlook.exe here; the stand-in itself is stubs/Outlook.vb, inside the program.
+mkdir -p "$RUN"/'C:\Program Files\Microsoft Office\' && touch "$RUN"/'C:\Program Files\Microsoft Office\'/outlook.exe
 # powershell.exe and signtool.exe stand-ins (stubs/powershell, stubs/signtool): on the PATH from run/bin, signtool also
 # at dlgCodeSign's default path. Mono starts a relative path with backslashes only when the name as written exists and
 # the file is at the path with slashes too: a link of that name points to the folders made there.

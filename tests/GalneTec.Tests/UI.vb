@@ -110,6 +110,47 @@ Friend Module UI
         Return found
     End Function
 
+    ''' <summary>
+    ''' Drops unused answers and closes fMain on the utilities panel, so the next start opens there.
+    ''' </summary>
+    Friend Sub CloseMain()
+        ClearAnswers()
+        Run(Sub()
+                Dim main As fMain = Global.GalneTec.My.MyProject.Forms.fMain
+                main.btnUtilities.PerformClick()
+                main.Close()
+            End Sub)
+        ClearAnswers()
+    End Sub
+
+    ''' <summary>A new empty folder for one test.</summary>
+    Friend Function NewFolder() As String
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "t" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        IO.Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>Answers an open or save file dialog: types the path as the file name and presses Open or Save.</summary>
+    Friend Function PickFile(path As String) As Action(Of Form)
+        Return Sub(f)
+                   FindControls(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                   FindControls(Of Button)(f).First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Ends the UI thread's message loop before the test domain unloads, so Mono's finalizers of the
+    ''' program's controls don't wait on it.
+    ''' </summary>
+    Private Sub StopThread(sender As Object, e As EventArgs)
+        _invoker.BeginInvoke(New Action(Sub()
+                                            GC.Collect()
+                                            GC.WaitForPendingFinalizers()
+                                            Application.ExitThread()
+                                        End Sub))
+        _thread.Join(10000)
+    End Sub
+
     Private Sub Start()
         If _thread IsNot Nothing Then Return
         Dim ready As New ManualResetEvent(False)
@@ -124,6 +165,7 @@ Friend Module UI
         _thread.IsBackground = True
         _thread.Start()
         ready.WaitOne()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf StopThread
     End Sub
 
 End Module
