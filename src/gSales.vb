@@ -424,8 +424,8 @@ Friend NotInheritable Class gSales
 							sKeyID = dRow.Item("KeyID").ToString
 							updFlds = "UPDATE " & tblName & " SET Is_Default_Merchant = 'No' WHERE KeyID <> '" & sKeyID.Replace("'", "''") & "'"
 							changes = gData.ExecuteCommandQuery(cString, tblName, updFlds, False)
+							_salesSettingsRead = False
 							If changes > 0 Then
-								_salesSettingsRead = False
 								With fMain.pnlSalesSettings
 									For Each ctl In .Controls
 										If ctl.Name = "ctrlForm" Then
@@ -437,8 +437,8 @@ Friend NotInheritable Class gSales
 										End If
 									Next
 								End With
-								ValidateRowByTable = True
 							End If
+							ValidateRowByTable = True
 						Else
 							ValidateRowByTable = True
 						End If

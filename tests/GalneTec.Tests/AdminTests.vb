@@ -7,20 +7,20 @@ Friend Module AdminHelpers
     Private _started As Boolean = False
 
     ''' <summary>Runs the entry as a double-click in the Admin list runs it.</summary>
-    Friend Sub RunOption(entry As String)
+    Friend Sub RunAdmin(entry As String)
         UI.Run(Sub() gAdmin.RunAdminOption(entry))
     End Sub
 
     ''' <summary>fMain opened once, so the database is connected (before answers are queued).</summary>
-    Friend Sub Started()
+    Friend Sub AdminStarted()
         If _started Then Return
         OpenUtilities()
-        UtilitiesHelpers.CloseMain()
+        UI.CloseMain()
         _started = True
     End Sub
 
     ''' <summary>Answers dlgFolders: types the entries that are given and presses OK.</summary>
-    Friend Function Folders(Optional entry1 As String = Nothing, Optional entry2 As String = Nothing) As Action(Of Form)
+    Friend Function AnswerFolders(Optional entry1 As String = Nothing, Optional entry2 As String = Nothing) As Action(Of Form)
         Return Sub(f)
                    Dim d = DirectCast(f, dlgFolders)
                    If entry1 IsNot Nothing Then d.txtFolder1.Text = entry1
@@ -30,7 +30,7 @@ Friend Module AdminHelpers
     End Function
 
     ''' <summary>Answers dlgList: selects the item and presses Continue.</summary>
-    Friend Function Pick(item As String) As Action(Of Form)
+    Friend Function PickListItem(item As String) As Action(Of Form)
         Return Sub(f)
                    Dim d = DirectCast(f, dlgList)
                    d.lstOpts.SelectedItem = item
@@ -39,7 +39,7 @@ Friend Module AdminHelpers
     End Function
 
     ''' <summary>A new table with one row, made through gData.</summary>
-    Friend Function NewTable() As String
+    Friend Function NewAdminTable() As String
         Dim name = "AdminT_" & Guid.NewGuid.ToString("N").Substring(0, 8)
         Dim cn = gData.CurrentConnectionString
         gData.ExecuteCommandQuery(cn, name, "CREATE TABLE " & name & " (KeyID VARCHAR(50) PRIMARY KEY, Note_Text VARCHAR(50))", False)
@@ -51,11 +51,11 @@ Friend Module AdminHelpers
     End Function
 
     ''' <summary>The newest file of the program's temp folder whose name starts with this.</summary>
-    Friend Function NewestTemp(startsWith As String) As String
+    Friend Function NewestTempFile(startsWith As String) As String
         Return New DirectoryInfo(gUtils.GetTempDirectory()).GetFiles(startsWith & "*").OrderBy(Function(f) f.LastWriteTimeUtc).Last().FullName
     End Function
 
-    Friend Function ClipboardText() As String
+    Friend Function AdminClipboard() As String
         Return UI.Run(Function() Windows.Forms.Clipboard.GetText())
     End Function
 
@@ -64,7 +64,7 @@ End Module
 Public Class AdminTests
 
     Public Sub New()
-        Started()
+        AdminStarted()
     End Sub
 
     <Fact>
@@ -75,15 +75,15 @@ Public Class AdminTests
                    UI.Click(MainForm().lblVersion)
                End Sub)
         Assert.False(UI.Run(Function() MainForm().btnAdmin.Visible Or MainForm().btnSales.Visible))
-        UtilitiesHelpers.CloseMain()
+        UI.CloseMain()
     End Sub
 
     <Fact>
     Public Sub CopyApplicationCopiesTheProgramIntoTheChosenFolderThroughPowerShell()
-        Dim target = NewFolder() & "/"
+        Dim target = UI.NewFolder() & "/"
         Dim seen As New List(Of String)
-        UI.AnswerDialogs(Folders(, target), Note(seen, "OK"))
-        RunOption("1. Copy Application To App Folder (In VS)")
+        UI.AnswerDialogs(AnswerFolders(, target), Note(seen, "OK"))
+        RunAdmin("1. Copy Application To App Folder (In VS)")
 
         Assert.Contains("Copy Complete", seen(0))
         Dim source = gPrefs.ReadSetting("AdminOptions", "CopyAppSrcFile", False)
@@ -93,12 +93,12 @@ Public Class AdminTests
 
     <Fact>
     Public Sub CopyOtherAppAsksForTheFileOnceAndCopiesIt()
-        Dim source = Path.Combine(NewFolder(), "Other App.exe")
+        Dim source = Path.Combine(UI.NewFolder(), "Other App.exe")
         File.WriteAllText(source, "other app")
-        Dim target = NewFolder() & "/"
+        Dim target = UI.NewFolder() & "/"
         Dim seen As New List(Of String)
-        UI.AnswerDialogs(PickFile(source, "Open"), Folders(, target), Note(seen, "OK"))
-        RunOption("2. Copy GAMETRAX.exe To App Folder")
+        UI.AnswerDialogs(UI.PickFile(source), AnswerFolders(, target), Note(seen, "OK"))
+        RunAdmin("2. Copy GAMETRAX.exe To App Folder")
 
         Assert.Contains("Copy Complete", seen(0))
         Assert.Equal("other app", File.ReadAllText(target & "Other App.exe"))
@@ -107,7 +107,7 @@ Public Class AdminTests
 
     <Fact>
     Public Sub CodeSignRunsTheSignToolAtItsDefaultPathAndShowsItsLine()
-        RunOption("3. Code-Sign Application (In VS)")
+        RunAdmin("3. Code-Sign Application (In VS)")
         Dim dlg = UI.Run(Function() Application.OpenForms.OfType(Of dlgCodeSign)().Single())
         Dim fileToSign = UI.Run(Function() dlg.txtFileToSign.Text)
         Dim company = UI.Run(Function() dlg.txtCompany.Text)
@@ -129,19 +129,19 @@ Public Class AdminTests
 
     <Fact>
     Public Sub BackupZipsTheTwoChosenFoldersAndRemembersThem()
-        Dim code = NewFolder()
+        Dim code = UI.NewFolder()
         File.WriteAllText(Path.Combine(code, "code.vb"), "code")
-        Dim data = NewFolder()
+        Dim data = UI.NewFolder()
         File.WriteAllText(Path.Combine(data, "data.txt"), "data")
-        Dim work = NewFolder()
+        Dim work = UI.NewFolder()
         Directory.CreateDirectory(Path.Combine(work, "C:/!Data/zBackups"))
         Directory.CreateDirectory(Path.Combine(work, "C:/Users/MelveTor/OneDrive/!Backups"))
         Dim seen As New List(Of String)
         Dim before = Environment.CurrentDirectory
         Try
             Environment.CurrentDirectory = work
-            UI.AnswerDialogs(Folders(code, data), Note(seen, "OK"))
-            RunOption("4. Backup (ZiP) Code/Data Folders")
+            UI.AnswerDialogs(AnswerFolders(code, data), Note(seen, "OK"))
+            RunAdmin("4. Backup (ZiP) Code/Data Folders")
         Finally
             Environment.CurrentDirectory = before
         End Try
@@ -158,13 +158,13 @@ Public Class AdminTests
 
     <Fact>
     Public Sub CountCodeLinesCountsCodeAndCommentLinesOfSourceFiles()
-        Dim folder = NewFolder()
+        Dim folder = UI.NewFolder()
         File.WriteAllLines(Path.Combine(folder, "a.vb"), {"' comment", "Dim x = 1", "", "  x = 2 ' note"})
         File.WriteAllLines(Path.Combine(folder, "b.txt"), {"not counted"})
         Environment.SetEnvironmentVariable("lastpath", folder)
         Dim seen As New List(Of String)
         UI.AnswerDialogs(UI.Press("OK"), Note(seen, "OK"))
-        RunOption("Count Code Lines")
+        RunAdmin("Count Code Lines")
 
         Assert.Contains("Code Lines  2" & vbCrLf & "Comment Lines  1" & vbCrLf & "Total Lines  3", seen(0))
     End Sub
@@ -173,20 +173,20 @@ Public Class AdminTests
     Public Sub CreateKeyIDsAsksAgainForANumberThenCopiesTheIDs()
         Dim seen As New List(Of String)
         UI.AnswerDialogs(UI.Type("many"), Note(seen, "OK"), UI.Type("3"), Note(seen, "OK"))
-        RunOption("Create Key IDs")
+        RunAdmin("Create Key IDs")
 
         Assert.Contains("Please enter a valid number!", seen(0))
         Assert.Contains("3 IDs Created", seen(1))
-        Assert.Equal(3, ClipboardText().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Distinct().Count())
+        Assert.Equal(3, AdminClipboard().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries).Distinct().Count())
     End Sub
 
     <Fact>
     Public Sub LicenseCreateListWritesTheListOfTheCountAsked()
         ' The list is made for gApp.AppLicenseKey: asked for none, so no key of it is made.
         UI.AnswerDialogs(UI.Type("0"))
-        RunOption("License Code: Create List")
+        RunAdmin("License Code: Create List")
 
-        Dim list = NewestTemp("KeyCodes")
+        Dim list = NewestTempFile("KeyCodes")
         Assert.True(Date.Now - File.GetLastWriteTime(list) < TimeSpan.FromMinutes(1))
         Assert.Equal("", File.ReadAllText(list))
     End Sub
@@ -197,8 +197,8 @@ Public Class AdminTests
         Dim seen As New List(Of String)
         UI.AnswerDialogs(UI.Type("AdminTestApp"), UI.Type(key), Note(seen, "OK"),
                          UI.Type("OtherTestApp"), UI.Type(key), Note(seen, "OK"))
-        RunOption("License Code: Validate")
-        RunOption("License Code: Validate")
+        RunAdmin("License Code: Validate")
+        RunAdmin("License Code: Validate")
 
         Assert.Contains("successfully validated", seen(0))
         Assert.Contains("not VALID for OtherTestApp", seen(1))
@@ -208,29 +208,29 @@ Public Class AdminTests
     Public Sub ScrambleAndUnscrambleTextGoThroughTheClipboard()
         Dim seen As New List(Of String)
         UI.AnswerDialogs(UI.Type("admin plain text"), Note(seen, "OK"))
-        RunOption("Scramble Text")
-        Dim scrambled = ClipboardText()
+        RunAdmin("Scramble Text")
+        Dim scrambled = AdminClipboard()
         UI.AnswerDialogs(UI.Type(scrambled), Note(seen, "OK"))
-        RunOption("Unscramble Text")
+        RunAdmin("Unscramble Text")
 
         Assert.NotEqual("admin plain text", scrambled)
-        Assert.Equal("admin plain text", ClipboardText())
+        Assert.Equal("admin plain text", AdminClipboard())
         Assert.Contains("Results:", seen(1))
     End Sub
 
     <Fact>
     Public Sub ZipFolderThenUnZipFolderRestoresItsFiles()
-        Dim folder = NewFolder()
+        Dim folder = UI.NewFolder()
         Directory.CreateDirectory(Path.Combine(folder, "sub"))
         File.WriteAllText(Path.Combine(folder, "sub", "z.txt"), "zipped")
-        Dim zipPath = Path.Combine(NewFolder(), "admin.zip")
+        Dim zipPath = Path.Combine(UI.NewFolder(), "admin.zip")
         Environment.SetEnvironmentVariable("lastpath", folder)
         Dim seen As New List(Of String)
-        UI.AnswerDialogs(UI.Press("OK"), PickFile(zipPath, "Save"), Note(seen, "OK"))
-        RunOption("Zip Folder")
+        UI.AnswerDialogs(UI.Press("OK"), UI.PickFile(zipPath), Note(seen, "OK"))
+        RunAdmin("Zip Folder")
         Directory.Delete(Path.Combine(folder, "sub"), True)
-        UI.AnswerDialogs(PickFile(zipPath, "Open"), UI.Press("OK"), Note(seen, "OK"))
-        RunOption("UnZip Folder")
+        UI.AnswerDialogs(UI.PickFile(zipPath), UI.Press("OK"), Note(seen, "OK"))
+        RunAdmin("UnZip Folder")
 
         Assert.Contains("The folder was successfully zipped.", seen(0))
         Assert.Contains("The folder was successfully unzipped.", seen(1))
@@ -249,18 +249,18 @@ Public Class AdminTests
         Dim row = gData.CreateEmptyTable(flds, typs, gApp.TBL_DESKTOPLINKS).NewRow()
         row.ItemArray = {gUtils.CreateUniqueID(), "Yes", "Internet Link", name, "http://localhost/admin", "me", gPrefs.EncryptText("secret")}
         Assert.True(gData.SaveDataRow(row, gData.CurrentConnectionString, gApp.TBL_DESKTOPLINKS, flds, typs, True, "", False) > 0)
-        Dim listFile = Path.Combine(NewFolder(), "links.txt")
+        Dim listFile = Path.Combine(UI.NewFolder(), "links.txt")
         Try
             UI.Run(Sub() UI.Click(MainForm().btnAdmin))
             Dim dlg = UI.Run(Function() Application.OpenForms.OfType(Of dlgAdmin)().Single())
-            UI.AnswerDialogs(PickFile(listFile, "Save"))
+            UI.AnswerDialogs(UI.PickFile(listFile))
             UI.Run(Sub()
                        dlg.lstOpts.SelectedItem = "Export Internet Links to Text File"
                        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dlg.lstOpts, {EventArgs.Empty})
                        dlg.Close()
                    End Sub)
         Finally
-            UtilitiesHelpers.CloseMain()
+            UI.CloseMain()
         End Try
 
         Dim lines = File.ReadAllLines(listFile).ToList()
@@ -270,10 +270,10 @@ Public Class AdminTests
 
     <Fact>
     Public Sub ClearTableEmptiesTheChosenTable()
-        Dim table = NewTable()
+        Dim table = NewAdminTable()
         Dim seen As New List(Of String)
-        UI.AnswerDialogs(Pick(table), Note(seen, "OK"))
-        RunOption("Clear Table in this Database")
+        UI.AnswerDialogs(PickListItem(table), Note(seen, "OK"))
+        RunAdmin("Clear Table in this Database")
 
         Assert.Contains("The Table '" & table & "' has been cleared.", seen(0))
         Assert.Equal(0, gData.ReadDataTable(gData.CurrentConnectionString, table, "", "").Rows.Count)
@@ -281,10 +281,10 @@ Public Class AdminTests
 
     <Fact>
     Public Sub DropTableDropsATableNamedByHand()
-        Dim table = NewTable()
+        Dim table = NewAdminTable()
         Dim seen As New List(Of String)
-        UI.AnswerDialogs(Pick("<User Named>"), UI.Type(table), Note(seen, "OK"))
-        RunOption("Drop Table from this Database")
+        UI.AnswerDialogs(PickListItem("<User Named>"), UI.Type(table), Note(seen, "OK"))
+        RunAdmin("Drop Table from this Database")
 
         Assert.Contains("The Table '" & table & "' has been dropped.", seen(0))
         Assert.DoesNotContain(table, gData.ReadTableNames(gData.CurrentConnectionString).Cast(Of String))
@@ -292,19 +292,19 @@ Public Class AdminTests
 
     <Fact>
     Public Sub ReadAllTableNamesListsTheTablesInATextFile()
-        Dim table = NewTable()
-        RunOption("Read All Table Names")
+        Dim table = NewAdminTable()
+        RunAdmin("Read All Table Names")
 
-        Assert.Contains(table, File.ReadAllLines(NewestTemp("TableNames")))
+        Assert.Contains(table, File.ReadAllLines(NewestTempFile("TableNames")))
     End Sub
 
     <Fact>
     Public Sub ReadFieldNamesListsTheChosenTablesFields()
-        Dim table = NewTable()
-        UI.AnswerDialogs(Pick(table))
-        RunOption("Read Field Names from Table")
+        Dim table = NewAdminTable()
+        UI.AnswerDialogs(PickListItem(table))
+        RunAdmin("Read Field Names from Table")
 
-        Assert.Equal({"TABLE: " & table, "", "KeyID", "Note_Text"}, File.ReadAllLines(NewestTemp("FieldNames")))
+        Assert.Equal({"TABLE: " & table, "", "KeyID", "Note_Text"}, File.ReadAllLines(NewestTempFile("FieldNames")))
     End Sub
 
 End Class
