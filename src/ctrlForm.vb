@@ -1823,7 +1823,7 @@ Friend Class ctrlForm
                                 If (wasSaved > -1) Then
                                     Dim lastItem As String = dRow(_navFld).ToString
                                     If (_isNewRecord = True) Then
-                                        _dtTbl.Rows.Add(dRow)
+                                        _dtTbl.Rows.Add(dRow.ItemArray)
                                         lstRecords.Items.Add(lastItem)
                                         _navList.Add(lastItem)
                                     Else

@@ -30,7 +30,7 @@ Friend Module AdminHelpers
     End Function
 
     ''' <summary>Answers dlgList: selects the item and presses Continue.</summary>
-    Friend Function PickListItem(item As String) As Action(Of Form)
+    Friend Function PickAdminTable(item As String) As Action(Of Form)
         Return Sub(f)
                    Dim d = DirectCast(f, dlgList)
                    d.lstOpts.SelectedItem = item
@@ -272,7 +272,7 @@ Public Class AdminTests
     Public Sub ClearTableEmptiesTheChosenTable()
         Dim table = NewAdminTable()
         Dim seen As New List(Of String)
-        UI.AnswerDialogs(PickListItem(table), Note(seen, "OK"))
+        UI.AnswerDialogs(PickAdminTable(table), Note(seen, "OK"))
         RunAdmin("Clear Table in this Database")
 
         Assert.Contains("The Table '" & table & "' has been cleared.", seen(0))
@@ -283,11 +283,22 @@ Public Class AdminTests
     Public Sub DropTableDropsATableNamedByHand()
         Dim table = NewAdminTable()
         Dim seen As New List(Of String)
-        UI.AnswerDialogs(PickListItem("<User Named>"), UI.Type(table), Note(seen, "OK"))
+        UI.AnswerDialogs(PickAdminTable("<User Named>"), UI.Type(table), Note(seen, "OK"))
         RunAdmin("Drop Table from this Database")
 
         Assert.Contains("The Table '" & table & "' has been dropped.", seen(0))
         Assert.DoesNotContain(table, gData.ReadTableNames(gData.CurrentConnectionString).Cast(Of String))
+    End Sub
+
+    <Fact>
+    Public Sub ExecuteUpdateStatementRunsTheScriptTypedInTheEditor()
+        Dim table = NewAdminTable()
+        Dim seen As New List(Of String)
+        UI.AnswerDialogs(UI.Type("UPDATE " & table & " SET Note_Text = 'two'"), Note(seen, "OK"))
+        RunAdmin("Execute Update Statement")
+
+        Assert.Contains("The script has been successfully executed.", seen(0))
+        Assert.Equal("two", gData.ReadDataTable(gData.CurrentConnectionString, table, "", "").Rows(0)("Note_Text"))
     End Sub
 
     <Fact>
@@ -301,7 +312,7 @@ Public Class AdminTests
     <Fact>
     Public Sub ReadFieldNamesListsTheChosenTablesFields()
         Dim table = NewAdminTable()
-        UI.AnswerDialogs(PickListItem(table))
+        UI.AnswerDialogs(PickAdminTable(table))
         RunAdmin("Read Field Names from Table")
 
         Assert.Equal({"TABLE: " & table, "", "KeyID", "Note_Text"}, File.ReadAllLines(NewestTempFile("FieldNames")))

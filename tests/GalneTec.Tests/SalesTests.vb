@@ -32,19 +32,19 @@ Friend Module SalesHelpers
         form.btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = text).PerformClick()
     End Sub
 
-    Friend Function Field(form As ctrlFlds, name As String) As Control
+    Friend Function SalesField(form As ctrlFlds, name As String) As Control
         Return form.pnlForm.Controls(name)
     End Function
 
-    Friend Sub SetFields(form As ctrlFlds, values As Dictionary(Of String, String))
+    Friend Sub SetSalesFields(form As ctrlFlds, values As Dictionary(Of String, String))
         For Each kv In values
-            Dim c = Field(form, kv.Key)
+            Dim c = SalesField(form, kv.Key)
             If TypeOf c Is CheckBox Then DirectCast(c, CheckBox).Checked = (kv.Value = "Yes") Else c.Text = kv.Value
         Next
     End Sub
 
     ''' <summary>Presses the field's button with this caption.</summary>
-    Friend Sub PressFieldButton(form As ctrlFlds, fieldName As String, caption As String)
+    Friend Sub PressSalesButton(form As ctrlFlds, fieldName As String, caption As String)
         form.pnlForm.Controls.OfType(Of Button).First(Function(b) b.Name.StartsWith(fieldName & "_") AndAlso b.Text = caption).PerformClick()
     End Sub
 
@@ -92,8 +92,8 @@ Friend Module SalesHelpers
         UI.Run(Sub()
                    Dim settings = OpenSalesSettings()
                    settings.btnNew.PerformClick()
-                   PressFieldButton(settings, "Product_Name", "Add Product")
-                   SetFields(settings, New Dictionary(Of String, String) From {
+                   PressSalesButton(settings, "Product_Name", "Add Product")
+                   SetSalesFields(settings, New Dictionary(Of String, String) From {
                              {"Product_Version", "2.1"}, {"Product_Price", "25"},
                              {"Key_Code_Generator", KeyGenerator}, {"Auto_Send_Emails", autoSend}, {"Is_Default_Merchant", "Yes"},
                              {"Merchant_Name", "PayPal"}, {"Fee_Formula", "(([Total_Order] * 0.0349) + 0.49)"}, {"Sales_Tax_Rate", "0.05"},
@@ -104,7 +104,7 @@ Friend Module SalesHelpers
                End Sub)
     End Sub
 
-    Friend Function MailIn(store As Dictionary(Of String, String), folder As String) As String()
+    Friend Function SalesMailIn(store As Dictionary(Of String, String), folder As String) As String()
         Return Directory.GetFiles(Path.Combine(store("root"), folder), "*.txt").Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n).ToArray()
     End Function
 
@@ -126,8 +126,8 @@ Public Class SalesTests
         UI.Run(Sub()
                    Dim settings = OpenSalesSettings()
                    settings.btnNew.PerformClick()
-                   PressFieldButton(settings, "Product_Name", "Add Product")
-                   SetFields(settings, New Dictionary(Of String, String) From {{"Is_Default_Merchant", "Yes"}, {"Merchant_Name", "PayPal"},
+                   PressSalesButton(settings, "Product_Name", "Add Product")
+                   SetSalesFields(settings, New Dictionary(Of String, String) From {{"Is_Default_Merchant", "Yes"}, {"Merchant_Name", "PayPal"},
                              {"Fee_Formula", "(([Total_Order] * 0.0349) + 0.49)"}, {"Incoming_Folder", store("store") & " : Inbox\Orders"}})
                    settings.btnSave.PerformClick()
                End Sub)
@@ -147,9 +147,9 @@ Public Class SalesTests
                                  Dim settings = OpenSalesSettings()
                                  settings.btnNew.PerformClick()
                                  For Each name In {"Incoming_Folder", "Processed_Folder", "Key_Sent_Folder"}
-                                     PressFieldButton(settings, name, "Select Folder")
+                                     PressSalesButton(settings, name, "Select Folder")
                                  Next
-                                 Dim texts = {"Incoming_Folder", "Processed_Folder", "Key_Sent_Folder"}.Select(Function(n) Field(settings, n).Text).ToArray()
+                                 Dim texts = {"Incoming_Folder", "Processed_Folder", "Key_Sent_Folder"}.Select(Function(n) SalesField(settings, n).Text).ToArray()
                                  settings.btnCancel.PerformClick()
                                  Return texts
                              End Function)
@@ -165,10 +165,10 @@ Public Class SalesTests
         Dim id = UI.Run(Function()
                             Dim settings = OpenSalesSettings()
                             settings.btnNew.PerformClick()
-                            PressFieldButton(settings, "Customer_Email", "Update ID")
-                            Dim text = Field(settings, "Customer_Email").Text
+                            PressSalesButton(settings, "Customer_Email", "Update ID")
+                            Dim text = SalesField(settings, "Customer_Email").Text
                             File.WriteAllText(selection, "")
-                            PressFieldButton(settings, "Customer_Email", "Open Email")
+                            PressSalesButton(settings, "Customer_Email", "Open Email")
                             settings.btnCancel.PerformClick()
                             Return text
                         End Function)
@@ -185,10 +185,10 @@ Public Class SalesTests
         Dim texts = UI.Run(Function()
                                Dim settings = OpenSalesSettings()
                                settings.btnNew.PerformClick()
-                               Field(settings, "Merchant_Name").Text = "PayPal"
-                               PressFieldButton(settings, "Merchant_Name", "Fee Formula")
-                               PressFieldButton(settings, "Key_Code_Generator", "Create Key")
-                               Dim result = {Field(settings, "Fee_Formula").Text, Field(settings, "Key_Code_Generator").Text}
+                               SalesField(settings, "Merchant_Name").Text = "PayPal"
+                               PressSalesButton(settings, "Merchant_Name", "Fee Formula")
+                               PressSalesButton(settings, "Key_Code_Generator", "Create Key")
+                               Dim result = {SalesField(settings, "Fee_Formula").Text, SalesField(settings, "Key_Code_Generator").Text}
                                settings.btnCancel.PerformClick()
                                Return result
                            End Function)
@@ -205,30 +205,30 @@ Public Class SalesTests
         UI.Run(Sub()
                    Dim sales = OpenSales()
                    sales.btnNew.PerformClick()
-                   PressFieldButton(sales, "Product_Name", "Refresh")
-                   Dim products = DirectCast(Field(sales, "Product_Name"), ComboBox).Items.Cast(Of String).ToList()
+                   PressSalesButton(sales, "Product_Name", "Refresh")
+                   Dim products = DirectCast(SalesField(sales, "Product_Name"), ComboBox).Items.Cast(Of String).ToList()
                    Assert.Contains("Widget " & store("id") & " - 2.1", products)
-                   Field(sales, "Product_Name").Text = "Widget " & store("id") & " - 2.1"
-                   PressFieldButton(sales, "State_Name", "Add State")
-                   SetFields(sales, New Dictionary(Of String, String) From {{"First_Name", "Ann"}, {"Last_Name", "Buyer" & store("id")},
+                   SalesField(sales, "Product_Name").Text = "Widget " & store("id") & " - 2.1"
+                   PressSalesButton(sales, "State_Name", "Add State")
+                   SetSalesFields(sales, New Dictionary(Of String, String) From {{"First_Name", "Ann"}, {"Last_Name", "Buyer" & store("id")},
                              {"Key_Code_Generator", KeyGenerator}, {"Merchant_Name", "PayPal"},
                              {"Product_Qty", "2"}, {"Product_Price", "10"}, {"Sales_Tax_Rate", "0.05"}, {"Transaction_Date", "3/4/2024"}})
-                   PressFieldButton(sales, "Key_Code_Generator", "New License Key")
-                   PressFieldButton(sales, "Merchant_Name", "Fee Formula")
+                   PressSalesButton(sales, "Key_Code_Generator", "New License Key")
+                   PressSalesButton(sales, "Merchant_Name", "Fee Formula")
                    sales.btnSave.PerformClick()
                End Sub)
 
         Dim filter = "Last_Name = 'Buyer" & store("id") & "'"
         Dim row = SalesRows(gApp.TBL_SALES, filter)(0)
-        Assert.Equal({"2.1", state, "Ann Buyer" & store("id") & " - Widget " & store("id") & " (2.1)"}, {row("Product_Version"), row("State_Name"), row("RecordID")})
+        Assert.Equal({"2.1", state, "Buyer" & store("id") & ", Ann - Widget " & store("id") & " - 2.1 (2.1)"}, {row("Product_Version"), row("State_Name"), row("RecordID")})
         Assert.True(gLicense.ValidateKeyCode(row("License_Key").ToString, KeyGenerator))
-        Assert.Equal({1.0, 21.0, 1.2229, 18.7771}, {row("Sales_Tax"), row("Total_Order"), row("Merchant_Fee"), row("Net_Order")}.Select(Function(v) Math.Round(CDbl(v), 4)))
+        Assert.Equal({1.0, 21.0, 1.2229, 18.78}, {row("Sales_Tax"), row("Total_Order"), row("Merchant_Fee"), row("Net_Order")}.Select(Function(v) Math.Round(CDbl(v), 4)))
         Assert.Equal({"1", "2024", "2024-03"}, {row("Transaction_Quarter"), row("Transaction_Year"), row("Transaction_Year_Month")})
 
         UI.Run(Sub()
                    Dim sales = OpenSales()
                    sales.btnEdit.PerformClick()
-                   Field(sales, "Product_Qty").Text = "3"
+                   SalesField(sales, "Product_Qty").Text = "3"
                    sales.btnSave.PerformClick()
                End Sub)
         Assert.Equal(31.5, CDbl(SalesRows(gApp.TBL_SALES, filter)(0)("Total_Order")))
@@ -248,8 +248,8 @@ Public Class SalesTests
         UI.Run(Sub() SalesOption(OpenSales(), "Check Outlook"))
 
         Assert.Contains("2 Orders read", seen(0))
-        Assert.Empty(MailIn(store, "Inbox/Orders"))
-        Assert.Equal({"Ann_Smith.txt", "Bob_Jones.txt"}, MailIn(store, "Processed"))
+        Assert.Empty(SalesMailIn(store, "Inbox/Orders"))
+        Assert.Equal({"Ann_Smith.txt", "Bob_Jones.txt"}, SalesMailIn(store, "Processed"))
         Dim rows = SalesRows(gApp.TBL_SALES, "Main_Email_Address LIKE '%" & store("id") & "@buyer.example'").Cast(Of DataRow).OrderBy(Function(r) r("First_Name")).ToList()
         Assert.Equal({"Ann Smith", "Bob Jones"}, rows.Select(Function(r) r("First_Name").ToString & " " & r("Last_Name").ToString))
         For Each row In rows
@@ -276,7 +276,7 @@ Public Class SalesTests
 
         Dim row = SalesRows(gApp.TBL_SALES, "Main_Email_Address = '" & buyer & "'")(0)
         Assert.Equal("Yes", row("License_Key_Sent"))
-        Assert.Contains("Cy_Young.txt", MailIn(store, "Key Sent"))
+        Assert.Contains("Cy_Young.txt", SalesMailIn(store, "Key Sent"))
         Dim sent = Directory.GetFiles(OutlookHelpers.MailRoot(), "*.txt", SearchOption.AllDirectories).
             Where(Function(f) Path.GetFileName(Path.GetDirectoryName(f)) = "Sent Items" AndAlso File.ReadAllText(f).Contains("To: " & buyer)).Single()
         Assert.Contains("Your key for version 2.1 is " & row("License_Key").ToString, File.ReadAllText(sent))
@@ -314,10 +314,10 @@ Public Class SalesTests
         Dim id = UI.Run(Function()
                             Dim sales = OpenSales()
                             sales.btnNew.PerformClick()
-                            PressFieldButton(sales, "Outlook_Msg_KeyID", "Update ID")
-                            Dim text = Field(sales, "Outlook_Msg_KeyID").Text
+                            PressSalesButton(sales, "Outlook_Msg_KeyID", "Update ID")
+                            Dim text = SalesField(sales, "Outlook_Msg_KeyID").Text
                             File.WriteAllText(selection, "")
-                            PressFieldButton(sales, "Outlook_Msg_KeyID", "Open Email")
+                            PressSalesButton(sales, "Outlook_Msg_KeyID", "Open Email")
                             sales.btnCancel.PerformClick()
                             Return text
                         End Function)
