@@ -73,10 +73,10 @@ Friend NotInheritable Class gAdmin
           CreateKeyIDs()
 
         Case "Drop Table from this Database"
-          DropTableFromDB(True)
+          DropTableFromDB(False)
 
         Case "Clear Table in this Database"
-          DropTableFromDB(False)
+          DropTableFromDB(True)
 
         Case "Execute Update Statement"
           ExecuteCommandQuery()
@@ -136,6 +136,9 @@ Friend NotInheritable Class gAdmin
 
         Case "UnZip Folder"
           ZipUnzipFolder(False)
+
+        Case "Export Internet Links to Text File"
+          gApp.ExportInternetLinks()
 
         Case "Read All Table Names"
           ReadTableNames()
@@ -468,8 +471,8 @@ Friend NotInheritable Class gAdmin
         ' as single arguments.
         srcPath = """" & srcPath & """"
         targPath = """" & targPath & """"
-        cmd = String.Format("""Copy-Item -Path """ & srcPath & """"" -Destination " &
-                            targPath & """"" -Force""")
+        cmd = String.Format("""Copy-Item -Path """ & srcPath & """ -Destination """ &
+                            targPath & """ -Force""")
         proc.StartInfo.FileName = "powershell.exe"
         proc.StartInfo.Arguments = cmd
         proc.StartInfo.RedirectStandardOutput = True
@@ -646,6 +649,8 @@ Friend NotInheritable Class gAdmin
         'The user did not choose folders to copy.
         Exit Sub
       End If
+      gPrefs.SaveSetting(_locateKey, "BackupFolder1", f1, False)
+      gPrefs.SaveSetting(_locateKey, "BackupFolder2", f2, False)
 
       'If the zip file exists, delete it.
       If IO.File.Exists(zip1) = True Then
