@@ -13,6 +13,9 @@ Friend Module UI
     Private ReadOnly _answers As New Queue(Of Action(Of Form))
     Private _known As New HashSet(Of Form)
     Private WithEvents _dialogTimer As Windows.Forms.Timer
+    Private WithEvents _closedPanelTimer As Windows.Forms.Timer
+    Private ReadOnly _mainForms As New HashSet(Of Form)
+    Private ReadOnly _closedPanels As New List(Of Control)
 
     ''' <summary>Runs work on the UI thread and waits for it; its exception is thrown here.</summary>
     Friend Sub Run(work As Action, Optional timeoutSeconds As Integer = 180)
@@ -151,6 +154,25 @@ Friend Module UI
         _thread.Join(10000)
     End Sub
 
+    ''' <summary>
+    ''' fMain drops the controls of its panels when it closes or restarts, without disposing them. They are
+    ''' disposed here, on the UI thread: under Mono their finalizers would otherwise dispose their tool
+    ''' strips on the finalizer thread when the test domain unloads, which can crash it.
+    ''' </summary>
+    Private Sub ClosedPanelTimer_Tick(sender As Object, e As EventArgs) Handles _closedPanelTimer.Tick
+        For Each openMain As fMain In Application.OpenForms.OfType(Of fMain)().ToList()
+            If _mainForms.Add(openMain) Then
+                For Each formPanel As Panel In openMain.pnlForms.Controls.OfType(Of Panel)()
+                    AddHandler formPanel.ControlRemoved, Sub(s, args) _closedPanels.Add(args.Control)
+                Next
+            End If
+        Next
+        For Each closed As Control In _closedPanels.Where(Function(c) c.Parent Is Nothing AndAlso Not c.IsDisposed).ToList()
+            closed.Dispose()
+        Next
+        _closedPanels.RemoveAll(Function(c) c.IsDisposed)
+    End Sub
+
     Private Sub Start()
         If _thread IsNot Nothing Then Return
         Dim ready As New ManualResetEvent(False)
@@ -158,6 +180,8 @@ Friend Module UI
                                  _invoker = New Form With {.ShowInTaskbar = False}
                                  Dim h = _invoker.Handle
                                  _dialogTimer = New Windows.Forms.Timer With {.Interval = 200}
+                                 _closedPanelTimer = New Windows.Forms.Timer With {.Interval = 250}
+                                 _closedPanelTimer.Start()
                                  ready.Set()
                                  Application.Run()
                              End Sub)
