@@ -16,7 +16,7 @@ Public Class BackupTests
         MiscHelpers.Write(IO.Path.Combine(src, "f.txt"), "f src", old)
         MiscHelpers.Write(IO.Path.Combine(dst, "f.txt"), "f dst", old)
         Try
-            Dim bk = BackupHelpers.NewProject("Backup " & MiscHelpers.Tag())
+            Dim bk = BackupHelpers.NewProject("Backup " & ExcelHelpers.Tag())
             BackupHelpers.AddLine(bk, src, dst)
             UI.Run(Sub()
                        bk.Source_to_Target.Checked = True
@@ -49,7 +49,7 @@ Public Class BackupTests
         MiscHelpers.Write(IO.Path.Combine(src, "c.txt"), "c new", Now.AddDays(-1))
         MiscHelpers.Write(IO.Path.Combine(dst, "c.txt"), "c old", Now.AddDays(-2))
         Try
-            Dim bk = BackupHelpers.NewProject("Backup " & MiscHelpers.Tag())
+            Dim bk = BackupHelpers.NewProject("Backup " & ExcelHelpers.Tag())
             BackupHelpers.AddLine(bk, src, dst)
             UI.Run(Sub()
                        bk.Source_to_Target.Checked = True
@@ -69,7 +69,7 @@ Public Class BackupTests
 
     <Fact>
     Public Sub ProjectsAreMadeSavedCopiedRenamedAndDeletedAndTheLastOneComesBack()
-        Dim first = "Proj " & MiscHelpers.Tag(), copied = first & " copy", renamed = first & " renamed"
+        Dim first = "Proj " & ExcelHelpers.Tag(), copied = first & " copy", renamed = first & " renamed"
         Dim src = UI.NewFolder(), dst = UI.NewFolder()
         Try
             Dim bk = BackupHelpers.NewProject(first)
@@ -88,7 +88,7 @@ Public Class BackupTests
             Assert.Equal(0, UI.PendingAnswers())
             BackupHelpers.BackupCloseMain()
 
-            bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+            bk = ExcelHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             Dim names = Function() UI.Run(Function() bk.Project_Name.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList())
             Assert.Contains(first, names())
             Assert.Contains(renamed, names())
@@ -118,7 +118,7 @@ Public Class BackupTests
         Dim s1 = UI.NewFolder(), d1 = UI.NewFolder()
         Dim s2 = UI.NewFolder(), d2 = UI.NewFolder(), d3 = UI.NewFolder()
         Try
-            Dim bk = BackupHelpers.NewProject("Lines " & MiscHelpers.Tag())
+            Dim bk = BackupHelpers.NewProject("Lines " & ExcelHelpers.Tag())
             BackupHelpers.AddLine(bk, s1, d1)
             BackupHelpers.AddLine(bk, s2, d2)
             Dim sources = Function() UI.Run(Function() bk.lstSync.Items.Cast(Of Object).Select(Function(i) i.ToString.Split({"<<-->>"}, StringSplitOptions.None)(0).Trim).ToList())
@@ -164,7 +164,7 @@ Public Class BackupTests
     Public Sub PrintListPrintsTheFolderLines()
         Dim src = UI.NewFolder(), dst = UI.NewFolder()
         Try
-            Dim bk = BackupHelpers.NewProject("Print " & MiscHelpers.Tag())
+            Dim bk = BackupHelpers.NewProject("Print " & ExcelHelpers.Tag())
             BackupHelpers.AddLine(bk, src, dst)
 
             Dim printed = MiscHelpers.Printed(Sub() bk.btnPrint.PerformClick())
@@ -208,11 +208,11 @@ Public Class BackupTests
     <Fact>
     Public Sub ColourButtonTurnsTheCustomColourOffAndItStaysOffAfterARestart()
         Try
-            Dim bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+            Dim bk = ExcelHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             UI.Run(Sub() bk.btnColor.PerformClick())
             BackupHelpers.BackupCloseMain()
             Assert.Equal("0", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
-            bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+            bk = ExcelHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             UI.Run(Sub() bk.btnColor.PerformClick())
             BackupHelpers.BackupCloseMain()
             Assert.Equal("1", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
@@ -228,7 +228,7 @@ Friend Module BackupHelpers
 
     ''' <summary>Opens Backup &amp; Sync and presses New with this project name.</summary>
     Friend Function NewProject(name As String) As ctrlBackup
-        Dim bk = MiscHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+        Dim bk = ExcelHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
         UI.AnswerDialogs(UI.Type(name))
         UI.Run(Sub() bk.btnNew.PerformClick())
         Assert.Equal(name, UI.Run(Function() bk.Project_Name.Text))
@@ -263,8 +263,8 @@ Friend Module BackupHelpers
         UI.ClearAnswers()
         UI.AnswerDialogs(UI.Press("OK"))
         UI.Run(Sub()
-                   MiscHelpers.Main().btnUtilities.PerformClick()
-                   MiscHelpers.Main().Close()
+                   ExcelHelpers.Main().btnUtilities.PerformClick()
+                   ExcelHelpers.Main().Close()
                End Sub)
         UI.ClearAnswers()
     End Sub
@@ -281,24 +281,6 @@ End Module
 
 ''' <summary>Opening panels as fMain does, answering message boxes, files with given dates, printed text.</summary>
 Friend Module MiscHelpers
-
-    Friend Function Tag() As String
-        Return Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
-    Friend Function Main() As fMain
-        Return Global.GalneTec.My.MyProject.Forms.fMain
-    End Function
-
-    ''' <summary>Shows fMain and presses its side-bar button; returns the control the panel holds.</summary>
-    Friend Function OpenPanel(Of T As Control)(button As String, panelName As String) As T
-        Return UI.Run(Function()
-                          Main().Show()
-                          DirectCast(Main().Controls.Find(button, True).First(), Button).PerformClick()
-                          Application.DoEvents()
-                          Return Main().Controls.Find(panelName, True).First().Controls.OfType(Of T)().Last()
-                      End Function)
-    End Function
 
     Friend Sub Write(file As String, text As String, Optional time As Date = Nothing)
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(file))

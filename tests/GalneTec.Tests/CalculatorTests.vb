@@ -264,7 +264,7 @@ End Class
 Friend Module CalculatorHelpers
 
     Friend Function Open() As ctrlCalculators
-        Return MiscHelpers.OpenPanel(Of ctrlCalculators)("btnCalculators", "pnlCalculators")
+        Return ExcelHelpers.OpenPanel(Of ctrlCalculators)("btnCalculators", "pnlCalculators")
     End Function
 
     ''' <summary>Chooses the type, from and to units and the number, presses Convert; returns the result.</summary>

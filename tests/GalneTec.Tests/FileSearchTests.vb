@@ -163,7 +163,7 @@ Friend Module FileSearchHelpers
 
     ''' <summary>Opens Search Files from its side-bar button (enabled while Word or Excel is on).</summary>
     Friend Function Open() As ctrlFileSearch
-        Return MiscHelpers.OpenPanel(Of ctrlFileSearch)("btnFileSearch", "pnlFileSearch")
+        Return ExcelHelpers.OpenPanel(Of ctrlFileSearch)("btnFileSearch", "pnlFileSearch")
     End Function
 
     ''' <summary>one.txt and sub/two.txt hold "fox", three.txt does not, and four.csv (not searched) does.</summary>
