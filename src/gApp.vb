@@ -1589,14 +1589,15 @@ Friend NotInheritable Class gApp
                 'Add the name
                 Dim sTxt As String = sStatusText & sTravel & " (" & sType & ")"
                 ' This text is built the same way as the Desktop_Links RecordID calc: status
-                ' prefix, name, type in brackets. Numbers for duplicates accumulate, so a second
-                ' clash gives "Name (File) 1 2", while CopyNo holds only the last number.
+                ' prefix, name, type in brackets, then the copy number, so a second clash gives
+                ' "Name (File) 2".
+                Dim sName As String = sTxt
                 Dim sCopyNo As String = ""
                 iCopyNo = 0
                 Do While navList.Contains(sTxt)
                   iCopyNo += 1
                   sCopyNo = iCopyNo.ToString
-                  sTxt &= " " & sCopyNo
+                  sTxt = sName & " " & sCopyNo
                 Loop
 
                 drow("CopyNo") = sCopyNo

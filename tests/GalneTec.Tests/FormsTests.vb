@@ -475,7 +475,9 @@ Public Class FormsTests
         Dim target As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Plan" & _tag & ".pdf")
         IO.Directory.CreateDirectory(desktop)
         IO.File.WriteAllText(target, "x")
-        IO.File.WriteAllText(IO.Path.Combine(desktop, "Site.url"), "[InternetShortcut]" & vbCrLf & "URL=https://www.example" & _tag & ".com/start" & vbCrLf)
+        For Each shortcut In {"Site.url", "Site2.url", "Site3.url"}
+            IO.File.WriteAllText(IO.Path.Combine(desktop, shortcut), "[InternetShortcut]" & vbCrLf & "URL=https://www.example" & _tag & ".com/start" & vbCrLf)
+        Next
         WriteShellLink(IO.Path.Combine(desktop, "Plan.lnk"), target, "My plan")
         Dim done As String = ""
         Try
@@ -485,10 +487,11 @@ Public Class FormsTests
                                                                                                    UI.Press("OK")(f)
                                                                                                End Sub)
             UI.Run(Sub() ClickToolItem(frm.miImportLinks))
-            Assert.Contains("2 new records have been added.", done)
+            Assert.Contains("4 new records have been added.", done)
             Assert.Empty(IO.Directory.GetFiles(desktop).Where(Function(f) f.EndsWith(".lnk") Or f.EndsWith(".url")))
             Dim rows = gData.ReadDataTable(gData.CurrentConnectionString, "Desktop_Links", "*", "", False, "RecordID LIKE '%" & _tag & "%'", "RecordID")
-            Assert.Equal({"Plan" & _tag & ".pdf (File)", "example" & _tag & ".com (Internet Link)"}, rows.Rows.Cast(Of DataRow).Select(Function(r) r("RecordID").ToString).ToArray())
+            Dim site As String = "example" & _tag & ".com (Internet Link)"
+            Assert.Equal({"Plan" & _tag & ".pdf (File)", site, site & " 1", site & " 2"}, rows.Rows.Cast(Of DataRow).Select(Function(r) r("RecordID").ToString).ToArray())
             Assert.Equal(target, rows.Rows(0)("Link_Path"))
             Assert.Equal("My plan", rows.Rows(0)("Link_Description"))
             Assert.Equal("PDF Files", rows.Rows(0)("Link_Category"))
