@@ -3,23 +3,7 @@ Friend NotInheritable Class gExcel
     ''' True when excel.exe is found under the same folders where gUtils.WordExists looks for Word.
     ''' </summary>
     Friend Shared Function ExcelExists() As Boolean
-        Dim result As Boolean = False
-        Dim testPathsRaw As String = "C:\Users\" & Environment.UserName & "\AppData\Local\Microsoft\WindowsApps\|C:\Program Files\Microsoft Office\|C:\Program Files (x86)\Microsoft Office\"
-
-        Try
-            For Each testPath As String In testPathsRaw.Split("|"c)
-                If IO.Directory.Exists(testPath) Then
-                    If IO.Directory.GetFiles(testPath, "excel.exe", IO.SearchOption.AllDirectories).Length > 0 Then
-                        result = True
-                        Exit For
-                    End If
-                End If
-            Next
-        Catch ex As Exception
-            WriteToLog(ex, False, "")
-        End Try
-
-        Return result
+        Return gUtils.OfficeProgramExists("excel.exe")
     End Function
     ''' <summary>
     ''' Writes the table to a workbook (.xlsx): a header row of column names, then one row per data

@@ -382,12 +382,16 @@ Partial Friend NotInheritable Class gUtils
 
   End Function
 
+  Friend Shared Function WordExists() As Boolean
+    Return OfficeProgramExists("winword.exe")
+  End Function
+
   ''' <summary>
   ''' Each folder is searched recursively, and the loop stops at the first folder that holds
-  ''' winword.exe. An exception in any folder ends the search and returns False unless Word was
-  ''' already found.
+  ''' exeName (winword.exe, excel.exe). An exception in any folder ends the search and returns
+  ''' False unless the program was already found.
   ''' </summary>
-  Friend Shared Function WordExists() As Boolean
+  Friend Shared Function OfficeProgramExists(ByVal exeName As String) As Boolean
 
     Dim result As Boolean = False
 
@@ -403,7 +407,7 @@ Partial Friend NotInheritable Class gUtils
 
         If Directory.Exists(testPath) Then
 
-          Dim files() As String = Directory.GetFiles(testPath, "winword.exe", SearchOption.AllDirectories)
+          Dim files() As String = Directory.GetFiles(testPath, exeName, SearchOption.AllDirectories)
 
           If files IsNot Nothing Then
 

@@ -26,19 +26,19 @@ Friend Class CtrlRTFI
 
 #Region " User-Defined-Data-Type "
 
-    Private Structure RECT
+    Friend Structure RECT
         Friend Left As Integer
         Friend Top As Integer
         Friend Right As Integer
         Friend Bottom As Integer
     End Structure
 
-    Private Structure CHARRANGE
+    Friend Structure CHARRANGE
         Friend cpMin As Integer
         Friend cpMax As Integer
     End Structure
 
-    Private Structure FORMATRANGE
+    Friend Structure FORMATRANGE
         Friend hdc As IntPtr
         Friend hdcTarget As IntPtr
         Friend rc As RECT

@@ -8,22 +8,6 @@
 ''' </summary>
 Friend Module user32FormatRange
 
-    Private Structure RECT
-        Friend Left As Integer
-        Friend Top As Integer
-        Friend Right As Integer
-        Friend Bottom As Integer
-    End Structure
-
-    Private Structure FORMATRANGE
-        Friend hdc As IntPtr
-        Friend hdcTarget As IntPtr
-        Friend rc As RECT
-        Friend rcPage As RECT
-        Friend cpMin As Integer
-        Friend cpMax As Integer
-    End Structure
-
     Private Declare Function GdipReleaseDC Lib "gdiplus" (ByVal graphics As IntPtr, ByVal hdc As IntPtr) As Integer
     Private Declare Function GdipGetDC Lib "gdiplus" (ByVal graphics As IntPtr, ByRef hdc As IntPtr) As Integer
 
@@ -33,9 +17,9 @@ Friend Module user32FormatRange
     ''' </summary>
     Friend Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wp As IntPtr, ByVal lp As IntPtr) As IntPtr
         Dim box As RichTextBox = CType(Control.FromHandle(hWnd), RichTextBox)
-        Dim fr As FORMATRANGE = CType(Runtime.InteropServices.Marshal.PtrToStructure(lp, GetType(FORMATRANGE)), FORMATRANGE)
-        Dim lastChar As Integer = If(fr.cpMax < 0 OrElse fr.cpMax > box.TextLength, box.TextLength, fr.cpMax)
-        Dim text As String = box.Text.Substring(fr.cpMin, lastChar - fr.cpMin)
+        Dim fr As CtrlRTFI.FORMATRANGE = CType(Runtime.InteropServices.Marshal.PtrToStructure(lp, GetType(CtrlRTFI.FORMATRANGE)), CtrlRTFI.FORMATRANGE)
+        Dim lastChar As Integer = If(fr.chrg.cpMax < 0 OrElse fr.chrg.cpMax > box.TextLength, box.TextLength, fr.chrg.cpMax)
+        Dim text As String = box.Text.Substring(fr.chrg.cpMin, lastChar - fr.chrg.cpMin)
         box.Select(0, 0)
 
         ' The page units are hundredths of an inch, as for MarginBounds; rc is in twips (1440 to the inch).
@@ -62,7 +46,7 @@ Friend Module user32FormatRange
             g.Dispose()
             GdipGetDC(fr.hdc, held)
         End If
-        Return New IntPtr(fr.cpMin + fitted)
+        Return New IntPtr(fr.chrg.cpMin + fitted)
     End Function
 
 End Module

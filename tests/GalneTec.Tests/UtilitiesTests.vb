@@ -21,8 +21,7 @@ Friend Module UtilitiesHelpers
     ''' <summary>Records a dialog's texts (with a message box's message), then presses the button.</summary>
     Friend Function Note(seen As List(Of String), buttonText As String) As Action(Of Form)
         Return Sub(f)
-                   Dim message = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                   seen.Add(UI.TextOf(f) & vbLf & If(message Is Nothing, "", CStr(message.GetValue(f))))
+                   seen.Add(UI.TextOf(f))
                    UI.Press(buttonText)(f)
                End Sub
     End Function
