@@ -65,7 +65,9 @@ Friend Class cPrintCalendar
             Dim area As Rectangle = e.MarginBounds
             Dim pageMonth As Date = DateSerial(StartYear, StartMonth + _pageIndex, 1)
             Dim weeks As List(Of DataGridViewRow) = _months(_pageIndex)
-            Dim centred As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
+            Dim centred As New StringFormat
+            centred.Alignment = StringAlignment.Center
+            centred.LineAlignment = StringAlignment.Center
 
             ' Title
             Dim title As String = (ReportTitlePrePend & " " & Format(pageMonth, "MMMM yyyy") & " " & ReportTitleAppend).Trim
@@ -79,14 +81,17 @@ Friend Class cPrintCalendar
             Dim footerBox As New RectangleF(area.Left, area.Bottom - footerHeight, area.Width, footerHeight)
             For i As Integer = 0 To 2
                 Dim text As String = footer(i).Replace("pageno", "Page " & (_pageIndex + 1).ToString).Replace("shortdate", Date.Today.ToShortDateString)
-                Dim place As New StringFormat With {.Alignment = CType(i, StringAlignment), .LineAlignment = StringAlignment.Center}
+                Dim place As New StringFormat
+                place.Alignment = CType(i, StringAlignment)
+                place.LineAlignment = StringAlignment.Center
                 g.DrawString(text, GridFont, Brushes.Black, footerBox, place)
             Next
 
             ' Column widths: the page width in seven when compressed, else the grid's own.
             Dim widths(_grid.ColumnCount - 1) As Single
             For c As Integer = 0 To _grid.ColumnCount - 1
-                widths(c) = If(CompressToPage, CSng(area.Width / _grid.ColumnCount), _grid.Columns(c).Width)
+                widths(c) = _grid.Columns(c).Width
+                If CompressToPage Then widths(c) = CSng(area.Width / _grid.ColumnCount)
             Next
 
             ' Weekday header
@@ -112,7 +117,8 @@ Friend Class cPrintCalendar
             Dim pageRowHeight As Single = (area.Bottom - footerHeight - top) / weeks.Count
             Using otherBrush As New SolidBrush(OtherMonthColor)
                 For Each row As DataGridViewRow In weeks
-                    Dim rowHeight As Single = If(CompressToPage, pageRowHeight, row.Height)
+                    Dim rowHeight As Single = row.Height
+                    If CompressToPage Then rowHeight = pageRowHeight
                     Dim left As Single = area.Left
                     For c As Integer = 0 To _grid.ColumnCount - 1
                         Dim cell As New RectangleF(left, top, widths(c), rowHeight)

@@ -47,7 +47,9 @@ Friend Class dlgCalculator
             Me.Controls.Add(btn)
         Next
 
-        Dim btnClear As New Button With {.Text = "C", .Name = "btnClear"}
+        Dim btnClear As New Button
+        btnClear.Text = "C"
+        btnClear.Name = "btnClear"
         btnClear.SetBounds(8, 206, 46, 32)
         AddHandler btnClear.Click, AddressOf KeyClicked
         Me.Controls.Add(btnClear)
@@ -98,7 +100,8 @@ Friend Class dlgCalculator
                     _newEntry = True
                 Case "+", "-", "*", "/", "="
                     ApplyPending()
-                    _pendingOp = If(key = "=", "", key)
+                    _pendingOp = key
+                    If key = "=" Then _pendingOp = ""
                     _newEntry = True
                 Case "."
                     If _newEntry Then

@@ -83,13 +83,15 @@ Friend Class dlgTextEditor
     End Function
 
     Private Sub btnFont_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnFont.Click
-        Using dlg As New FontDialog With {.Font = txtEditor.Font}
+        Using dlg As New FontDialog
+            dlg.Font = txtEditor.Font
             If dlg.ShowDialog(Me) = DialogResult.OK Then txtEditor.Font = dlg.Font
         End Using
     End Sub
 
     Private Sub btnColor_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnColor.Click
-        Using dlg As New ColorDialog With {.Color = txtEditor.ForeColor}
+        Using dlg As New ColorDialog
+            dlg.Color = txtEditor.ForeColor
             If dlg.ShowDialog(Me) = DialogResult.OK Then txtEditor.ForeColor = dlg.Color
         End Using
     End Sub

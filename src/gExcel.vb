@@ -7,10 +7,10 @@ Friend NotInheritable Class gExcel
     End Function
     ''' <summary>
     ''' Writes the table to a workbook (.xlsx): a header row of column names, then one row per data
-    ''' row, on the sheet sheetName ("Sheet1" when empty). When filePath is "" (or a template is
-    ''' used) the workbook is saved as a new file in the temp folder and filePath is set to it.
-    ''' useTemplate starts from the workbook at filePath; openWhenDone opens the saved file (every
-    ''' caller opens it itself and passes False); showMessages shows errors as well as logging them.
+    ''' row, on the sheet sheetName ("Sheet1" when empty). When filePath is "" the workbook is saved
+    ''' as a new file in the temp folder and filePath is set to it. useTemplate and openWhenDone are
+    ''' not read: every caller passes False and opens the file itself. showMessages shows errors as
+    ''' well as logging them.
     ''' Returns the number of data rows written, 0 on error.
     ''' </summary>
     Friend Shared Function ExportData(ByVal tbl As DataTable, ByRef filePath As String, ByVal useTemplate As Boolean, ByVal openWhenDone As Boolean, ByVal showMessages As Boolean, ByVal sheetName As String) As Integer
@@ -18,18 +18,17 @@ Friend NotInheritable Class gExcel
         If sheetName.Length = 0 Then sheetName = "Sheet1"
 
         Try
-            Using wb As ClosedXML.Excel.XLWorkbook = If(useTemplate, New ClosedXML.Excel.XLWorkbook(filePath), New ClosedXML.Excel.XLWorkbook())
+            Using wb As New ClosedXML.Excel.XLWorkbook()
                 Dim ws As ClosedXML.Excel.IXLWorksheet = wb.Worksheets.Add(sheetName)
                 For col As Integer = 0 To tbl.Columns.Count - 1
                     ws.Cell(1, col + 1).Value = tbl.Columns(col).ColumnName
                 Next
                 ws.Cell(2, 1).InsertData(tbl)
 
-                If useTemplate Or filePath.Length = 0 Then filePath = gUtils.CreateTempDirTempFile(".xlsx", sheetName, "")
+                If filePath.Length = 0 Then filePath = gUtils.CreateTempDirTempFile(".xlsx", sheetName, "")
                 wb.SaveAs(filePath)
                 rowCount = tbl.Rows.Count
             End Using
-            If openWhenDone Then gUtils.LaunchFile(filePath, 0, 0)
         Catch ex As Exception
             WriteToLog(ex, showMessages, "")
         End Try

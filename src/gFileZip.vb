@@ -13,10 +13,12 @@ Friend NotInheritable Class gFileZip
     Friend Shared Sub UncompressFile(ByVal zipPath As String, ByVal outFile As String)
         Try
             Using archive As ZipArchive = ZipFile.OpenRead(zipPath)
-                Dim entry = archive.Entries.FirstOrDefault(Function(en) en.Name.Length > 0)
-                If entry IsNot Nothing Then
-                    entry.ExtractToFile(outFile, True)
-                End If
+                For Each entry As ZipArchiveEntry In archive.Entries
+                    If entry.Name.Length > 0 Then
+                        entry.ExtractToFile(outFile, True)
+                        Exit For
+                    End If
+                Next
             End Using
         Catch ex As Exception
             gLogs.WriteToLog(ex, False, "")

@@ -129,9 +129,10 @@ Friend NotInheritable Class gLicense
     ''' True when keyCode was made for appName by GenerateKeyCodeByName or GenerateKeyCodes.
     ''' </summary>
     Friend Shared Function ValidateKeyCode(ByVal keyCode As String, ByVal appName As String) As Boolean
-        Dim keyText As String = If(keyCode, "").Replace("-", "").Trim.ToUpper
+        If String.IsNullOrEmpty(keyCode) OrElse String.IsNullOrEmpty(appName) Then Return False
+        Dim keyText As String = keyCode.Replace("-", "").Trim.ToUpper
 
-        If keyText.Length <> 20 OrElse String.IsNullOrEmpty(appName) Then Return False
+        If keyText.Length <> 20 Then Return False
         Return keyText.Substring(10) = CheckPart(keyText.Substring(0, 10), appName)
     End Function
 
@@ -139,7 +140,7 @@ Friend NotInheritable Class gLicense
         Dim checkText As New StringBuilder
 
         Using sha As SHA256 = SHA256.Create()
-            Dim hash() As Byte = sha.ComputeHash(Encoding.UTF8.GetBytes(randomPart & "|" & If(keyName, "").ToUpper))
+            Dim hash() As Byte = sha.ComputeHash(Encoding.UTF8.GetBytes(randomPart & "|" & UCase(keyName)))
             For i As Integer = 0 To 9
                 checkText.Append(_keyChars(hash(i) Mod _keyChars.Length))
             Next

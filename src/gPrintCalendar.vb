@@ -231,7 +231,9 @@ Friend Class gPrintCalendar
                 .ColumnCount = 7
 
                 'Set total width of grid (Mono leaves PrintableArea empty: the paper height stands for it)
-                colWidth = prtSettings.DefaultPageSettings.PaperSize.Height - _
+                colWidth = prtSettings.DefaultPageSettings.PrintableArea.Height
+                If colWidth = 0 Then colWidth = prtSettings.DefaultPageSettings.PaperSize.Height
+                colWidth = colWidth - _
                 prtSettings.DefaultPageSettings.Margins.Top - _
                 prtSettings.DefaultPageSettings.Margins.Bottom
 
@@ -240,7 +242,7 @@ Friend Class gPrintCalendar
 
                 'Loop through and assign column width and number
                 For dayIdx = 0 To .ColumnCount - 1
-                    ' The width is the default printer's paper height minus the top and bottom
+                    ' The width is the default printer's printable height minus the top and bottom
                     ' margins, divided by 7, less 2. For example, 1100 - 50 - 50 = 1000, 1000 / 7
                     ' = 142.86, minus 2 gives 140.86, which is stored as 141.
                     .Columns(dayIdx).Width = colWidth

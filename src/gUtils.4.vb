@@ -577,17 +577,19 @@ Partial Friend NotInheritable Class gUtils
         Dim hundredthPage As Single = 0
         Dim max As Integer = 0
 
-        ' Reading the paper size needs an installed printer. When it throws, 0 is returned.
+        ' Reading PrintableArea needs an installed printer. When it throws, 0 is returned.
         Try
             ' calculate the size of each 100th of the page's size
             ' 4 square pages were measured with each setting to generate the discrete values given below
-            ' get the paper's height and width (Mono leaves PrintableArea empty)
+            ' get the printable area's height and width (Mono leaves it empty: the paper's size stands for it)
+            Dim printableArea As RectangleF = pSettings.PrintableArea
+            If printableArea.IsEmpty Then printableArea.Size = New SizeF(pSettings.PaperSize.Width, pSettings.PaperSize.Height)
             If pageOrientation = "0" Then
                 ' portrait
-                hundredthPage = (pSettings.PaperSize.Width - pSettings.Margins.Left - pSettings.Margins.Right) / 100
+                hundredthPage = (printableArea.Width - pSettings.Margins.Left - pSettings.Margins.Right) / 100
             Else
                 ' landscape -- reverse the pageheight and pageWidth settings
-                hundredthPage = (pSettings.PaperSize.Height - pSettings.Margins.Top - pSettings.Margins.Bottom) / 100
+                hundredthPage = (printableArea.Height - pSettings.Margins.Top - pSettings.Margins.Bottom) / 100
             End If
 
             ' CInt uses banker's rounding, so 9.5 maps to 10 and 8.5 maps to 8. Any other size
