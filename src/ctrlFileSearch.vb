@@ -1143,9 +1143,9 @@ Friend Class ctrlFileSearch
 
             For K = 1 To fileObj.Tables.Count
                 ' Tables become space-separated text so their cell contents split into words like
-                ' the rest of the body. The document is closed below without saving, so the file
-                ' keeps its tables.
-                fileObj.Tables(K).ConvertToText(" ", True)
+                ' the rest of the body; each conversion takes its table out of Tables, so Tables(1)
+                ' is always the next. The document is closed below unsaved, keeping the file's tables.
+                fileObj.Tables(1).ConvertToText(" ", True)
             Next K
 
             allText = CStr(fileObj.Content.Text)

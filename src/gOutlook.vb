@@ -601,9 +601,9 @@ Friend NotInheritable Class gOutlook
 
                             If foundThisItem Then
                                 Dim dRow As DataRow = resultsTbl.NewRow
-                                mailItemAccount = ""
-                                ' Search rows get an empty Email_Account and a "Folder: " prefix
-                                ' on Folder_Name, so UpdateMessagesAsJunk skips them.
+                                ' Email_Account is the store's name, as for Selected Messages;
+                                ' Folder_Name gets a "Folder: " prefix.
+                                mailItemAccount = CStr(mailFolder.FullFolderPath).TrimStart("\").Split("\")(0)
                                 mailItemAccountName = mailFolder.name
                                 ' Cleanup is deferred until after the text test, so the search
                                 ' runs on the raw body plus the header block AddMailItemRowData
@@ -1849,8 +1849,7 @@ Friend NotInheritable Class gOutlook
                         outlookKeyID = thisTbl.Rows(rowIdx)("Outlook_KeyID").ToString
                         outlookFromAddr = thisTbl.Rows(rowIdx)("Sender_Email_Address").ToString
 
-                        ' Rows need both an Outlook key and an account. Search results carry no
-                        ' account, so they are skipped.
+                        ' Rows need both an Outlook key and an account.
                         If outlookKeyID.Length > 0 And accountForFolderToMove.Length > 0 Then
                             ' Get the current email object
                             foundInboxFolder = outlookNameSpace.GetItemFromID(outlookKeyID)

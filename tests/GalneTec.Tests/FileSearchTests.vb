@@ -1,3 +1,5 @@
+Imports W = DocumentFormat.OpenXml.Wordprocessing
+
 ''' <summary>Search Files (ctrlFileSearch) on text files: Start, Clear, Copy, Save, Print, the grid's menu, settings, colour.</summary>
 Public Class FileSearchTests
 
@@ -14,6 +16,21 @@ Public Class FileSearchTests
             Assert.Equal("Count = 2", UI.Run(Function() fs.lblCount.Text))
 
             Assert.Equal({"one.txt|quick brown fox jumps over"}, FileSearchHelpers.Search(fs, folder, "fox", 2, False))
+        Finally
+            UI.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SearchFindsAWordInEachOfTwoTablesOfADocxWithItsOwnText()
+        Dim folder = UI.NewFolder()
+        Dim table = Function(a As String, b As String) New W.Table(New W.TableRow(New W.TableCell(New W.Paragraph(New W.Run(New W.Text(a)))), New W.TableCell(New W.Paragraph(New W.Run(New W.Text(b))))))
+        Using doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Create(IO.Path.Combine(folder, "seas.docx"), DocumentFormat.OpenXml.WordprocessingDocumentType.Document)
+            doc.AddMainDocumentPart().Document = New W.Document(New W.Body(table("one", "a narwhal dives deep"), New W.Paragraph(), table("two", "narwhal swims here")))
+        End Using
+        Try
+            Dim fs = FileSearchHelpers.Open()
+            Assert.Equal({"seas.docx|a narwhal dives", "seas.docx|two narwhal swims"}, FileSearchHelpers.Search(fs, folder, "narwhal", 1, True, "Word Documents (.doc, .docx)"))
         Finally
             UI.CloseMain()
         End Try
@@ -182,11 +199,11 @@ Friend Module FileSearchHelpers
         Next
     End Sub
 
-    ''' <summary>Searches the text files of the folder; returns "file name|words around the match" per row.</summary>
-    Friend Function Search(fs As ctrlFileSearch, folder As String, word As String, words As Integer, subFolders As Boolean) As List(Of String)
+    ''' <summary>Searches the text files (or files of the type) of the folder; returns "file name|words around the match" per row.</summary>
+    Friend Function Search(fs As ctrlFileSearch, folder As String, word As String, words As Integer, subFolders As Boolean, Optional type As String = "Text (.txt)") As List(Of String)
         UI.Run(Sub()
                    fs.txtTopFolder.Text = folder
-                   CheckOnly(fs, "Text (.txt)")
+                   CheckOnly(fs, type)
                    fs.txtNum.Text = words.ToString
                    fs.chkSubFolders.Checked = subFolders
                End Sub)

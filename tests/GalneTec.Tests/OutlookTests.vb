@@ -95,6 +95,22 @@ Public Class OutlookTests
     End Sub
 
     <Fact>
+    Public Sub JunkMovesASearchResultToItsStoresJunkFolderAndItsSenderIntoTheRule()
+        Dim mail = OutlookHelpers.MakeMail()
+        UI.AnswerDialogs(UI.Type("noon"), OutlookHelpers.Pick(mail("work")), UI.Press("Yes"), UI.Press("OK"))
+        UI.Run(Sub()
+                   Dim panel = OutlookHelpers.OpenOutlookPanel()
+                   panel.btnStart.PerformClick()
+                   panel.btnJunk.PerformClick()
+               End Sub)
+
+        Dim store As String = Path.Combine(OutlookHelpers.MailRoot(), mail("work"))
+        Assert.Equal(0, UI.PendingAnswers())
+        Assert.True(File.Exists(Path.Combine(store, "Junk Email", "lunch.txt")))
+        Assert.Equal({"old@junk.example", "carol@test.example"}, File.ReadAllLines(Path.Combine(store, "Junk E-Mail.rule")))
+    End Sub
+
+    <Fact>
     Public Sub MailboxEmailMakesOneMailWithBothFilesAttached()
         Dim files = {Path.GetTempFileName(), Path.GetTempFileName()}
         UI.AnswerDialogs(UI.Press("No"))
