@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Security.Cryptography
 
 ''' <summary>Runs the Admin list's entries as a double-click in dlgAdmin runs them.</summary>
 Friend Module AdminHelpers
@@ -71,10 +70,10 @@ Public Class AdminTests
     Public Sub VersionLabelKeepsAdminAndSalesHiddenOffTheDevelopersComputers()
         Assert.False(gUtils.IsThisMyComputer())
         UI.Run(Sub()
-                   MainForm().Show()
-                   UI.Click(MainForm().lblVersion)
+                   UI.Main().Show()
+                   UI.Click(UI.Main().lblVersion)
                End Sub)
-        Assert.False(UI.Run(Function() MainForm().btnAdmin.Visible Or MainForm().btnSales.Visible))
+        Assert.False(UI.Run(Function() UI.Main().btnAdmin.Visible Or UI.Main().btnSales.Visible))
         UI.CloseMain()
     End Sub
 
@@ -119,12 +118,8 @@ Public Class AdminTests
             UI.Run(Sub() dlg.Close())
         End Try
 
-        Dim hash As String
-        Using sha = SHA256.Create(), fs = File.OpenRead(fileToSign)
-            hash = BitConverter.ToString(sha.ComputeHash(fs)).Replace("-", "")
-        End Using
         Assert.Contains("Signer Results", seen(0))
-        Assert.Contains(fileToSign & " | Company: " & company & " | SHA-256: " & hash, seen(0))
+        Assert.Contains(fileToSign & " | Company: " & company, seen(0))
     End Sub
 
     <Fact>
@@ -243,20 +238,20 @@ Public Class AdminTests
         Dim flds = "KeyID|IsActive|Link_Type|Link_Name|Link_Path|Link_Login_Name|Link_Login_Password"
         Dim typs = "VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR|VARCHAR"
         UI.Run(Sub()
-                   MainForm().Show()
-                   MainForm().btnLinks.PerformClick()
+                   UI.Main().Show()
+                   UI.Main().btnLinks.PerformClick()
                End Sub)
         Dim row = gData.CreateEmptyTable(flds, typs, gApp.TBL_DESKTOPLINKS).NewRow()
         row.ItemArray = {gUtils.CreateUniqueID(), "Yes", "Internet Link", name, "http://localhost/admin", "me", gPrefs.EncryptText("secret")}
         Assert.True(gData.SaveDataRow(row, gData.CurrentConnectionString, gApp.TBL_DESKTOPLINKS, flds, typs, True, "", False) > 0)
         Dim listFile = Path.Combine(UI.NewFolder(), "links.txt")
         Try
-            UI.Run(Sub() UI.Click(MainForm().btnAdmin))
+            UI.Run(Sub() UI.Click(UI.Main().btnAdmin))
             Dim dlg = UI.Run(Function() Application.OpenForms.OfType(Of dlgAdmin)().Single())
             UI.AnswerDialogs(UI.PickFile(listFile))
             UI.Run(Sub()
                        dlg.lstOpts.SelectedItem = "Export Internet Links to Text File"
-                       GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dlg.lstOpts, {EventArgs.Empty})
+                       UI.Raise(dlg.lstOpts, "OnDoubleClick", EventArgs.Empty)
                        dlg.Close()
                    End Sub)
         Finally

@@ -16,7 +16,7 @@ Public Class BackupTests
         MiscHelpers.Write(IO.Path.Combine(src, "f.txt"), "f src", old)
         MiscHelpers.Write(IO.Path.Combine(dst, "f.txt"), "f dst", old)
         Try
-            Dim bk = BackupHelpers.NewProject("Backup " & ExcelHelpers.Tag())
+            Dim bk = BackupHelpers.NewProject("Backup " & UI.Tag())
             BackupHelpers.AddLine(bk, src, dst)
             UI.Run(Sub()
                        bk.Source_to_Target.Checked = True
@@ -37,7 +37,7 @@ Public Class BackupTests
             Assert.Equal("f dst", IO.File.ReadAllText(IO.Path.Combine(dst, "f.txt")))
             BackupHelpers.DeleteProject(bk)
         Finally
-            BackupHelpers.BackupCloseMain()
+            UI.CloseMain(UI.Press("OK"))
         End Try
     End Sub
 
@@ -49,7 +49,7 @@ Public Class BackupTests
         MiscHelpers.Write(IO.Path.Combine(src, "c.txt"), "c new", Now.AddDays(-1))
         MiscHelpers.Write(IO.Path.Combine(dst, "c.txt"), "c old", Now.AddDays(-2))
         Try
-            Dim bk = BackupHelpers.NewProject("Backup " & ExcelHelpers.Tag())
+            Dim bk = BackupHelpers.NewProject("Backup " & UI.Tag())
             BackupHelpers.AddLine(bk, src, dst)
             UI.Run(Sub()
                        bk.Source_to_Target.Checked = True
@@ -63,13 +63,13 @@ Public Class BackupTests
             Assert.Equal("c new", IO.File.ReadAllText(IO.Path.Combine(dst, "c.txt")))
             BackupHelpers.DeleteProject(bk)
         Finally
-            BackupHelpers.BackupCloseMain()
+            UI.CloseMain(UI.Press("OK"))
         End Try
     End Sub
 
     <Fact>
     Public Sub ProjectsAreMadeSavedCopiedRenamedAndDeletedAndTheLastOneComesBack()
-        Dim first = "Proj " & ExcelHelpers.Tag(), copied = first & " copy", renamed = first & " renamed"
+        Dim first = "Proj " & UI.Tag(), copied = first & " copy", renamed = first & " renamed"
         Dim src = UI.NewFolder(), dst = UI.NewFolder()
         Try
             Dim bk = BackupHelpers.NewProject(first)
@@ -86,9 +86,9 @@ Public Class BackupTests
             UI.AnswerDialogs(UI.Type(renamed))
             UI.Run(Sub() bk.btnRename.PerformClick())
             Assert.Equal(0, UI.PendingAnswers())
-            BackupHelpers.BackupCloseMain()
+            UI.CloseMain(UI.Press("OK"))
 
-            bk = ExcelHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+            bk = UI.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             Dim names = Function() UI.Run(Function() bk.Project_Name.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList())
             Assert.Contains(first, names())
             Assert.Contains(renamed, names())
@@ -103,13 +103,13 @@ Public Class BackupTests
             Assert.DoesNotContain(renamed, names())
             UI.Run(Sub()
                        bk.Project_Name.Text = first
-                       MiscHelpers.Raise(bk.Project_Name, "OnDropDownClosed", EventArgs.Empty)
+                       UI.Raise(bk.Project_Name, "OnDropDownClosed", EventArgs.Empty)
                    End Sub)
             Assert.Equal(1, UI.Run(Function() bk.lstSync.Items.Count))
             BackupHelpers.DeleteProject(bk)
             Assert.DoesNotContain(first, names())
         Finally
-            BackupHelpers.BackupCloseMain()
+            UI.CloseMain(UI.Press("OK"))
         End Try
     End Sub
 
@@ -118,7 +118,7 @@ Public Class BackupTests
         Dim s1 = UI.NewFolder(), d1 = UI.NewFolder()
         Dim s2 = UI.NewFolder(), d2 = UI.NewFolder(), d3 = UI.NewFolder()
         Try
-            Dim bk = BackupHelpers.NewProject("Lines " & ExcelHelpers.Tag())
+            Dim bk = BackupHelpers.NewProject("Lines " & UI.Tag())
             BackupHelpers.AddLine(bk, s1, d1)
             BackupHelpers.AddLine(bk, s2, d2)
             Dim sources = Function() UI.Run(Function() bk.lstSync.Items.Cast(Of Object).Select(Function(i) i.ToString.Split({"<<-->>"}, StringSplitOptions.None)(0).Trim).ToList())
@@ -136,7 +136,7 @@ Public Class BackupTests
                                  d.txtFolder2.Text = d3
                                  d.btnOK.PerformClick()
                              End Sub)
-            UI.Run(Sub() MiscHelpers.Raise(bk.lstSync, "OnDoubleClick", EventArgs.Empty))
+            UI.Run(Sub() UI.Raise(bk.lstSync, "OnDoubleClick", EventArgs.Empty))
             Assert.Equal(s1 & "\|" & d1 & "\", shown)
             Assert.EndsWith(d3 & "\", UI.Run(Function() bk.lstSync.Items(0).ToString))
 
@@ -156,7 +156,7 @@ Public Class BackupTests
             Assert.Equal(0, UI.PendingAnswers())
             BackupHelpers.DeleteProject(bk)
         Finally
-            BackupHelpers.BackupCloseMain()
+            UI.CloseMain(UI.Press("OK"))
         End Try
     End Sub
 
@@ -164,7 +164,7 @@ Public Class BackupTests
     Public Sub PrintListPrintsTheFolderLines()
         Dim src = UI.NewFolder(), dst = UI.NewFolder()
         Try
-            Dim bk = BackupHelpers.NewProject("Print " & ExcelHelpers.Tag())
+            Dim bk = BackupHelpers.NewProject("Print " & UI.Tag())
             BackupHelpers.AddLine(bk, src, dst)
 
             Dim printed = MiscHelpers.Printed(Sub() bk.btnPrint.PerformClick())
@@ -174,7 +174,7 @@ Public Class BackupTests
             Assert.Contains(dst & "\", printed)
             BackupHelpers.DeleteProject(bk)
         Finally
-            BackupHelpers.BackupCloseMain()
+            UI.CloseMain(UI.Press("OK"))
         End Try
     End Sub
 
@@ -208,16 +208,16 @@ Public Class BackupTests
     <Fact>
     Public Sub ColourButtonTurnsTheCustomColourOffAndItStaysOffAfterARestart()
         Try
-            Dim bk = ExcelHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+            Dim bk = UI.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             UI.Run(Sub() bk.btnColor.PerformClick())
-            BackupHelpers.BackupCloseMain()
+            UI.CloseMain(UI.Press("OK"))
             Assert.Equal("0", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
-            bk = ExcelHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+            bk = UI.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
             UI.Run(Sub() bk.btnColor.PerformClick())
-            BackupHelpers.BackupCloseMain()
+            UI.CloseMain(UI.Press("OK"))
             Assert.Equal("1", gPrefs.ReadSetting("Backup-Sync", "BackgroundColor", False))
         Finally
-            BackupHelpers.BackupCloseMain()
+            UI.CloseMain(UI.Press("OK"))
         End Try
     End Sub
 
@@ -228,7 +228,7 @@ Friend Module BackupHelpers
 
     ''' <summary>Opens Backup &amp; Sync and presses New with this project name.</summary>
     Friend Function NewProject(name As String) As ctrlBackup
-        Dim bk = ExcelHelpers.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
+        Dim bk = UI.OpenPanel(Of ctrlBackup)("btnBackup", "pnlBackup")
         UI.AnswerDialogs(UI.Type(name))
         UI.Run(Sub() bk.btnNew.PerformClick())
         Assert.Equal(name, UI.Run(Function() bk.Project_Name.Text))
@@ -251,22 +251,8 @@ Friend Module BackupHelpers
     Friend Sub SelectLine(bk As ctrlBackup, index As Integer)
         UI.Run(Sub()
                    bk.lstSync.SelectedIndex = index
-                   MiscHelpers.Raise(bk.lstSync, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                   UI.Raise(bk.lstSync, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                End Sub)
-    End Sub
-
-    ''' <summary>
-    ''' UI.CloseMain for these tests: when a failed check has left a project unsaved, fMain asks
-    ''' "Close Without Saving?"; that is answered OK so the close does not wait on it.
-    ''' </summary>
-    Friend Sub BackupCloseMain()
-        UI.ClearAnswers()
-        UI.AnswerDialogs(UI.Press("OK"))
-        UI.Run(Sub()
-                   ExcelHelpers.Main().btnUtilities.PerformClick()
-                   ExcelHelpers.Main().Close()
-               End Sub)
-        UI.ClearAnswers()
     End Sub
 
     ''' <summary>Saves, then deletes the shown project (answering Yes).</summary>
@@ -279,7 +265,7 @@ Friend Module BackupHelpers
 
 End Module
 
-''' <summary>Opening panels as fMain does, answering message boxes, files with given dates, printed text.</summary>
+''' <summary>Answering message boxes, files with given dates, printed text.</summary>
 Friend Module MiscHelpers
 
     Friend Sub Write(file As String, text As String, Optional time As Date = Nothing)
@@ -310,11 +296,6 @@ Friend Module MiscHelpers
                    f.BeginInvoke(New Action(Sub() UI.Press("Save")(f)))
                End Sub
     End Function
-
-    ''' <summary>Raises a control's event as the user's action does (OnDoubleClick, OnMouseUp...).</summary>
-    Friend Sub Raise(c As Control, method As String, e As EventArgs)
-        c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, {e})
-    End Sub
 
     ''' <summary>
     ''' Runs the work, which prints through gPrintText, and returns the text of the print preview

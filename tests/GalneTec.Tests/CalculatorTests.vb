@@ -211,7 +211,7 @@ Public Class CalculatorTests
                        calc.btnDown.PerformClick()
                        calc.btnDown.PerformClick()
                        calc.btnUp.PerformClick()
-                       MiscHelpers.Raise(calc.lstFiles, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                       UI.Raise(calc.lstFiles, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                    End Sub)
             Assert.Equal("b.pdf|a.pdf|c.pdf", items())
 
@@ -226,7 +226,7 @@ Public Class CalculatorTests
 
             UI.Run(Sub()
                        calc.lstFiles.SelectedIndex = 0
-                       MiscHelpers.Raise(calc.lstFiles, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                       UI.Raise(calc.lstFiles, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                        calc.btnRemove.PerformClick()
                    End Sub)
             Assert.Equal("a.pdf|c.pdf", items())
@@ -264,7 +264,7 @@ End Class
 Friend Module CalculatorHelpers
 
     Friend Function Open() As ctrlCalculators
-        Return ExcelHelpers.OpenPanel(Of ctrlCalculators)("btnCalculators", "pnlCalculators")
+        Return UI.OpenPanel(Of ctrlCalculators)("btnCalculators", "pnlCalculators")
     End Function
 
     ''' <summary>Chooses the type, from and to units and the number, presses Convert; returns the result.</summary>

@@ -5,11 +5,11 @@ Public Class ExcelTests
 
     <Fact>
     Public Sub AddressBookImportAddsThePeopleOfTheImportThisSheetAndSkipsListedOnes()
-        Dim tag = ExcelHelpers.Tag()
+        Dim tag = UI.Tag()
         Dim book = ExcelHelpers.MakeWorkbook("ImportThis", {"Contact Category", "First Name", "Last_Name"},
             {"Friends", "Ann", "Imp" & tag}, {"Friends", "Ben", "Imp" & tag}, {"Work", "Cy", "Imp" & tag})
         Try
-            Dim form = ExcelHelpers.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
+            Dim form = UI.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
             Assert.Equal("3 records have been imported.", ExcelHelpers.Import(form.miImport, book))
             Dim listed = UI.Run(Function() form.lstRecords.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList())
             Assert.Contains("Imp" & tag & ", Ben", listed)
@@ -21,11 +21,11 @@ Public Class ExcelTests
 
     <Fact>
     Public Sub AddressBookExportWritesTheListedRecordsToAWorkbook()
-        Dim tag = ExcelHelpers.Tag()
+        Dim tag = UI.Tag()
         Dim book = ExcelHelpers.MakeWorkbook("ImportThis", {"Contact_Category", "First_Name", "Last_Name"},
             {"Friends", "Dee", "Exp" & tag})
         Try
-            Dim form = ExcelHelpers.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
+            Dim form = UI.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
             ExcelHelpers.Import(form.miImport, book)
             Dim afterExport As String = Nothing
             UI.AnswerDialogs(UI.Press("Yes"), Sub(f)
@@ -46,11 +46,11 @@ Public Class ExcelTests
 
     <Fact>
     Public Sub NotesImportAddsTheSheetsNotesAndExportWritesThem()
-        Dim tag = ExcelHelpers.Tag()
+        Dim tag = UI.Tag()
         Dim book = ExcelHelpers.MakeWorkbook("ImportThis", {"Note Name", "Note_Date", "Note_Memo"},
             {"Note1 " & tag, "3/4/2025", "first"}, {"Note2 " & tag, "3/5/2025", "second"})
         Try
-            Dim notes = ExcelHelpers.OpenPanel(Of ctrlNotes)("btnNotes", "pnlNotes")
+            Dim notes = UI.OpenPanel(Of ctrlNotes)("btnNotes", "pnlNotes")
             Assert.Equal("2 records have been imported.", ExcelHelpers.Import(notes.miImport, book))
             Assert.Equal("0 records have been imported.", ExcelHelpers.Import(notes.miImport, book))
 
@@ -66,11 +66,11 @@ Public Class ExcelTests
 
     <Fact>
     Public Sub WorksheetCopyDataToExcelWritesTheGridsRows()
-        Dim tag = ExcelHelpers.Tag()
+        Dim tag = UI.Tag()
         Dim book = ExcelHelpers.MakeWorkbook("ImportThis", {"Contact_Category", "First_Name", "Last_Name"},
             {"Friends", "Wes", "Wks" & tag})
         Try
-            Dim form = ExcelHelpers.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
+            Dim form = UI.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
             ExcelHelpers.Import(form.miImport, book)
             UI.Run(Sub() form.btnWorksheet.PerformClick())
             UI.Run(Sub()
@@ -87,13 +87,13 @@ Public Class ExcelTests
 
     <Fact>
     Public Sub FilesReportListsTheFolderFilesInAWorkbook()
-        Dim folder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "files" & ExcelHelpers.Tag())
+        Dim folder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "files" & UI.Tag())
         IO.Directory.CreateDirectory(IO.Path.Combine(folder, "sub"))
         IO.File.WriteAllText(IO.Path.Combine(folder, "a.txt"), "12345")
         IO.File.WriteAllText(IO.Path.Combine(folder, "sub", "b.txt"), "x")
         Environment.SetEnvironmentVariable("lastpath", folder)
         Try
-            Dim utils = ExcelHelpers.OpenPanel(Of ctrlUtilities)("btnUtilities", "pnlUtilities")
+            Dim utils = UI.OpenPanel(Of ctrlUtilities)("btnUtilities", "pnlUtilities")
             UI.AnswerDialogs(UI.Press("Yes"), UI.Press("OK"))
             UI.Run(Sub() utils.btnReportFiles.PerformClick())
 
@@ -109,12 +109,12 @@ Public Class ExcelTests
 
     <Fact>
     Public Sub FileSearchFindsAWordInAWorkbookCellAndShowsTheRowsText()
-        Dim folder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "search" & ExcelHelpers.Tag())
+        Dim folder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "search" & UI.Tag())
         IO.Directory.CreateDirectory(folder)
         Dim book = ExcelHelpers.MakeWorkbook("Prices", {"Fruit", "Price"}, {"Apple", "5"}, {"Quince jelly", "7"})
         IO.File.Move(book, IO.Path.Combine(folder, "fruit.xlsx"))
         Try
-            Dim search = ExcelHelpers.OpenPanel(Of ctrlFileSearch)("btnFileSearch", "pnlFileSearch")
+            Dim search = UI.OpenPanel(Of ctrlFileSearch)("btnFileSearch", "pnlFileSearch")
             UI.Run(Sub()
                        search.txtTopFolder.Text = folder
                        For i = 0 To search.lstTypes.Items.Count - 1
@@ -132,15 +132,15 @@ Public Class ExcelTests
 
     <Fact>
     Public Sub ExcelSwitchedOffInUtilitiesDisablesImport()
+        Dim utils = UI.OpenPanel(Of ctrlUtilities)("btnUtilities", "pnlUtilities")
         Try
-            Dim utils = ExcelHelpers.OpenPanel(Of ctrlUtilities)("btnUtilities", "pnlUtilities")
             Assert.True(UI.Run(Function() utils.chkExcel.Enabled AndAlso utils.chkExcel.Checked))
             UI.Run(Sub() utils.chkExcel.Checked = False)
-            Dim form = ExcelHelpers.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
+            Dim form = UI.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
             Assert.False(UI.Run(Function() form.btnImport.Enabled))
             Assert.Contains("ExcelOn=0", IO.File.ReadAllText(gPrefs.PrefsFilePath))
         Finally
-            UI.Run(Sub() ExcelHelpers.Panel(Of ctrlUtilities)("pnlUtilities").chkExcel.Checked = True)
+            UI.Run(Sub() utils.chkExcel.Checked = True)
             UI.CloseMain()
         End Try
         Assert.True(gApp.AppExcelActive)
@@ -148,30 +148,8 @@ Public Class ExcelTests
 
 End Class
 
-''' <summary>Opening panels as fMain does, answering the Import dialogs, and reading workbooks back.</summary>
+''' <summary>Answering the Import dialogs, and making and reading workbooks.</summary>
 Friend Module ExcelHelpers
-
-    Friend Function Tag() As String
-        Return Guid.NewGuid().ToString("N").Substring(0, 6)
-    End Function
-
-    Friend Function Main() As fMain
-        Return Global.GalneTec.My.MyProject.Forms.fMain
-    End Function
-
-    ''' <summary>Shows fMain and presses its side-bar button; returns the control the panel holds.</summary>
-    Friend Function OpenPanel(Of T As Control)(button As String, panelName As String) As T
-        Return UI.Run(Function()
-                          Main().Show()
-                          DirectCast(Main().Controls.Find(button, True).First(), Button).PerformClick()
-                          Application.DoEvents()
-                          Return Panel(Of T)(panelName)
-                      End Function)
-    End Function
-
-    Friend Function Panel(Of T As Control)(panelName As String) As T
-        Return Main().Controls.Find(panelName, True).First().Controls.OfType(Of T)().Last()
-    End Function
 
     ''' <summary>Presses Import from Excel: Yes, chooses the workbook in the open dialog, returns the closing message.</summary>
     Friend Function Import(menuItem As ToolStripMenuItem, book As String) As String

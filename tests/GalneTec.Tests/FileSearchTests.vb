@@ -180,7 +180,7 @@ Friend Module FileSearchHelpers
 
     ''' <summary>Opens Search Files from its side-bar button (enabled while Word or Excel is on).</summary>
     Friend Function Open() As ctrlFileSearch
-        Return ExcelHelpers.OpenPanel(Of ctrlFileSearch)("btnFileSearch", "pnlFileSearch")
+        Return UI.OpenPanel(Of ctrlFileSearch)("btnFileSearch", "pnlFileSearch")
     End Function
 
     ''' <summary>one.txt and sub/two.txt hold "fox", three.txt does not, and four.csv (not searched) does.</summary>

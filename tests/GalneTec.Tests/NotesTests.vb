@@ -3,7 +3,7 @@ Public Class NotesTests
 
     <Fact>
     Public Sub NewNoteTwiceWithTheSameNameGetsTheNextCopyNumber()
-        Dim name = UniqueNoteName("Twin")
+        Dim name = "Twin " & UI.Tag()
         Try
             Dim notes = OpenNotes()
             Dim before = UI.Run(Function() notes.pnlNotes.Controls.Count)
@@ -17,7 +17,7 @@ Public Class NotesTests
             Assert.Equal("1", StoredNote(second)("CopyNo"))
             Assert.Matches("^[^|]+\|9\|0$", StoredNote(first)("Note_Font"))
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -25,21 +25,21 @@ Public Class NotesTests
     Public Sub TypingInACardAndPressingEnterSavesIt()
         Try
             Dim notes = OpenNotes()
-            Dim card = NewNote(notes, UniqueNoteName("Typed"))
+            Dim card = NewNote(notes, "Typed " & UI.Tag())
             UI.Run(Sub()
                        card.Note_Memo.Text = "milk and bread"
-                       RaiseOn(card.Note_Memo, "OnKeyUp", New KeyEventArgs(Keys.Enter))
+                       UI.Raise(card.Note_Memo, "OnKeyUp", New KeyEventArgs(Keys.Enter))
                    End Sub)
 
             Assert.Equal("milk and bread", StoredNote(card)("Note_Memo"))
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub DeleteAnsweredYesRemovesTheNote()
-        Dim name = UniqueNoteName("Doomed")
+        Dim name = "Doomed " & UI.Tag()
         Try
             Dim notes = OpenNotes()
             Dim card = NewNote(notes, name)
@@ -49,18 +49,18 @@ Public Class NotesTests
             Assert.Empty(UI.Run(Function() NoteCards(notes, name)))
             Assert.Null(StoredNote(card))
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub AFontChosenIsSavedAsNameSizeStyleAndShownAfterReload()
-        Dim name = UniqueNoteName("Fonted")
+        Dim name = "Fonted " & UI.Tag()
         Try
             Dim notes = OpenNotes()
             Dim card = NewNote(notes, name)
             UI.AnswerDialogs(ChooseNoteFont("Bold", "14"))
-            UI.Run(Sub() RaiseOn(card.btnFont, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
+            UI.Run(Sub() UI.Raise(card.btnFont, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
 
             Dim stored As String = StoredNote(card)("Note_Font")
             Assert.Matches("^[^|]+\|14\|1$", stored)
@@ -69,7 +69,7 @@ Public Class NotesTests
             Assert.Equal(14.0F, shown.Size)
             Assert.True(shown.Bold)
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -77,18 +77,18 @@ Public Class NotesTests
     Public Sub CancellingTheFontDialogKeepsTheCardsNameBoxAndItStillSaves()
         Try
             Dim notes = OpenNotes()
-            Dim card = NewNote(notes, UniqueNoteName("Cancelled"))
+            Dim card = NewNote(notes, "Cancelled " & UI.Tag())
             UI.AnswerDialogs(UI.Press("Cancel"))
-            UI.Run(Sub() RaiseOn(card.btnFont, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
+            UI.Run(Sub() UI.Raise(card.btnFont, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
 
-            Dim newName = UniqueNoteName("Renamed")
+            Dim newName = "Renamed " & UI.Tag()
             UI.Run(Sub()
                        card.Note_Name.Text = newName
-                       RaiseOn(card.Note_Name, "OnKeyUp", New KeyEventArgs(Keys.Enter))
+                       UI.Raise(card.Note_Name, "OnKeyUp", New KeyEventArgs(Keys.Enter))
                    End Sub)
             Assert.Equal(newName, StoredNote(card)("Note_Name"))
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -96,21 +96,21 @@ Public Class NotesTests
     Public Sub AColourChosenIsSavedAndShown()
         Try
             Dim notes = OpenNotes()
-            Dim card = NewNote(notes, UniqueNoteName("Coloured"))
+            Dim card = NewNote(notes, "Coloured " & UI.Tag())
             Dim chosen As Color
             UI.AnswerDialogs(Sub(f)
                                  UI.Click(UI.FindControls(Of Control)(f).Last(Function(c) c.GetType().Name = "SmallColorControl"))
                                  chosen = f.Controls.OfType(Of Panel)().Single(Function(p) p.GetType() Is GetType(Panel)).BackColor
                                  UI.Press("OK")(f)
                              End Sub)
-            UI.Run(Sub() RaiseOn(card.btnColor, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
+            UI.Run(Sub() UI.Raise(card.btnColor, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
 
             Dim argb = chosen.ToArgb
             Assert.NotEqual(Color.LightYellow.ToArgb, argb)
             Assert.Equal(argb.ToString, StoredNote(card)("Note_Backcolor"))
             Assert.Equal(argb, UI.Run(Function() card.Note_Memo.BackColor.ToArgb))
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -119,12 +119,12 @@ Public Class NotesTests
         Dim fontInfo = gPrefs.ReadSetting(gApp.TBL_NOTES, "NoteFontInfo", False)
         Try
             Dim notes = OpenNotes()
-            Dim card = NewNote(notes, UniqueNoteName("Default"))
-            NewNote(notes, UniqueNoteName("Plain"))
+            Dim card = NewNote(notes, "Default " & UI.Tag())
+            NewNote(notes, "Plain " & UI.Tag())
             UI.AnswerDialogs(ChooseNoteFont("Italic", "11"))
-            UI.Run(Sub() RaiseOn(card.btnFont, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
+            UI.Run(Sub() UI.Raise(card.btnFont, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
             UI.Run(Sub()
-                       RaiseOn(card.btnFont, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0))
+                       UI.Raise(card.btnFont, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0))
                        card.miDefault.PerformClick()
                        card.mnuDefs.Close()
                    End Sub)
@@ -132,37 +132,37 @@ Public Class NotesTests
             Assert.Equal(chosen, gPrefs.ReadSetting(gApp.TBL_NOTES, "NoteFontInfo", False))
 
             UI.Run(Sub() notes.btnReload.PerformClick())
-            Assert.Equal(chosen, StoredNote(NewNote(notes, UniqueNoteName("Later")))("Note_Font"))
-            CloseNotes()
+            Assert.Equal(chosen, StoredNote(NewNote(notes, "Later " & UI.Tag()))("Note_Font"))
+            UI.CloseMain()
             Assert.Equal(chosen, gPrefs.ReadSetting(gApp.TBL_NOTES, "NoteFontInfo", False))
         Finally
-            CloseNotes()
+            UI.CloseMain()
             gPrefs.SaveSetting(gApp.TBL_NOTES, "NoteFontInfo", fontInfo, False)
         End Try
     End Sub
 
     <Fact>
     Public Sub DraggingTheSizeButtonSavesTheNewHeight()
-        Dim name = UniqueNoteName("Tall")
+        Dim name = "Tall " & UI.Tag()
         Try
             Dim notes = OpenNotes()
             Dim card = NewNote(notes, name)
             UI.Run(Sub()
-                       RaiseOn(card.btnSize, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 10, 0))
-                       RaiseOn(card.btnSize, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 5, 60, 0))
-                       RaiseOn(card.btnSize, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 60, 0))
+                       UI.Raise(card.btnSize, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 10, 0))
+                       UI.Raise(card.btnSize, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 5, 60, 0))
+                       UI.Raise(card.btnSize, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 60, 0))
                    End Sub)
 
             Assert.Equal("222", StoredNote(card)("Note_Height"))
             Assert.Equal(222, UI.Run(Function() NoteCards(notes, name).Single().Height))
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub ResetNoteHeightSetsEveryNoteBackToTheDefault()
-        Dim name = UniqueNoteName("Reset")
+        Dim name = "Reset " & UI.Tag()
         Try
             Dim notes = OpenNotes()
             Dim card = NewNote(notes, name)
@@ -177,13 +177,13 @@ Public Class NotesTests
             Assert.Equal("172", StoredNote(card)("Note_Height"))
             Assert.Equal(172, UI.Run(Function() NoteCards(notes, name).Single().Height))
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub ColumnsOneToFiveSplitThePanelWidth()
-        Dim name = UniqueNoteName("Wide")
+        Dim name = "Wide " & UI.Tag()
         Try
             Dim notes = OpenNotes()
             NewNote(notes, name)
@@ -197,13 +197,13 @@ Public Class NotesTests
         Finally
             Dim reopened = OpenNotes()
             UI.Run(Sub() reopened.cboColumns.Text = "3 Columns")
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub SortByNameOrdersTheCardsByName()
-        Dim tag = UniqueNoteName("Sorted")
+        Dim tag = "Sorted " & UI.Tag()
         Try
             Dim notes = OpenNotes()
             NewNote(notes, tag & " b")
@@ -217,7 +217,7 @@ Public Class NotesTests
         Finally
             Dim reopened = OpenNotes()
             UI.Run(Sub() reopened.cboSort.Text = "Date and Name")
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -226,25 +226,25 @@ Public Class NotesTests
         Try
             Dim notes = OpenNotes()
             UI.Run(Sub() notes.btnColor.PerformClick())
-            CloseNotes()
+            UI.CloseMain()
             Assert.Equal("0", gPrefs.ReadSetting(gApp.TBL_NOTES, "BackgroundColor", False))
 
             notes = OpenNotes()
             UI.Run(Sub() notes.btnColor.PerformClick())
-            CloseNotes()
+            UI.CloseMain()
             Assert.Equal("1", gPrefs.ReadSetting(gApp.TBL_NOTES, "BackgroundColor", False))
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub TextSearchShowsOnlyTheMatchWithAndWithoutASortAndReloadShowsAll()
-        Dim tag = UniqueNoteName("Found")
+        Dim tag = "Found " & UI.Tag()
         Try
             Dim notes = OpenNotes()
             NewNote(notes, tag)
-            NewNote(notes, UniqueNoteName("Other"))
+            NewNote(notes, "Other " & UI.Tag())
             For Each sort In {"<No Sort>", "Name"}
                 UI.Run(Sub() notes.cboSort.Text = sort)
                 UI.AnswerDialogs(UI.Type(tag))
@@ -257,13 +257,13 @@ Public Class NotesTests
         Finally
             Dim reopened = OpenNotes()
             UI.Run(Sub() reopened.cboSort.Text = "Date and Name")
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub CopyAllPutsTheNotesListingOnTheClipboard()
-        Dim name = UniqueNoteName("Copied")
+        Dim name = "Copied " & UI.Tag()
         Try
             Dim notes = OpenNotes()
             Dim card = NewNote(notes, name)
@@ -279,13 +279,13 @@ Public Class NotesTests
             Assert.StartsWith(StrDup(70, "-") & vbCrLf & "Desktop Notes" & vbCrLf, listing)
             Assert.Contains(name & " (" & Today.ToLongDateString & ")" & vbCrLf & StrDup(70, "-") & vbCrLf & "call the plumber", listing)
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
     <Fact>
     Public Sub AWorksheetEditIsSavedAndStillThereAfterReload()
-        Dim name = UniqueNoteName("Sheet")
+        Dim name = "Sheet " & UI.Tag()
         Try
             Dim notes = OpenNotes()
             Dim card = NewNote(notes, name)
@@ -307,7 +307,7 @@ Public Class NotesTests
             Assert.Equal("edited in the sheet", UI.Run(Function() NoteCards(notes, name).Single().Note_Memo.Text))
             Assert.Equal("edited in the sheet", StoredNote(card)("Note_Memo"))
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -315,14 +315,14 @@ Public Class NotesTests
     Public Sub ChoosingAnotherPanelSavesTheOpenNotes()
         Try
             Dim notes = OpenNotes()
-            Dim card = NewNote(notes, UniqueNoteName("Left"))
+            Dim card = NewNote(notes, "Left " & UI.Tag())
             UI.Run(Sub()
                        card.Note_Memo.Text = "saved on leaving"
-                       NotesMain().btnUtilities.PerformClick()
+                       UI.Main().btnUtilities.PerformClick()
                    End Sub)
             Assert.Equal("saved on leaving", StoredNote(card)("Note_Memo"))
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -330,14 +330,14 @@ Public Class NotesTests
     Public Sub ClosingTheProgramSavesTheOpenNotes()
         Try
             Dim notes = OpenNotes()
-            Dim card = NewNote(notes, UniqueNoteName("Closed"))
+            Dim card = NewNote(notes, "Closed " & UI.Tag())
             UI.Run(Sub()
                        card.Note_Memo.Text = "saved on closing"
-                       NotesMain().Close()
+                       UI.Main().Close()
                    End Sub)
             Assert.Equal("saved on closing", StoredNote(card)("Note_Memo"))
         Finally
-            CloseNotes()
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -346,43 +346,9 @@ End Class
 ''' <summary>Opens the notes panel as fMain does and reads what the panel saved.</summary>
 Friend Module NotesHelpers
 
-    Private ReadOnly _opened As New List(Of ctrlNotes)
-
-    Friend Function NotesMain() As fMain
-        Return Global.GalneTec.My.MyProject.Forms.fMain
-    End Function
-
     ''' <summary>Shows fMain and presses its Notes button; returns the panel's ctrlNotes.</summary>
     Friend Function OpenNotes() As ctrlNotes
-        Return UI.Run(Function()
-                          NotesMain().Show()
-                          NotesMain().btnNotes.PerformClick()
-                          Dim notes = NotesMain().pnlNotes.Controls.OfType(Of ctrlNotes)().First()
-                          If Not _opened.Contains(notes) Then _opened.Add(notes)
-                          Return notes
-                      End Function)
-    End Function
-
-    ''' <summary>Leaves for the Utilities panel and closes fMain, so the next start opens Utilities.</summary>
-    Friend Sub CloseNotes()
-        UI.ClearAnswers()
-        UI.Run(Sub()
-                   NotesMain().Show()
-                   _opened.AddRange(NotesMain().pnlNotes.Controls.OfType(Of ctrlNotes)().Except(_opened).ToList())
-                   NotesMain().btnUtilities.PerformClick()
-                   NotesMain().Close()
-                   ' fMain takes a closed panel out without disposing it; under Mono its finalizer
-                   ' then disposes the tool strip's combo boxes off the UI thread and the test run
-                   ' cannot unload. The panels the tests opened are disposed here instead.
-                   For Each closed In _opened.Where(Function(n) n.Parent Is Nothing).ToList()
-                       closed.Dispose()
-                       _opened.Remove(closed)
-                   Next
-               End Sub)
-    End Sub
-
-    Friend Function UniqueNoteName(prefix As String) As String
-        Return prefix & " " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Return UI.OpenPanel(Of ctrlNotes)("btnNotes", "pnlNotes")
     End Function
 
     ''' <summary>Presses New Note, types the name in its input box and returns the new card.</summary>
@@ -404,11 +370,6 @@ Friend Module NotesHelpers
         Dim tbl = gData.ReadDataTable(gData.CurrentConnectionString, gApp.TBL_NOTES, "", "", False, "KeyID = '" & key & "'")
         Return tbl.Rows.Cast(Of DataRow)().SingleOrDefault()
     End Function
-
-    ''' <summary>Raises a control's protected On... event method, as a user's mouse or key does.</summary>
-    Friend Sub RaiseOn(c As Control, method As String, e As EventArgs)
-        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(c, {e})
-    End Sub
 
     ''' <summary>Answers Mono's font dialog: picks the style and size in its lists and presses OK.</summary>
     Friend Function ChooseNoteFont(style As String, size As String) As Action(Of Form)

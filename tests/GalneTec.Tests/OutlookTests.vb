@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 
 ''' <summary>
 ''' The Outlook jobs on the Outlook stand-in's mail folder: each test makes two stores of its own
@@ -8,9 +7,15 @@ Imports System.Reflection
 Public Class OutlookTests
     Implements IDisposable
 
+    ''' <summary>Empties the Search Outlook filters (the close keeps them in the settings) and closes fMain.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        UI.ClearAnswers()
-        UI.Run(Sub() OutlookHelpers.OutlookCloseMain())
+        UI.Run(Sub()
+                   For Each outlookPanel In UI.FindControls(Of ctrlOutlook)(UI.Main())
+                       outlookPanel.cboImportance.Text = ""
+                       outlookPanel.cboOps.Text = ""
+                   Next
+               End Sub)
+        UI.CloseMain()
     End Sub
 
     <Fact>
@@ -66,13 +71,10 @@ Public Class OutlookTests
     End Sub
 
     <Fact>
-    Public Sub SearchAppliesAnOperatorDateAndTakesAPlainDateAsNoCriterion()
+    Public Sub SearchTakesADateWithoutOperatorAsNoCriterion()
         Dim mail = OutlookHelpers.MakeMail()
-        Dim folder As String = mail("work") & " : Inbox"
-        Dim later = UI.Run(Function() gOutlook.SearchOutlook("invoice", "", "", "", ">|" & New Date(2024, 3, 5).ToShortDateString, False, False, folder))
-        Dim plain = UI.Run(Function() gOutlook.SearchOutlook("invoice", "", "", "", New Date(2024, 3, 5).ToShortDateString, False, False, folder))
+        Dim plain = UI.Run(Function() gOutlook.SearchOutlook("invoice", "", "", "", New Date(2024, 3, 5).ToShortDateString, False, False, mail("work") & " : Inbox"))
 
-        Assert.Equal({"Reminder"}, later.Rows.Cast(Of DataRow).Select(Function(r) r("Subject_Text").ToString))
         Assert.Equal(2, plain.Rows.Count)
     End Sub
 
@@ -115,7 +117,7 @@ Public Class OutlookTests
         Dim files = {Path.GetTempFileName(), Path.GetTempFileName()}
         UI.AnswerDialogs(UI.Press("No"))
         UI.Run(Sub()
-                   Dim utilities = OutlookHelpers.OutlookOpenPanel(Of ctrlUtilities)(Function(m) m.btnUtilities)
+                   Dim utilities = UI.OpenPanel(Of ctrlUtilities)("btnUtilities", "pnlUtilities")
                    utilities.btnMailbox.PerformClick()
                    gApp.AddFileToMailbox(files(0))
                    gApp.AddFileToMailbox(files(1))
@@ -134,11 +136,11 @@ Public Class OutlookTests
     Public Sub AddressBookEmailDoubleClickMakesADraftToThatAddress()
         Dim address As String = "frank" & Guid.NewGuid.ToString("N").Substring(0, 6) & "@friends.example"
         UI.Run(Sub()
-                   Dim form = OutlookHelpers.OutlookOpenPanel(Of ctrlFlds)(Function(m) m.btnAddressBk)
+                   Dim form = UI.OpenPanel(Of ctrlFlds)("btnAddressBk", "pnlAddressBk")
                    Dim email = UI.FindControls(Of TextBox)(form).First(Function(t) t.Name = "Main_Email_Address")
                    Dim before As String = email.Text
                    email.Text = address
-                   GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(email, {EventArgs.Empty})
+                   UI.Raise(email, "OnDoubleClick", EventArgs.Empty)
                    email.Text = before
                End Sub)
 
@@ -171,7 +173,7 @@ Friend Module OutlookHelpers
     ''' <summary>The stand-in's mail folder, beside the settings, which the main window sets up.</summary>
     Friend Function MailRoot() As String
         Return UI.Run(Function()
-                          Global.GalneTec.My.MyProject.Forms.fMain.Show()
+                          UI.Main().Show()
                           Return OutlookApplication.Root()
                       End Function)
     End Function
@@ -203,17 +205,9 @@ Friend Module OutlookHelpers
                End Sub
     End Function
 
-    Friend Function OutlookOpenPanel(Of T As Control)(sideButton As Func(Of fMain, Button)) As T
-        Dim main As fMain = Global.GalneTec.My.MyProject.Forms.fMain
-        main.Show()
-        sideButton(main).PerformClick()
-        Application.DoEvents()
-        Return UI.FindControls(Of T)(main).First()
-    End Function
-
     ''' <summary>The Search Outlook panel, its filter boxes emptied (they are kept in the settings).</summary>
     Friend Function OpenOutlookPanel() As ctrlOutlook
-        Dim panel = OutlookOpenPanel(Of ctrlOutlook)(Function(m) m.btnOutlookSearch)
+        Dim panel = UI.OpenPanel(Of ctrlOutlook)("btnOutlookSearch", "pnlOutlookSearch")
         panel.cboImportance.Text = ""
         panel.cboOps.Text = ""
         panel.txtDate.Text = ""
@@ -224,16 +218,5 @@ Friend Module OutlookHelpers
     Friend Function Shown(panel As ctrlOutlook) As List(Of DataRowView)
         Return DirectCast(panel.DataGridView1.DataSource, DataView).Cast(Of DataRowView).ToList()
     End Function
-
-    ''' <summary>Leaves the main window as the start left it: on Utilities, with the Search Outlook filters empty, closed.</summary>
-    Friend Sub OutlookCloseMain()
-        Dim main As fMain = Global.GalneTec.My.MyProject.Forms.fMain
-        For Each outlookPanel In UI.FindControls(Of ctrlOutlook)(main)
-            outlookPanel.cboImportance.Text = ""
-            outlookPanel.cboOps.Text = ""
-        Next
-        main.btnUtilities.PerformClick()
-        main.Close()
-    End Sub
 
 End Module

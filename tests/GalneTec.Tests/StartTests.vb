@@ -2,21 +2,24 @@
 Public Class StartTests
 
     <Fact>
-    Public Sub MainWindowStartsAsTrialConnectedToItsDatabaseAndSavesLastPanel()
+    Public Sub MainWindowStartsAsTrialConnectedToItsDatabaseAndReopensTheLastPanel()
         Dim title As String = ""
         Dim dbFile As String = ""
         UI.Run(Sub()
-                   Dim main As fMain = Global.GalneTec.My.MyProject.Forms.fMain
-                   main.Show()
+                   UI.Main().Show()
                    Application.DoEvents()
-                   title = main.Text
+                   title = UI.Main().Text
                    dbFile = gData.CurrentDatabase
-                   main.Close()
+                   UI.Main().btnCalculators.PerformClick()
+                   UI.Main().Close()
                End Sub)
 
         Assert.True(title.EndsWith("(TRIAL VERSION) - Connected To: GalneTec_Data.sdb"), title)
         Assert.True(IO.File.Exists(dbFile), dbFile)
-        Assert.Matches("LastPanel=pnl\w+", IO.File.ReadAllText(gPrefs.PrefsFilePath))
+        Assert.Contains("LastPanel=pnlCalculators", IO.File.ReadAllText(gPrefs.PrefsFilePath))
+        UI.Run(Sub() UI.Main().Show())
+        Assert.True(UI.Run(Function() UI.Main().pnlCalculators.Visible))
+        UI.CloseMain()
     End Sub
 
 End Class

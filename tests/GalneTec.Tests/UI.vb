@@ -17,9 +17,13 @@ Friend Module UI
     Private ReadOnly _mainForms As New HashSet(Of Form)
     Private ReadOnly _closedPanels As New List(Of Control)
 
-    ''' <summary>Runs work on the UI thread and waits for it; its exception is thrown here.</summary>
+    ''' <summary>Runs work on the UI thread (at once when called there) and waits for it; its exception is thrown here.</summary>
     Friend Sub Run(work As Action, Optional timeoutSeconds As Integer = 180)
         Start()
+        If Thread.CurrentThread Is _thread Then
+            work()
+            Return
+        End If
         Dim failure As Exception = Nothing
         Dim done As New ManualResetEvent(False)
         _invoker.BeginInvoke(New Action(Sub()
@@ -94,8 +98,33 @@ Friend Module UI
 
     ''' <summary>Clicks any control, a Label too, as the user's click raises its Click event.</summary>
     Friend Sub Click(c As Control)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+        Raise(c, "OnClick", EventArgs.Empty)
     End Sub
+
+    ''' <summary>Raises a control's (or tool strip item's) protected On... method, as the user's mouse or key does.</summary>
+    Friend Sub Raise(target As Object, method As String, e As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
+    End Sub
+
+    ''' <summary>The program's main window, as its start makes it.</summary>
+    Friend Function Main() As fMain
+        Return Global.GalneTec.My.MyProject.Forms.fMain
+    End Function
+
+    ''' <summary>Shows fMain and presses its side-bar button; returns the control of type T in that panel.</summary>
+    Friend Function OpenPanel(Of T As Control)(button As String, panelName As String) As T
+        Return Run(Function()
+                       Main().Show()
+                       DirectCast(Main().Controls.Find(button, True).First(), Button).PerformClick()
+                       Application.DoEvents()
+                       Return FindControls(Of T)(Main().Controls.Find(panelName, True).First()).Last()
+                   End Function)
+    End Function
+
+    ''' <summary>A short unique text, for names a test makes.</summary>
+    Friend Function Tag() As String
+        Return Guid.NewGuid().ToString("N").Substring(0, 6)
+    End Function
 
     ''' <summary>The dialog's title, a message box's message and every control's text.</summary>
     Friend Function TextOf(f As Form) As String
@@ -114,14 +143,15 @@ Friend Module UI
     End Function
 
     ''' <summary>
-    ''' Drops unused answers and closes fMain on the utilities panel, so the next start opens there.
+    ''' Drops unused answers and closes fMain on the utilities panel, so the next start opens there;
+    ''' answers given are for the dialogs that the close shows.
     ''' </summary>
-    Friend Sub CloseMain()
+    Friend Sub CloseMain(ParamArray answers As Action(Of Form)())
         ClearAnswers()
+        AnswerDialogs(answers)
         Run(Sub()
-                Dim main As fMain = Global.GalneTec.My.MyProject.Forms.fMain
-                main.btnUtilities.PerformClick()
-                main.Close()
+                Main().btnUtilities.PerformClick()
+                Main().Close()
             End Sub)
         ClearAnswers()
     End Sub

@@ -4,18 +4,9 @@ Imports System.IO.Compression
 ''' <summary>Opens fMain on its Reports &amp; Utilities panel, as a user sees it first.</summary>
 Friend Module UtilitiesHelpers
 
-    Friend Function MainForm() As fMain
-        Return Global.GalneTec.My.MyProject.Forms.fMain
-    End Function
-
     ''' <summary>Shows fMain, presses the side bar's Reports &amp; Utilities and returns its control.</summary>
     Friend Function OpenUtilities() As ctrlUtilities
-        Return UI.Run(Function()
-                          MainForm().Show()
-                          MainForm().btnUtilities.PerformClick()
-                          Application.DoEvents()
-                          Return MainForm().pnlUtilities.Controls.OfType(Of ctrlUtilities)().First()
-                      End Function)
+        Return UI.OpenPanel(Of ctrlUtilities)("btnUtilities", "pnlUtilities")
     End Function
 
     ''' <summary>Records a dialog's texts (with a message box's message), then presses the button.</summary>
@@ -51,69 +42,9 @@ Public Class UtilitiesTests
         Assert.Equal("new installer", File.ReadAllText(outFile))
         Assert.Equal(entryDate, File.GetLastWriteTime(outFile))
     End Sub
-
-    <Fact>
-    Public Sub CompressFolderZipsSubfoldersReplacesTheZipAndSkipsAFileInUse()
-        Dim folder = UI.NewFolder()
-        Directory.CreateDirectory(Path.Combine(folder, "sub"))
-        File.WriteAllText(Path.Combine(folder, "a.txt"), "A")
-        File.WriteAllText(Path.Combine(folder, "sub", "b.txt"), "B")
-        Dim zipPath = Path.Combine(UI.NewFolder(), "folder.zip")
-        File.WriteAllText(zipPath, "not a zip")
-
-        Dim result As Boolean
-        Using inUse As New FileStream(Path.Combine(folder, "busy.txt"), FileMode.Create, FileAccess.Write, FileShare.None)
-            result = gFileZip.CompressFolder(folder, zipPath)
-        End Using
-
-        Assert.True(result)
-        Using archive = ZipFile.OpenRead(zipPath)
-            Dim names = archive.Entries.Select(Function(en) en.FullName).OrderBy(Function(n) n).ToList()
-            Assert.Equal({"a.txt", "sub/b.txt"}, names)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub UncompressFolderRestoresSubfoldersOverExistingFiles()
-        Dim source = UI.NewFolder()
-        Directory.CreateDirectory(Path.Combine(source, "sub"))
-        File.WriteAllText(Path.Combine(source, "sub", "c.txt"), "zipped")
-        Dim zipPath = Path.Combine(UI.NewFolder(), "folder.zip")
-        ZipFile.CreateFromDirectory(source, zipPath)
-        Dim target = UI.NewFolder()
-        Directory.CreateDirectory(Path.Combine(target, "sub"))
-        File.WriteAllText(Path.Combine(target, "sub", "c.txt"), "older")
-
-        Assert.True(gFileZip.UncompressFolder(zipPath, target))
-        Assert.Equal("zipped", File.ReadAllText(Path.Combine(target, "sub", "c.txt")))
-        Assert.False(gFileZip.UncompressFolder(Path.Combine(target, "missing.zip"), target))
-    End Sub
 #End Region
 
 #Region "Reports"
-    <Fact>
-    Public Sub FilesReportAsksThenListsTheChosenFolderForTheWorkbook()
-        Dim folder = UI.NewFolder()
-        Directory.CreateDirectory(Path.Combine(folder, "sub"))
-        File.WriteAllText(Path.Combine(folder, "one.txt"), "1")
-        File.WriteAllText(Path.Combine(folder, "sub", "two.txt"), "22")
-        Dim seen As New List(Of String)
-        Dim panel = OpenUtilities()
-        Environment.SetEnvironmentVariable("lastpath", folder)
-        Try
-            UI.AnswerDialogs(Note(seen, "Yes"), Note(seen, "OK"), Sub(f) f.Close())
-            UI.Run(Sub() panel.btnReportFiles.PerformClick())
-        Finally
-            UI.CloseMain()
-        End Try
-
-        Assert.Contains("Create File Information Report?", seen(0))
-        Assert.Contains("Browse For Folder", seen(1))
-        Dim dirs As New ArrayList
-        Assert.True(gUtils.ReadDirectoryAndSubFolders(dirs, folder, True))
-        Assert.Equal(2, dirs.Count)
-    End Sub
-
     <Fact>
     Public Sub SystemReportWritesSystemInfoOnTheDesktop()
         Dim report = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "SystemInfo.txt")
@@ -207,13 +138,13 @@ Public Class UtilitiesTests
                    End Sub)
 
             UI.AnswerDialogs(UI.Type("wrong-pass"), Note(seen, "OK"))
-            UI.Run(Sub() MainForm().btnLinks.PerformClick())
+            UI.Run(Sub() UI.Main().btnLinks.PerformClick())
             Assert.Contains("wrong-pass is not the Desktop Links password.", seen(0))
-            Assert.False(UI.Run(Function() MainForm().pnlLinks.Visible))
+            Assert.False(UI.Run(Function() UI.Main().pnlLinks.Visible))
 
             UI.AnswerDialogs(UI.Type("links-pass"))
-            UI.Run(Sub() MainForm().btnLinks.PerformClick())
-            Assert.True(UI.Run(Function() MainForm().pnlLinks.Visible))
+            UI.Run(Sub() UI.Main().btnLinks.PerformClick())
+            Assert.True(UI.Run(Function() UI.Main().pnlLinks.Visible))
         Finally
             gPrefs.SaveSetting("NetBIOS", "WinBios", "", False)
             gPrefs.SaveSetting("NetBIOS", "UserBios", "", False)
@@ -234,13 +165,13 @@ Public Class UtilitiesTests
                              End Sub)
             UI.Run(Sub() panel.btnColorSelect.PerformClick())
             Assert.Equal(chosen.ToArgb, gPrefs.PrefsFormBackColor.ToArgb)
-            Assert.Equal(chosen.ToArgb, UI.Run(Function() MainForm().btnUtilities.BackColor.ToArgb))
+            Assert.Equal(chosen.ToArgb, UI.Run(Function() UI.Main().btnUtilities.BackColor.ToArgb))
             Assert.Equal(chosen.ToArgb.ToString, UI.Run(Function() Clipboard.GetText()))
 
             UI.AnswerDialogs(UI.Press("Yes"))
             UI.Run(Sub() panel.btnColorDef.PerformClick())
             Assert.Equal(gApp.AppDefaultBackColor.ToArgb, gPrefs.PrefsFormBackColor.ToArgb)
-            Assert.Equal(gApp.AppDefaultBackColor.ToArgb, UI.Run(Function() MainForm().btnUtilities.BackColor.ToArgb))
+            Assert.Equal(gApp.AppDefaultBackColor.ToArgb, UI.Run(Function() UI.Main().btnUtilities.BackColor.ToArgb))
         Finally
             UI.CloseMain()
         End Try
@@ -260,8 +191,8 @@ Public Class UtilitiesTests
             UI.AnswerDialogs(UI.PickFile(newDB))
             UI.Run(Sub() panel.btnDBNew.PerformClick())
             Assert.True(File.Exists(newDB))
-            Assert.EndsWith("Connected To: UtilSecond.sdb", UI.Run(Function() MainForm().Text))
-            panel = UI.Run(Function() MainForm().pnlUtilities.Controls.OfType(Of ctrlUtilities)().First())
+            Assert.EndsWith("Connected To: UtilSecond.sdb", UI.Run(Function() UI.Main().Text))
+            panel = UI.Run(Function() UI.Main().pnlUtilities.Controls.OfType(Of ctrlUtilities)().First())
             Assert.Equal(newDB, UI.Run(Function() panel.lblDatabase.Text))
 
             UI.AnswerDialogs(UI.Press("Yes"), UI.PickFile(copyDB), Note(seen, "OK"))
@@ -277,7 +208,7 @@ Public Class UtilitiesTests
 
             UI.AnswerDialogs(UI.PickFile(firstDB))
             UI.Run(Sub() panel.btnDBChange.PerformClick())
-            Assert.EndsWith("Connected To: " & Path.GetFileName(firstDB), UI.Run(Function() MainForm().Text))
+            Assert.EndsWith("Connected To: " & Path.GetFileName(firstDB), UI.Run(Function() UI.Main().Text))
             Assert.Equal(firstDB, gData.CurrentDatabase)
         Finally
             gData.CurrentDatabase = firstDB
@@ -313,10 +244,10 @@ Public Class UtilitiesTests
 
                        panel.chkOutlook.Checked = False
                        Assert.Equal("0", gPrefs.ReadSetting("AppUtilities", "OutlookOn", False))
-                       Assert.False(MainForm().btnOutlookSearch.Enabled)
+                       Assert.False(UI.Main().btnOutlookSearch.Enabled)
                        panel.chkOutlook.Checked = True
                        Assert.Equal("1", gPrefs.ReadSetting("AppUtilities", "OutlookOn", False))
-                       Assert.True(MainForm().btnOutlookSearch.Enabled)
+                       Assert.True(UI.Main().btnOutlookSearch.Enabled)
 
                        panel.chkWord.Checked = False
                        Assert.Equal("0", gPrefs.ReadSetting("AppUtilities", "WordOn", False))

@@ -8,10 +8,6 @@ Imports W = DocumentFormat.OpenXml.Wordprocessing
 ''' </summary>
 Public Class WordPdfTests
 
-    Private Shared Function Main() As fMain
-        Return Global.GalneTec.My.MyProject.Forms.fMain
-    End Function
-
     <Fact>
     Public Sub FileSearchFindsAWordInsideADocxAnRtfAndAPdfWithTheWordsAroundIt()
         Dim folder As String = UI.NewFolder()
@@ -21,17 +17,14 @@ Public Class WordPdfTests
         IO.File.WriteAllText(IO.Path.Combine(folder, "memo.rtf"), "{\rtf1\ansi{\fonttbl\f0\fswiss Helvetica;}\f0\pard one red {\b quokkafish} sleeps here\par}")
         WordPdfHelpers.WritePdf(IO.Path.Combine(folder, "sheet.pdf"), "a green quokkafish eats kelp")
         Try
-            Dim search As ctrlFileSearch = UI.Run(Function()
-                                                      Main().Show()
-                                                      Main().btnFileSearch.PerformClick()
-                                                      Dim c = Main().pnlFileSearch.Controls.OfType(Of ctrlFileSearch)().First()
-                                                      c.txtTopFolder.Text = folder
-                                                      c.txtNum.Text = "1"
-                                                      For i = 0 To c.lstTypes.Items.Count - 1
-                                                          c.lstTypes.SetItemChecked(i, True)
-                                                      Next
-                                                      Return c
-                                                  End Function)
+            Dim search = UI.OpenPanel(Of ctrlFileSearch)("btnFileSearch", "pnlFileSearch")
+            UI.Run(Sub()
+                       search.txtTopFolder.Text = folder
+                       search.txtNum.Text = "1"
+                       For i = 0 To search.lstTypes.Items.Count - 1
+                           search.lstTypes.SetItemChecked(i, True)
+                       Next
+                   End Sub)
             UI.AnswerDialogs(UI.Type("quokkafish"))
             UI.Run(Sub() search.btnStart.PerformClick())
 
@@ -39,7 +32,7 @@ Public Class WordPdfTests
                 Function(r) IO.Path.GetFileName(CStr(r.Cells("File_Path").Value)) & ": " & CStr(r.Cells("Text_Content").Value)).ToList())
             Assert.Equal({"memo.rtf: red quokkafish sleeps", "notes.docx: blue quokkafish swims", "sheet.pdf: green quokkafish eats"}, found)
         Finally
-            UI.Run(Sub() Main().Close())
+            UI.CloseMain()
         End Try
     End Sub
 
@@ -79,11 +72,7 @@ Public Class WordPdfTests
         Next
         Dim merged As String = IO.Path.Combine(folder, "merged" & IO.Path.GetFileName(folder) & ".pdf")
         Try
-            Dim calcs As ctrlCalculators = UI.Run(Function()
-                                                      Main().Show()
-                                                      Main().btnCalculators.PerformClick()
-                                                      Return Main().pnlCalculators.Controls.OfType(Of ctrlCalculators)().First()
-                                                  End Function)
+            Dim calcs = UI.OpenPanel(Of ctrlCalculators)("btnCalculators", "pnlCalculators")
             Dim mergeEnabled As New List(Of Boolean)
             For Each n In names
                 UI.AnswerDialogs(UI.PickFile(IO.Path.Combine(folder, n & ".pdf")))
@@ -107,7 +96,7 @@ Public Class WordPdfTests
             End Using
             Assert.Equal(IO.Path.GetFileName(merged), UI.Run(Function() CStr(calcs.lstFiles.Items(calcs.lstFiles.Items.Count - 1))))
         Finally
-            UI.Run(Sub() Main().Close())
+            UI.CloseMain()
         End Try
     End Sub
 
