@@ -36,7 +36,7 @@ Friend NotInheritable Class gPrintLabels
                     Case "shipping (6)"
                         sheet = {2, 3, 400, 350}
                     Case "price tags"
-                        sheet = {5, 10, 250, 100}
+                        sheet = {5, 10, 125, 100}
                     Case Else
                         sheet = {3, 10, 262.5F, 100}
                 End Select
@@ -44,6 +44,8 @@ Friend NotInheritable Class gPrintLabels
                 Dim nextLabel As Integer = 0
                 Dim position As Integer = 0
                 labelDoc.DocumentName = tableName.Replace("_", " ") & " Labels"
+                labelDoc.PrinterSettings = dlg.CurrentPrinterSettings
+                labelDoc.DefaultPageSettings = dlg.CurrentPageSettings
                 labelDoc.DefaultPageSettings.Landscape = False
                 labelDoc.DefaultPageSettings.Margins = New Printing.Margins(CInt(margins(1)), CInt(margins(0)), CInt(margins(2)), CInt(margins(3)))
 

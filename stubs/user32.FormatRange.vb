@@ -50,3 +50,22 @@ Friend Module user32FormatRange
     End Function
 
 End Module
+
+''' <summary>
+''' Mono resets a rich-edit control's text to the control's own font when its window is made, which
+''' CtrlRTFI.Print does (Me.Handle) after the text was loaded: the text gets back the font and colour of its
+''' first character, which SendMessage above draws with.
+''' </summary>
+Partial Friend Class CtrlRTFI
+
+    Protected Overrides Sub CreateHandle()
+        Me.Select(0, 0)
+        Dim loadedFont As Font = SelectionFont
+        Dim loadedColor As Color = SelectionColor
+        MyBase.CreateHandle()
+        SelectAll()
+        SelectionFont = loadedFont
+        SelectionColor = loadedColor
+    End Sub
+
+End Class

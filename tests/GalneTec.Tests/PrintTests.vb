@@ -69,6 +69,8 @@ Public Class PrintTests
         Assert.Equal(2, pages)
         Assert.Contains("Birthday Calendar March 2031", PdfText(pdf, 1))
         Assert.Contains("Birthday Calendar April 2031", PdfText(pdf, 2))
+        ' Each landscape month prints whole, up to its last column.
+        Assert.All({1, 2}, Sub(p) Assert.Contains("Saturday", PdfText(pdf, p)))
         For Each page In {New With {.No = 1, .Name = tag & "Ann"}, New With {.No = 2, .Name = tag & "Bob"}}
             Dim words As List(Of RectangleF) = PdfWords(pdf, page.No, "15")
             Dim name As RectangleF = PdfWords(pdf, page.No, page.Name).Single()
@@ -115,6 +117,52 @@ Public Class PrintTests
         Assert.True(labels(0).Y > (topMargin + 100) * 0.72F, "not in the second row")
         Assert.Equal(labels(0).Y, labels(1).Y, 1)
         Assert.True(labels(1).X > labels(0).X AndAlso labels(2).X < labels(0).X AndAlso labels(2).Y > labels(0).Y)
+    End Sub
+
+    <Fact>
+    Public Sub LoanSchedulePrintsInAMonospacedFontWithItsColumnsAligned()
+        Dim amount As String = (10000 + DateTime.Now.Ticks Mod 89999).ToString
+        Dim calc As ctrlCalculators = CalculatorHelpers.Open()
+        Dim payment As String = UI.Run(Function()
+                                           calc.txtLoanAmt.Text = amount
+                                           calc.txtLoanIntRate.Text = "6"
+                                           calc.txtLoanYears.Text = "1"
+                                           calc.btnFinCalcLoan.PerformClick()
+                                           Return Regex.Match(calc.txtLoanPayment.Text, "[\d,.]+$").Value
+                                       End Function)
+        Dim since As DateTime = DateTime.Now
+        UI.AnswerDialogs(Sub(f) PrintFromPreview(f))
+        UI.Run(Sub() calc.btnFinPrintLoan.PerformClick())
+        Dim pdf As String = PrintedPdf(since, FormatNumber(amount, 2))
+        UI.CloseMain()
+
+        ' Months 1-9 are padded with one space more than 10 and 11: the payments line up only in a monospaced font.
+        Dim payments As List(Of RectangleF) = PdfWords(pdf, 1, payment)
+        Assert.True(payments.Count >= 11, "payments: " & payments.Count)
+        Assert.True(payments.Max(Function(w) w.Right) - payments.Min(Function(w) w.Right) < 0.5)
+    End Sub
+
+    <Fact>
+    Public Sub LabelsPrintWithThePrinterAndPaperOfTheLabelDialog()
+        Dim tag As String = "S" & DateTime.Now.Ticks.ToString.Substring(11)
+        Dim pdf As String = PrintLabels(tag, 1, Sub(dlg)
+                                                    ' As Printer Setup and Page Setup leave them: two copies, Letter paper.
+                                                    dlg.CurrentPrinterSettings.Copies = 2
+                                                    dlg.CurrentPageSettings.PaperSize = dlg.CurrentPrinterSettings.PaperSizes.Cast(Of Printing.PaperSize).First(Function(p) p.Kind = Printing.PaperKind.Letter)
+                                                End Sub)
+
+        Assert.Contains(tag, PdfText(pdf, 2))
+        Assert.Contains("<page width=""612.000000"" height=""792.000000"">", PdfText(pdf, 1, "-bbox"))
+    End Sub
+
+    <Fact>
+    Public Sub PriceTagsStandFiveAcrossATagWidthApart()
+        Dim tag As String = "T" & DateTime.Now.Ticks.ToString.Substring(11)
+        Dim pdf As String = PrintLabels(tag, 5, Sub(dlg) dlg.cboLblType.Text = "Price Tags")
+
+        Dim x As Single() = Enumerable.Range(1, 5).Select(Function(i) PdfWords(pdf, 1, "L" & i).Single().X).ToArray()
+        ' A tag is 1.25 inches (90 points) wide.
+        Assert.All(Enumerable.Range(1, 4), Sub(i) Assert.True(x(i) - x(i - 1) >= 90, "spacing: " & (x(i) - x(i - 1))))
     End Sub
 
 End Class
@@ -166,6 +214,34 @@ Friend Module PrintHelpers
         CType(UI.FindControls(Of ToolStrip)(f).First().Items("PrintToolStripButton"), ToolStripItem).PerformClick()
         f.Close()
         Return preview.GetPreviewPageInfo().Length
+    End Function
+
+    ''' <summary>
+    ''' Prints count Label Maker records (Line_1 = "L" &amp; number &amp; " " &amp; tag) as labels from the first position,
+    ''' with the label dialog set up by setup; returns the printed PDF. A short tag stays whole on the narrowest label.
+    ''' </summary>
+    Friend Function PrintLabels(tag As String, count As Integer, setup As Action(Of dlgPrintLabels)) As String
+        Dim form As ctrlForm = OpenRecordForm("btnLabels")
+        AddRecords(form, "Label_Maker", Enumerable.Range(1, count).Select(Function(i) New Dictionary(Of String, Object) From {
+            {"Label_Category", tag}, {"Label_Name", "L" & i}, {"Line_1", "L" & i & " " & tag}, {"RecordID", tag & " - L" & i}}))
+        UI.AnswerDialogs(UI.Type(tag))
+        UI.Run(Sub() form.btnSearch.PerformClick())
+
+        Dim since As DateTime = DateTime.Now
+        UI.AnswerDialogs(Sub(f)
+                             Dim dlg As dlgPrintLabels = CType(f, dlgPrintLabels)
+                             dlg.btnLblClearLines.PerformClick()
+                             dlg.txtLbl0.Text = "[Line_1]"
+                             dlg.cboLblNo.Text = "1"
+                             dlg.txtLblNum.Text = "1"
+                             dlg.chkCurLbl.Checked = False
+                             setup(dlg)
+                             dlg.btnLblPrint.PerformClick()
+                         End Sub)
+        UI.Run(Sub() form.miLabels.PerformClick())
+        Dim pdf As String = PrintedPdf(since, tag)
+        UI.CloseMain()
+        Return pdf
     End Function
 
     ''' <summary>Waits for the PDF that cups-pdf writes for a job sent after since, holding the text.</summary>
