@@ -4,6 +4,16 @@
 ''' preview or straight to the printer.
 ''' </summary>
 Friend NotInheritable Class gPrintLabels
+    Private Shared WithEvents labelDoc As Printing.PrintDocument
+    ' What the label document's print handlers read: the labels, the sheet (columns, rows, label width
+    ' and height), font, colour, the first sheet's start position, and the next label and position.
+    Private Shared _labels As List(Of String)
+    Private Shared _sheet() As Single
+    Private Shared _labelFont As Font
+    Private Shared _labelColor As Color
+    Private Shared _startPosition As Integer
+    Private Shared _nextLabel As Integer
+    Private Shared _position As Integer
 
     ''' <summary>
     ''' Shows the label options and prints the labels of filteredTbl (or of currentRow alone when the dialog
@@ -12,71 +22,40 @@ Friend NotInheritable Class gPrintLabels
     Friend Shared Sub PrintLabelsFromForm(ByVal filteredTbl As DataTable, ByVal currentRow As DataRow, ByVal font As Font, ByVal fldNames As Object, ByVal fldTypes As Object, ByVal fldFormats As Object, ByVal tableName As String, ByVal defaultTemplate As String)
         Dim dlg As New dlgPrintLabels
         Dim params() As Object = Nothing
-        Dim labelDoc As New Printing.PrintDocument
+        labelDoc = New Printing.PrintDocument
 
         Try
             If dlg.ShowPrintOptions(currentRow, params, tableName, CStr(fldNames), CStr(fldTypes), CStr(fldFormats), defaultTemplate) Then
                 ' params: margins (Right|Left|Top|Bottom), preview, template, copies, label type, start
                 ' position, font, ARGB colour, unique labels, current record only.
                 Dim margins() As String = CStr(params(0)).Split("|"c)
-                Dim labelFont As Font = CType(params(6), Font)
-                If labelFont Is Nothing Then labelFont = font
-                Dim labelColor As Color = Color.FromArgb(CInt(params(7)))
-                Dim labels As List(Of String) = FillLabels(filteredTbl, currentRow, CStr(fldNames), CStr(fldTypes), CStr(params(2)), CInt(params(3)), CBool(params(8)), CBool(params(9)))
+                _labelFont = CType(params(6), Font)
+                If _labelFont Is Nothing Then _labelFont = font
+                _labelColor = Color.FromArgb(CInt(params(7)))
+                _labels = FillLabels(filteredTbl, currentRow, CStr(fldNames), CStr(fldTypes), CStr(params(2)), CInt(params(3)), CBool(params(8)), CBool(params(9)))
 
                 ' Columns, rows and label size (hundredths of an inch) of the sheets dlgPrintLabels offers.
-                Dim sheet() As Single
                 Select Case CStr(params(4)).ToLower
                     Case "return address (80)"
-                        sheet = {4, 20, 175, 50}
+                        _sheet = {4, 20, 175, 50}
                     Case "return address (60)"
-                        sheet = {4, 15, 175, 66.7F}
+                        _sheet = {4, 15, 175, 66.7F}
                     Case "shipping (10)"
-                        sheet = {2, 5, 400, 200}
+                        _sheet = {2, 5, 400, 200}
                     Case "shipping (6)"
-                        sheet = {2, 3, 400, 350}
+                        _sheet = {2, 3, 400, 350}
                     Case "price tags"
-                        sheet = {5, 10, 125, 100}
+                        _sheet = {5, 10, 125, 100}
                     Case Else
-                        sheet = {3, 10, 262.5F, 100}
+                        _sheet = {3, 10, 262.5F, 100}
                 End Select
 
-                Dim nextLabel As Integer = 0
-                Dim position As Integer = 0
+                _startPosition = CInt(params(5)) - 1
                 labelDoc.DocumentName = tableName.Replace("_", " ") & " Labels"
                 labelDoc.PrinterSettings = dlg.CurrentPrinterSettings
                 labelDoc.DefaultPageSettings = dlg.CurrentPageSettings
                 labelDoc.DefaultPageSettings.Landscape = False
                 labelDoc.DefaultPageSettings.Margins = New Printing.Margins(CInt(margins(1)), CInt(margins(0)), CInt(margins(2)), CInt(margins(3)))
-
-                AddHandler labelDoc.BeginPrint, Sub()
-                                                    nextLabel = 0
-                                                    position = CInt(params(5)) - 1
-                                                End Sub
-                AddHandler labelDoc.PrintPage,
-                    Sub(sender As Object, e As Printing.PrintPageEventArgs)
-                        ' The first and last labels sit on the margin corners; the others are spread
-                        ' evenly between them.
-                        Dim cols As Integer = CInt(sheet(0))
-                        Dim rows As Integer = CInt(sheet(1))
-                        Dim stepX As Single = (e.MarginBounds.Width - sheet(2)) / (cols - 1)
-                        Dim stepY As Single = (e.MarginBounds.Height - sheet(3)) / (rows - 1)
-                        Dim format As New StringFormat With {.LineAlignment = StringAlignment.Center}
-
-                        Using ink As New SolidBrush(labelColor)
-                            While nextLabel < labels.Count AndAlso position < cols * rows
-                                Dim box As New RectangleF(e.MarginBounds.Left + (position Mod cols) * stepX + 8,
-                                                          e.MarginBounds.Top + (position \ cols) * stepY,
-                                                          Math.Min(sheet(2), stepX) - 16, Math.Min(sheet(3), stepY))
-                                e.Graphics.DrawString(labels(nextLabel), labelFont, ink, box, format)
-                                nextLabel += 1
-                                position += 1
-                            End While
-                        End Using
-
-                        position = 0
-                        e.HasMorePages = (nextLabel < labels.Count)
-                    End Sub
 
                 If CBool(params(1)) Then
                     Dim preview As New dlgPrintPreview
@@ -96,6 +75,35 @@ Friend NotInheritable Class gPrintLabels
             labelDoc.Dispose()
             dlg.Dispose()
         End Try
+    End Sub
+
+    Private Shared Sub labelDoc_BeginPrint(sender As Object, e As Printing.PrintEventArgs) Handles labelDoc.BeginPrint
+        _nextLabel = 0
+        _position = _startPosition
+    End Sub
+
+    Private Shared Sub labelDoc_PrintPage(sender As Object, e As Printing.PrintPageEventArgs) Handles labelDoc.PrintPage
+        ' The first and last labels sit on the margin corners; the others are spread evenly between them.
+        Dim cols As Integer = CInt(_sheet(0))
+        Dim rows As Integer = CInt(_sheet(1))
+        Dim stepX As Single = (e.MarginBounds.Width - _sheet(2)) / (cols - 1)
+        Dim stepY As Single = (e.MarginBounds.Height - _sheet(3)) / (rows - 1)
+        Dim format As New StringFormat
+        format.LineAlignment = StringAlignment.Center
+
+        Using ink As New SolidBrush(_labelColor)
+            While _nextLabel < _labels.Count AndAlso _position < cols * rows
+                Dim box As New RectangleF(e.MarginBounds.Left + (_position Mod cols) * stepX + 8,
+                                          e.MarginBounds.Top + (_position \ cols) * stepY,
+                                          Math.Min(_sheet(2), stepX) - 16, Math.Min(_sheet(3), stepY))
+                e.Graphics.DrawString(_labels(_nextLabel), _labelFont, ink, box, format)
+                _nextLabel += 1
+                _position += 1
+            End While
+        End Using
+
+        _position = 0
+        e.HasMorePages = (_nextLabel < _labels.Count)
     End Sub
 
     ''' <summary>

@@ -6,7 +6,7 @@ Public Class PrintTests
     <Fact>
     Public Sub LongReportPreviewsOnTwoPagesAndPrintsItsTextToPdf()
         Dim tag As String = "PrtRpt" & DateTime.Now.Ticks.ToString.Substring(10)
-        Dim form As ctrlForm = OpenRecordForm("btnLabels")
+        Dim form As ctrlForm = UI.OpenPanel(Of ctrlForm)("btnLabels", "pnlLabels")
         AddRecords(form, "Label_Maker", Enumerable.Range(1, 40).Select(Function(i) New Dictionary(Of String, Object) From {
             {"Label_Category", tag}, {"Label_Name", "Item" & i}, {"Line_1", tag & "-line-" & i}, {"RecordID", tag & " - Item" & i}}))
         UI.AnswerDialogs(UI.Type(tag))
@@ -43,7 +43,7 @@ Public Class PrintTests
     <Fact>
     Public Sub BirthdayCalendarPreviewsOneMonthAPageWithEachBirthdayOnItsDay()
         Dim tag As String = "PrtCal" & DateTime.Now.Ticks.ToString.Substring(10)
-        Dim form As ctrlForm = OpenRecordForm("btnAddressBk")
+        Dim form As ctrlForm = UI.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
         AddRecords(form, "Address_Book", {New Dictionary(Of String, Object) From {
             {"First_Name", tag & "Ann"}, {"Contact_Next_Birthday", New Date(2031, 3, 15)}, {"Next_Birthday_Month", "2031-03"}, {"Calendar_Text", tag & "Ann"}, {"RecordID", tag & "Ann"}},
             New Dictionary(Of String, Object) From {
@@ -82,7 +82,7 @@ Public Class PrintTests
     <Fact>
     Public Sub LabelsOfThreeRecordsPreviewOnTheMailingSheetFromTheStartPosition()
         Dim tag As String = "PrtLbl" & DateTime.Now.Ticks.ToString.Substring(10)
-        Dim form As ctrlForm = OpenRecordForm("btnLabels")
+        Dim form As ctrlForm = UI.OpenPanel(Of ctrlForm)("btnLabels", "pnlLabels")
         AddRecords(form, "Label_Maker", Enumerable.Range(1, 3).Select(Function(i) New Dictionary(Of String, Object) From {
             {"Label_Category", tag}, {"Label_Name", "L" & i}, {"Line_1", tag & "L" & i}, {"Line_2", "Street " & i}, {"RecordID", tag & " - L" & i}}))
         UI.AnswerDialogs(UI.Type(tag))
@@ -167,21 +167,9 @@ Public Class PrintTests
 
 End Class
 
-''' <summary>Opens record forms, adds their records, and reads back what cups-pdf printed.</summary>
+''' <summary>Adds record forms' records, and reads back what cups-pdf printed.</summary>
 Friend Module PrintHelpers
 
-    ''' <summary>Shows fMain and opens the record form of a side-bar button.</summary>
-    Friend Function OpenRecordForm(buttonName As String) As ctrlForm
-        Return UI.Run(Function()
-                          Dim main As fMain = Global.GalneTec.My.MyProject.Forms.fMain
-                          main.Show()
-                          CType(UI.FindControls(Of Button)(main).First(Function(b) b.Name = buttonName), Button).PerformClick()
-                          Application.DoEvents()
-                          Return UI.FindControls(Of ctrlForm)(main.Controls.Find(buttonName.Replace("btn", "pnl"), True).First()).First()
-                      End Function)
-    End Function
-
-    ''' <summary>Goes back to the start panel (the one a fresh start shows) and closes fMain.</summary>
     ''' <summary>Saves the records (field values by name) to the form's table and reloads the form.</summary>
     Friend Sub AddRecords(form As ctrlForm, tableName As String, records As IEnumerable(Of Dictionary(Of String, Object)))
         UI.Run(Sub()
@@ -221,7 +209,7 @@ Friend Module PrintHelpers
     ''' with the label dialog set up by setup; returns the printed PDF. A short tag stays whole on the narrowest label.
     ''' </summary>
     Friend Function PrintLabels(tag As String, count As Integer, setup As Action(Of dlgPrintLabels)) As String
-        Dim form As ctrlForm = OpenRecordForm("btnLabels")
+        Dim form As ctrlForm = UI.OpenPanel(Of ctrlForm)("btnLabels", "pnlLabels")
         AddRecords(form, "Label_Maker", Enumerable.Range(1, count).Select(Function(i) New Dictionary(Of String, Object) From {
             {"Label_Category", tag}, {"Label_Name", "L" & i}, {"Line_1", "L" & i & " " & tag}, {"RecordID", tag & " - L" & i}}))
         UI.AnswerDialogs(UI.Type(tag))
