@@ -614,7 +614,11 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
                     btnPrint.BackColor = _offColor
                 End If
                 If btnOptions.HasDropDownItems Then
-                    btnOptions.Enabled = Not _timerIsRunning
+                    btnOptions.Enabled = True
+                    ' While the timer runs, only its Stop Timer entry can be chosen.
+                    For Each opt As ToolStripItem In btnOptions.DropDownItems
+                        opt.Enabled = Not _timerIsRunning Or opt.Text = "Stop Timer"
+                    Next
                     btnOptions.BackColor = _onColor
                 End If
 
@@ -746,10 +750,13 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
         On Error Resume Next
 
         Dim curKeyID As String = ReadKeyID()
+        Dim saveMode As String = _pageMode
         _pageMode = gApp.PGModeNone
         ' Save passes on _isNewRecord as the last New, Copy, Edit, Print or Delete left it. This
         ' is how the save learns whether the record is new.
         ContactForm("save", curKeyID, _isNewRecord)
+        ' A saved record is shown again with Save disabled; a refused one keeps Save and its mode.
+        If btnSave.Enabled Then _pageMode = saveMode
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         On Error Resume Next
@@ -1670,9 +1677,10 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
                     .Height = ctrlHeight
                 Else
                     .AcceptsReturn = False
-                    ' Single-line boxes are still Multiline, with WordWrap off.
+                    ' Single-line boxes are still Multiline, with WordWrap off, except password
+                    ' boxes: a multi-line box ignores PasswordChar.
                     ' ExpandCollapseField skips any box whose WordWrap is off.
-                    .Multiline = True
+                    .Multiline = Not fldPassword
                     .AcceptsTab = False
                     .WordWrap = False
                     If fldLength.Length > 0 Then
@@ -2916,7 +2924,7 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
     Friend Shadows Event _ToggleColor()
     ''' <summary>
     ''' The running flag is set after _TimerStart is raised. EnableButtons then locks New and More
-    ''' Options, or Save and Cancel in add or edit mode, until TimerStop.
+    ''' Options but Stop Timer, or Save and Cancel in add or edit mode, until TimerStop.
     ''' </summary>
     Friend Sub TimerStart(ByVal taskDate As String)
         On Error Resume Next

@@ -88,9 +88,10 @@ Friend NotInheritable Class gCalcs
                 Select Case sName
 
                     Case "@IF"
-                        Dim arrParts As String() = sArgs.Split(New Char() {"!"c}, 3)
-                        Dim iEqual As Integer = arrParts(0).LastIndexOf("=")
-                        If fText(arrParts(0).Substring(0, iEqual)) = fText(arrParts(0).Substring(iEqual + 1)) Then
+                        ' The condition ends at the first "!" after its "=", so a value before it may hold "!".
+                        Dim iEqual As Integer = sArgs.LastIndexOf("=", sArgs.IndexOf("!", sArgs.IndexOf("=")))
+                        Dim arrParts As String() = sArgs.Substring(iEqual + 1).Split(New Char() {"!"c}, 3)
+                        If fText(sArgs.Substring(0, iEqual)) = fText(arrParts(0)) Then
                             sRes = fText(arrParts(1))
                         Else
                             sRes = fText(arrParts(2))

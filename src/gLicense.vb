@@ -70,13 +70,13 @@ Friend NotInheritable Class gLicense
             _isTrial = False
             _isExpired = False
         Else
-            ' A missing or unreadable Created date counts as an ended trial.
+            ' A missing or unreadable Created date, or one after today, counts as an ended trial.
             Dim created As Date
             Dim daysUsed As Integer = TRIAL_DAYS + 1
             If Date.TryParse(gPrefs.ReadSetting("UserPrefs", "Created", False), created) Then
                 daysUsed = (Date.Today - created.Date).Days
             End If
-            _isTrial = (daysUsed <= TRIAL_DAYS)
+            _isTrial = (daysUsed >= 0 AndAlso daysUsed <= TRIAL_DAYS)
             _isExpired = Not _isTrial
         End If
     End Sub

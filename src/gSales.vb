@@ -347,7 +347,7 @@ Friend NotInheritable Class gSales
 								If keyGen.Length > 0 Then
 									fldCtl.Text = keyGen
 									fldCtl = cFlds.pnlForm.Controls("License_Key")
-									fldCtl.Text = gLicense.GenerateKeyCodeByName(keyGen)
+									If fldCtl IsNot Nothing Then fldCtl.Text = gLicense.GenerateKeyCodeByName(keyGen)
 								End If
 							Case "Merchant_Name"
 								Dim mName As String = ""

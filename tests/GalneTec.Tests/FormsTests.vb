@@ -11,12 +11,13 @@ Public Class FormsTests
         Try
             Dim frm = OpenRecordPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
             Assert.True(gData.TableExists(gData.CurrentConnectionString, "Address_Book"))
-            NewRecord(frm, "Contact_Category", "Friends", "First_Name", "Ann" & _tag, "Last_Name", "Lee")
+            NewRecord(frm, "Contact_Category", "Friends", "Company_Name", _tag & " Yahoo!", "First_Name", "Ann" & _tag, "Last_Name", "Lee")
             NewRecord(frm, "Contact_Category", "Work", "First_Name", "Bob" & _tag, "Last_Name", "Ray")
             UI.CloseMain()
 
             frm = OpenRecordPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
             UI.Run(Sub()
+                       Assert.Contains(_tag & " Yahoo!", frm.lstRecords.Items.Cast(Of String))
                        Assert.Contains("Ray, Bob" & _tag, frm.lstRecords.Items.Cast(Of String))
                        Assert.Equal("Ray, Bob" & _tag, frm.lstRecords.SelectedItem)
                        Assert.Equal("Bob" & _tag, RecordField(frm, "First_Name").Text)
@@ -420,6 +421,7 @@ Public Class FormsTests
             Assert.Equal("Doc" & _tag & " (File)", UI.Run(Function() frm.lstRecords.SelectedItem))
             UI.Run(Sub()
                        Dim pwd = DirectCast(RecordField(frm, "Link_Login_Password"), TextBox)
+                       Assert.False(pwd.Multiline)
                        DirectCast(RecordField(frm, "Link_Login_Password_2"), Button).PerformClick()
                        Assert.Equal("secret", Clipboard.GetText())
 
@@ -437,6 +439,33 @@ Public Class FormsTests
                        Assert.Equal(pwd.Text, Clipboard.GetText())
                        RecordFields(frm).btnCancel.PerformClick()
                    End Sub)
+        Finally
+            UI.CloseMain()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DesktopLinksStillCheckTheTypeAgainstThePathAfterARefusedSaveAndThenSave()
+        Dim target As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Kind" & _tag & ".txt")
+        IO.File.WriteAllText(target, "x")
+        Dim warning As String = ""
+        Try
+            Dim frm = OpenRecordPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
+            UI.AnswerDialogs(UI.Press("OK"), Sub(f)
+                                                 warning = UI.TextOf(f)
+                                                 UI.Press("OK")(f)
+                                             End Sub)
+            UI.Run(Sub()
+                       RecordFields(frm).btnNew.PerformClick()
+                       RecordFields(frm).btnSave.PerformClick()
+                       SetRecordFields(frm, "Link_Path", target, "Link_Type", "Folder")
+                   End Sub)
+            Assert.Contains("This link is a File, not a Folder.", warning)
+            UI.Run(Sub()
+                       SetRecordFields(frm, "Link_Category", "Docs", "Link_Name", "Kind" & _tag)
+                       RecordFields(frm).btnSave.PerformClick()
+                   End Sub)
+            Assert.Equal("Kind" & _tag & " (File)", UI.Run(Function() frm.lstRecords.SelectedItem))
         Finally
             UI.CloseMain()
         End Try

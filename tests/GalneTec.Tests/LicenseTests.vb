@@ -31,24 +31,28 @@ Public Class LicenseTests
     End Sub
 
     <Fact>
-    Public Sub ATrialOlderThan30DaysStartsExpiredAndUtilitiesShowsTheExpiryMessage()
+    Public Sub ATrialOlderThan30DaysOrStartedAfterTodayStartsExpiredAndUtilitiesShowsTheExpiryMessage()
         UI.Run(Sub() gPrefs.InitializePrefsFile())
         Dim created As String = gPrefs.ReadSetting("UserPrefs", "Created")
         Dim expiryMessage As String = ""
         Try
-            gPrefs.SaveSetting("UserPrefs", "Created", Today.AddDays(-31).ToString("MM/dd/yyyy") & " 9:00 AM")
-            gPrefs.SaveSetting("1StepMain", "LastPanel", "pnlUtilities")
-            UI.AnswerDialogs(Sub(f)
-                                 expiryMessage = UI.TextOf(f)
-                                 UI.Press("OK")(f)
-                             End Sub)
-            UI.Run(Sub() Main().Show())
+            For Each startDay In {-31, 1}
+                expiryMessage = ""
+                gPrefs.SaveSetting("UserPrefs", "Created", Today.AddDays(startDay).ToString("MM/dd/yyyy") & " 9:00 AM")
+                gPrefs.SaveSetting("1StepMain", "LastPanel", "pnlUtilities")
+                UI.AnswerDialogs(Sub(f)
+                                     expiryMessage = UI.TextOf(f)
+                                     UI.Press("OK")(f)
+                                 End Sub)
+                UI.Run(Sub() Main().Show())
 
-            Assert.Contains("30-Day Trial period has expired", expiryMessage)
-            Assert.True(gLicense.IsExpiredVersion)
-            Assert.False(gLicense.IsTrialVersion)
-            Assert.Contains("(TRIAL EXPIRED)", UI.Run(Function() Main().Text))
-            Assert.Empty(UI.Run(Function() Main().pnlUtilities.Controls.OfType(Of ctrlUtilities)().ToList()))
+                Assert.Contains("30-Day Trial period has expired", expiryMessage)
+                Assert.True(gLicense.IsExpiredVersion)
+                Assert.False(gLicense.IsTrialVersion)
+                Assert.Contains("(TRIAL EXPIRED)", UI.Run(Function() Main().Text))
+                Assert.Empty(UI.Run(Function() Main().pnlUtilities.Controls.OfType(Of ctrlUtilities)().ToList()))
+                UI.Run(Sub() Main().Close())
+            Next
         Finally
             gPrefs.SaveSetting("UserPrefs", "Created", created)
             UI.Run(Sub() Main().Close())

@@ -29,6 +29,7 @@ Friend Module SalesHelpers
     End Function
 
     Friend Sub SalesOption(form As ctrlFlds, text As String)
+        Assert.True(form.btnOptions.Enabled, "More Options is locked")
         form.btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = text).PerformClick()
     End Sub
 
@@ -182,6 +183,8 @@ Public Class SalesTests
         Dim store = MakeSalesStore()
         SaveSalesSettings(store, "No")
         gPrefs.SaveSetting(gApp.TBL_SALES, "SalesKeyGenerator", KeyGenerator, False)
+        File.AppendAllText(gLogs.LogFilePath, "")
+        Dim logStart = File.ReadAllText(gLogs.LogFilePath).Length
         Dim texts = UI.Run(Function()
                                Dim settings = OpenSalesSettings()
                                settings.btnNew.PerformClick()
@@ -194,6 +197,7 @@ Public Class SalesTests
                            End Function)
 
         Assert.Equal({"(([Total_Order] * 0.0349) + 0.49)", KeyGenerator}, texts)
+        Assert.Equal("", File.ReadAllText(gLogs.LogFilePath).Substring(logStart))
     End Sub
 
     <Fact>
@@ -297,11 +301,15 @@ Public Class SalesTests
             Threading.Thread.Sleep(200)
         End While
         Dim timerShown = UI.Run(Function() SalesPanel().pnlTimer.Visible)
+        Dim locked = UI.Run(Function() Not sales.btnNew.Enabled And Not sales.btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Check Outlook").Enabled)
         UI.Run(Sub() SalesOption(sales, "Stop Timer"))
+        WriteOrderMail(store, "Flo Late", "flo" & store("id") & "@buyer.example")
+        Threading.Thread.Sleep(1000)
 
-        Assert.True(timerShown)
+        Assert.True(timerShown And locked)
         Assert.Equal(1, SalesRows(gApp.TBL_SALES, "Main_Email_Address = '" & buyer & "'").Count)
         Assert.False(UI.Run(Function() SalesPanel().pnlTimer.Visible))
+        Assert.Equal({"Flo_Late.txt"}, SalesMailIn(store, "Inbox/Orders"))
     End Sub
 
     <Fact>
