@@ -66,15 +66,6 @@ Friend NotInheritable Class gCalcs
 
         Dim sRes As String = ""
 
-        ' '' is empty text. The branch that is the missing-item prefix keeps its closing space,
-        ' which the trim would take, because the link name follows it in RecordID.
-        Dim fText As Func(Of String, String) = Function(s As String) As String
-                                                   s = s.Trim()
-                                                   If s = "''" Then s = ""
-                                                   If s = gApp.NOTFOUNDTEXT.Trim() Then s = gApp.NOTFOUNDTEXT
-                                                   Return s
-                                               End Function
-
         Try
             formula = formula.Trim()
             sRes = formula
@@ -91,10 +82,10 @@ Friend NotInheritable Class gCalcs
                         ' The condition ends at the first "!" after its "=", so a value before it may hold "!".
                         Dim iEqual As Integer = sArgs.LastIndexOf("=", sArgs.IndexOf("!", sArgs.IndexOf("=")))
                         Dim arrParts As String() = sArgs.Substring(iEqual + 1).Split(New Char() {"!"c}, 3)
-                        If fText(sArgs.Substring(0, iEqual)) = fText(arrParts(0)) Then
-                            sRes = fText(arrParts(1))
+                        If FormulaText(sArgs.Substring(0, iEqual)) = FormulaText(arrParts(0)) Then
+                            sRes = FormulaText(arrParts(1))
                         Else
-                            sRes = fText(arrParts(2))
+                            sRes = FormulaText(arrParts(2))
                         End If
 
                     Case "@FULLADDRESS"
@@ -147,6 +138,17 @@ Friend NotInheritable Class gCalcs
 
         Return sRes
 
+    End Function
+
+    ''' <summary>
+    ''' A part of an @IF, trimmed; '' is empty text. The branch that is the missing-item prefix keeps its
+    ''' closing space, which the trim would take, because the link name follows it in RecordID.
+    ''' </summary>
+    Private Shared Function FormulaText(ByVal s As String) As String
+        s = s.Trim()
+        If s = "''" Then s = ""
+        If s = gApp.NOTFOUNDTEXT.Trim() Then s = gApp.NOTFOUNDTEXT
+        Return s
     End Function
 
 End Class

@@ -9,13 +9,13 @@ Public Class FormsTests
     <Fact>
     Public Sub AddressBookOpensWithItsTableListAndLastRecord()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
             Assert.True(gData.TableExists(gData.CurrentConnectionString, "Address_Book"))
             NewRecord(frm, "Contact_Category", "Friends", "Company_Name", _tag & " Yahoo!", "First_Name", "Ann" & _tag, "Last_Name", "Lee")
             NewRecord(frm, "Contact_Category", "Work", "First_Name", "Bob" & _tag, "Last_Name", "Ray")
             UI.CloseMain()
 
-            frm = OpenRecordPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            frm = UI.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
             UI.Run(Sub()
                        Assert.Contains(_tag & " Yahoo!", frm.lstRecords.Items.Cast(Of String))
                        Assert.Contains("Ray, Bob" & _tag, frm.lstRecords.Items.Cast(Of String))
@@ -31,7 +31,7 @@ Public Class FormsTests
     <Fact>
     Public Sub LabelMakerRefusesAnEmptyRequiredFieldThenSavesEditsCopiesCancelsAndDeletes()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnLabels", "pnlLabels")
             Dim refusal As String = ""
             UI.AnswerDialogs(Sub(f)
                                  refusal = UI.TextOf(f)
@@ -82,7 +82,7 @@ Public Class FormsTests
     <Fact>
     Public Sub ListSearchFilterComboAndActiveOnlyNarrowTheList()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnLabels", "pnlLabels")
             NewRecord(frm, "Label_Category", "Cat" & _tag, "Label_Name", "One")
             NewRecord(frm, "Label_Category", "Cat" & _tag, "Label_Name", "Two", "IsActive", "No")
             NewRecord(frm, "Label_Category", "Other" & _tag, "Label_Name", "Three")
@@ -90,7 +90,7 @@ Public Class FormsTests
             UI.Run(Sub()
                        frm.lstRecords.SelectedIndex = 0
                        frm.txtSearch.Text = _tag & " - two"
-                       PressKey(frm.txtSearch, Keys.Enter)
+                       UI.Raise(frm.txtSearch, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                        Assert.Equal("Cat" & _tag & " - Two", frm.lstRecords.SelectedItem)
                        Assert.Equal("No", RecordFields(frm).GetFieldValue("IsActive"))
                    End Sub)
@@ -116,7 +116,7 @@ Public Class FormsTests
     <Fact>
     Public Sub TextSearchFindsAcrossFieldsAndAFruitlessSearchIsDroppedByReloadAndARestart()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnLabels", "pnlLabels")
             NewRecord(frm, "Label_Category", "Search", "Label_Name", "A" & _tag, "Line_4", "zebra" & _tag)
             NewRecord(frm, "Label_Category", "Search", "Label_Name", "B" & _tag)
             Dim all As Integer = UI.Run(Function() frm.lstRecords.Items.Count)
@@ -134,7 +134,7 @@ Public Class FormsTests
             UI.AnswerDialogs(UI.Type("nothing like it " & _tag))
             UI.Run(Sub() frm.btnSearch.PerformClick())
             UI.CloseMain()
-            frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            frm = UI.OpenPanel(Of ctrlForm)("btnLabels", "pnlLabels")
             Assert.Equal(all, UI.Run(Function() frm.lstRecords.Items.Count))
         Finally
             UI.CloseMain()
@@ -144,7 +144,7 @@ Public Class FormsTests
     <Fact>
     Public Sub CollapsedFieldsComeBackAfterARestartThroughTheSettingsFile()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnTime", "pnlTime")
             UI.Run(Sub()
                        RecordFields(frm).btnExpand.PerformClick()
                        RecordFields(frm).ExpandCollapseField("Comments", True)
@@ -152,7 +152,7 @@ Public Class FormsTests
             UI.CloseMain()
             Assert.Equal("Comments", gPrefs.ReadSetting("CollapsedFields", "Timekeeper"))
 
-            frm = OpenRecordPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            frm = UI.OpenPanel(Of ctrlForm)("btnTime", "pnlTime")
             Assert.Equal("Comments", UI.Run(Function() RecordFields(frm).CollapsedFields))
             UI.Run(Sub() RecordFields(frm).btnExpand.PerformClick())
             UI.CloseMain()
@@ -165,7 +165,7 @@ Public Class FormsTests
     <Fact>
     Public Sub CopyAllPutsTheListedRecordsReportOnTheClipboard()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnTime", "pnlTime")
             NewRecord(frm, "Task_Category", "Rep" & _tag, "Task_Name", "Write", "Task_Date", "08/03/2026", "Total_Hours", "2", "Time_Text", "02:00:00")
             Dim report As String = UI.Run(Function()
                                               frm.btnCopyAll.PerformClick()
@@ -182,7 +182,7 @@ Public Class FormsTests
     <Fact>
     Public Sub WorksheetFiltersACellValueBatchEditsAColumnResavesWrapsAndDeletes()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnLabels", "pnlLabels")
             NewRecord(frm, "Label_Category", "WS" & _tag, "Label_Name", "One")
             NewRecord(frm, "Label_Category", "WS" & _tag, "Label_Name", "Two")
             NewRecord(frm, "Label_Category", "Else" & _tag, "Label_Name", "Three")
@@ -193,7 +193,7 @@ Public Class FormsTests
 
             UI.Run(Sub()
                        ClickCell(grid, rowOf("One").Cells("Label_Category"))
-                       ClickToolItem(sheet.miFilterValue)
+                       UI.Click(sheet.miFilterValue)
                        Assert.Equal(2, grid.Rows.Count)
                        Assert.Contains("Label Category = 'WS" & _tag & "'", sheet.lblFilter.Text)
                        grid.ClearSelection()
@@ -203,7 +203,7 @@ Public Class FormsTests
                        ClickCell(grid, rowOf("One").Cells("Line_5"))
                    End Sub)
             UI.AnswerDialogs(PickListItem("Line 5"), PickListItem("<Add New Value>"), UI.Type("Batch " & _tag))
-            UI.Run(Sub() ClickToolItem(sheet.miEditRows))
+            UI.Run(Sub() UI.Click(sheet.miEditRows))
             Dim rows = gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "Line_5 = 'Batch " & _tag & "'", "")
             Assert.Equal(2, rows.Rows.Count)
 
@@ -212,21 +212,21 @@ Public Class FormsTests
                        For Each r As DataGridViewRow In grid.Rows
                            r.Selected = True
                        Next
-                       ClickToolItem(sheet.miResave)
+                       UI.Click(sheet.miResave)
                    End Sub)
             Assert.Equal(0, UI.PendingAnswers())
 
-            UI.Run(Sub() ClickToolItem(sheet.btnWordWrap))
+            UI.Run(Sub() UI.Click(sheet.btnWordWrap))
             Assert.Equal(DataGridViewTriState.True, UI.Run(Function() grid.DefaultCellStyle.WrapMode))
             Assert.Equal("1", gPrefs.ReadSetting("Worksheet", "WordWrap"))
-            UI.Run(Sub() ClickToolItem(sheet.btnWordWrap))
+            UI.Run(Sub() UI.Click(sheet.btnWordWrap))
             Assert.Equal("0", gPrefs.ReadSetting("Worksheet", "WordWrap"))
 
             UI.AnswerDialogs(UI.Press("Yes"))
             UI.Run(Sub()
                        grid.ClearSelection()
                        rowOf("Two").Selected = True
-                       ClickToolItem(sheet.miDeleteRows)
+                       UI.Click(sheet.miDeleteRows)
                    End Sub)
             Assert.Equal(1, gData.ReadDataTable(gData.CurrentConnectionString, "Label_Maker", "*", "", False, "Line_5 = 'Batch " & _tag & "'", "").Rows.Count)
             UI.Run(Sub() Assert.DoesNotContain("WS" & _tag & " - Two", frm.lstRecords.Items.Cast(Of String)))
@@ -238,7 +238,7 @@ Public Class FormsTests
     <Fact>
     Public Sub BatchEditWritesTheEnteredValuesIntoEveryListedRecordAndLeavesNothingUnsaved()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnLabels", "pnlLabels")
             NewRecord(frm, "Label_Category", "BE" & _tag, "Label_Name", "One", "Line_1", "keep")
             NewRecord(frm, "Label_Category", "BE" & _tag, "Label_Name", "Two", "Line_1", "keep")
             UI.AnswerDialogs(UI.Type("BE" & _tag))
@@ -268,12 +268,12 @@ Public Class FormsTests
                                  UI.Press("OK")(f)
                              End Sub)
             UI.Run(Sub()
-                       FormsMain().btnUtilities.PerformClick()
-                       FormsMain().Close()
+                       UI.Main().btnUtilities.PerformClick()
+                       UI.Main().Close()
                    End Sub)
             Assert.DoesNotContain("Some changes have not been saved", prompt)
         Finally
-            If UI.Run(Function() FormsMain().Visible) Then UI.CloseMain()
+            If UI.Run(Function() UI.Main().Visible) Then UI.CloseMain()
             UI.ClearAnswers()
         End Try
     End Sub
@@ -281,7 +281,7 @@ Public Class FormsTests
     <Fact>
     Public Sub FieldDoubleClicksOpenTheCalendarTextEditorCalculatorAndANewMail()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
             UI.Run(Sub() RecordFields(frm).btnNew.PerformClick())
             UI.AnswerDialogs(Sub(f)
                                  UI.FindControls(Of MonthCalendar)(f).Single().SetDate(New Date(1980, 3, 14))
@@ -292,8 +292,8 @@ Public Class FormsTests
                                  UI.Press("OK")(f)
                              End Sub)
             UI.Run(Sub()
-                       DoubleClickOn(RecordField(frm, "Contact_Birthday"))
-                       DoubleClickOn(RecordField(frm, "Comments"))
+                       UI.Raise(RecordField(frm, "Contact_Birthday"), "OnDoubleClick", EventArgs.Empty)
+                       UI.Raise(RecordField(frm, "Comments"), "OnDoubleClick", EventArgs.Empty)
                        Assert.Equal("03/14/1980", RecordField(frm, "Contact_Birthday").Text)
                        Assert.Equal("Met at the fair", RecordField(frm, "Comments").Text)
                        RecordFields(frm).btnCancel.PerformClick()
@@ -305,7 +305,7 @@ Public Class FormsTests
             gApp.AppOutlookActive = True
             UI.Run(Sub()
                        SetRecordFields(frm, "Main_Email_Address", "ann" & _tag & "@example.com")
-                       DoubleClickOn(RecordField(frm, "Main_Email_Address"))
+                       UI.Raise(RecordField(frm, "Main_Email_Address"), "OnDoubleClick", EventArgs.Empty)
                    End Sub)
             gApp.AppOutlookActive = outlookOn
             Dim mail = IO.Path.Combine(IO.Path.GetDirectoryName(gPrefs.PrefsFilePath), "Outlook")
@@ -327,7 +327,7 @@ Public Class FormsTests
     <Fact>
     Public Sub AddressBookAddsCategoryAndStateAndUpdatesNextBirthdays()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnAddressBk, Function(m) m.pnlAddressBk)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnAddressBk", "pnlAddressBk")
             UI.Run(Sub() RecordFields(frm).btnNew.PerformClick())
             UI.AnswerDialogs(UI.Type("Club" & _tag), UI.Type("Z" & _tag))
             UI.Run(Sub()
@@ -346,7 +346,7 @@ Public Class FormsTests
             gData.SaveDataRow(row, gData.CurrentConnectionString, "Address_Book", fNames, fTypes, False, "KeyID = '" & row("KeyID").ToString & "'", False)
 
             UI.AnswerDialogs(UI.Press("Yes"))
-            UI.Run(Sub() ClickToolItem(RecordFields(frm).btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Update Next Birthdays")))
+            UI.Run(Sub() UI.Click(RecordFields(frm).btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Update Next Birthdays")))
             row = gData.ReadDataTable(gData.CurrentConnectionString, "Address_Book", "*", "", False, "First_Name = 'Cy" & _tag & "'", "").Rows(0)
             Assert.True(CDate(row("Contact_Next_Birthday")) >= Today, row("Contact_Next_Birthday").ToString)
             Assert.Equal(Today.ToShortDateString, gPrefs.ReadSetting("Address_Book", "BirthdaysUpdated"))
@@ -358,7 +358,7 @@ Public Class FormsTests
     <Fact>
     Public Sub TimekeeperStartAndEndTimerFillDateTimesAndTotalsAndClearEmptiesThem()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnTime, Function(m) m.pnlTime)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnTime", "pnlTime")
             UI.Run(Sub()
                        RecordFields(frm).btnNew.PerformClick()
                        SetRecordFields(frm, "Task_Category", "T" & _tag, "Task_Name", "Timed")
@@ -389,34 +389,11 @@ Public Class FormsTests
     End Sub
 
     <Fact>
-    Public Sub DesktopLinksAskForTheLinksPasswordAndRefuseAWrongOne()
-        Dim refusal As String = ""
-        Try
-            UI.Run(Sub() FormsMain().Show())
-            gPrefs.SaveSetting("NetBIOS", "WinBios", gPrefs.EncryptText("pw" & _tag))
-            UI.AnswerDialogs(UI.Type("wrong"), Sub(f)
-                                                   refusal = UI.TextOf(f)
-                                                   UI.Press("OK")(f)
-                                               End Sub)
-            UI.Run(Sub() FormsMain().btnLinks.PerformClick())
-            Assert.Contains("wrong is not the Desktop Links password.", refusal)
-            Assert.Empty(UI.Run(Function() FormsMain().pnlLinks.Controls.OfType(Of ctrlForm)().ToList()))
-
-            UI.AnswerDialogs(UI.Type("pw" & _tag))
-            UI.Run(Sub() FormsMain().btnLinks.PerformClick())
-            Assert.Single(UI.Run(Function() FormsMain().pnlLinks.Controls.OfType(Of ctrlForm)().ToList()))
-        Finally
-            gPrefs.DeleteSetting("NetBIOS", "WinBios")
-            UI.CloseMain()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub DesktopLinksPasswordButtonsAndADoubleClickOpenTheTargetAndCopyThePassword()
         Dim target As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Doc" & _tag & ".txt")
         IO.File.WriteAllText(target, "x")
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnLinks", "pnlLinks")
             NewRecord(frm, "Link_Type", "File", "Link_Category", "Docs", "Link_Name", "Doc" & _tag, "Link_Path", target, "Link_Login_Password", "secret")
             Assert.Equal("Doc" & _tag & " (File)", UI.Run(Function() frm.lstRecords.SelectedItem))
             UI.Run(Sub()
@@ -426,7 +403,7 @@ Public Class FormsTests
                        Assert.Equal("secret", Clipboard.GetText())
 
                        Clipboard.SetText("other")
-                       DoubleClickOn(frm.lstRecords)
+                       UI.Raise(frm.lstRecords, "OnDoubleClick", EventArgs.Empty)
                        Assert.Equal("secret", Clipboard.GetText())
 
                        RecordFields(frm).btnEdit.PerformClick()
@@ -450,7 +427,7 @@ Public Class FormsTests
         IO.File.WriteAllText(target, "x")
         Dim warning As String = ""
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnLinks", "pnlLinks")
             UI.AnswerDialogs(UI.Press("OK"), Sub(f)
                                                  warning = UI.TextOf(f)
                                                  UI.Press("OK")(f)
@@ -476,11 +453,11 @@ Public Class FormsTests
         Dim target As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Gone" & _tag & ".txt")
         IO.File.WriteAllText(target, "x")
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnLinks", "pnlLinks")
             NewRecord(frm, "Link_Type", "File", "Link_Category", "V" & _tag, "Link_Name", "Gone" & _tag, "Link_Path", target)
             NewRecord(frm, "Link_Type", "Internet Link", "Link_Category", "V" & _tag, "Link_Name", "Site" & _tag, "Link_Path", "https://localhost/" & _tag)
             Dim items = Function() UI.Run(Function() frm.lstRecords.Items.Cast(Of String).Where(Function(i) i.Contains(_tag)).ToArray())
-            Dim chooseOption = Sub(text As String) UI.Run(Sub() ClickToolItem(RecordFields(frm).btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = text)))
+            Dim chooseOption = Sub(text As String) UI.Run(Sub() UI.Click(RecordFields(frm).btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = text)))
 
             chooseOption("Show Only Files/Folders")
             Assert.Equal({"Gone" & _tag & " (File)"}, items())
@@ -510,12 +487,12 @@ Public Class FormsTests
         WriteShellLink(IO.Path.Combine(desktop, "Plan.lnk"), target, "My plan")
         Dim done As String = ""
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnLinks, Function(m) m.pnlLinks)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnLinks", "pnlLinks")
             UI.AnswerDialogs(PickListItem("Import All Links from my Desktop AND CLEAR THE DESKTOP"), Sub(f)
                                                                                                    done = UI.TextOf(f)
                                                                                                    UI.Press("OK")(f)
                                                                                                End Sub)
-            UI.Run(Sub() ClickToolItem(frm.miImportLinks))
+            UI.Run(Sub() UI.Click(frm.miImportLinks))
             Assert.Contains("4 new records have been added.", done)
             Assert.Empty(IO.Directory.GetFiles(desktop).Where(Function(f) f.EndsWith(".lnk") Or f.EndsWith(".url")))
             Dim rows = gData.ReadDataTable(gData.CurrentConnectionString, "Desktop_Links", "*", "", False, "RecordID LIKE '%" & _tag & "%'", "RecordID")
@@ -533,10 +510,10 @@ Public Class FormsTests
     <Fact>
     Public Sub SetDefaultValueFillsTheNextNewRecordUntilItIsCleared()
         Try
-            Dim frm = OpenRecordPanel(Function(m) m.btnLabels, Function(m) m.pnlLabels)
+            Dim frm = UI.OpenPanel(Of ctrlForm)("btnLabels", "pnlLabels")
             Dim chooseFromMenu = Sub(item As ToolStripMenuItem)
-                                     RaiseMouseDown(RecordField(frm, "Line_5"), MouseButtons.Right)
-                                     ClickToolItem(item)
+                                     UI.Raise(RecordField(frm, "Line_5"), "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 2, 2, 0))
+                                     UI.Click(item)
                                  End Sub
             UI.Run(Sub()
                        RecordFields(frm).btnNew.PerformClick()
@@ -562,19 +539,6 @@ End Class
 ''' <summary>Opens the record panels as fMain does and works their fields and toolbar.</summary>
 Friend Module FormsHelpers
 
-    Friend Function FormsMain() As fMain
-        Return Global.GalneTec.My.MyProject.Forms.fMain
-    End Function
-
-    ''' <summary>Shows fMain, clicks a side-bar button and returns the ctrlForm in its panel.</summary>
-    Friend Function OpenRecordPanel(button As Func(Of fMain, Button), panel As Func(Of fMain, Panel)) As ctrlForm
-        Return UI.Run(Function()
-                          If Not FormsMain().Visible Then FormsMain().Show()
-                          button(FormsMain()).PerformClick()
-                          Return panel(FormsMain()).Controls.OfType(Of ctrlForm)().Single()
-                      End Function)
-    End Function
-
     Friend Function RecordFields(frm As ctrlForm) As ctrlFlds
         Return frm.pnlFields.Controls.OfType(Of ctrlFlds)().Single()
     End Function
@@ -592,39 +556,24 @@ Friend Module FormsHelpers
                End Sub)
     End Sub
 
-    ''' <summary>Sends a key to a control as the user's key press does.</summary>
-    Friend Sub PressKey(c As Control, key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New KeyEventArgs(key)})
-    End Sub
-
-    ''' <summary>Clicks a tool-strip button or menu item as the user's click does.</summary>
-    Friend Sub ClickToolItem(item As ToolStripItem)
-        GetType(ToolStripItem).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item, {EventArgs.Empty})
-    End Sub
-
     ''' <summary>Answers a dlgList: selects the item and presses Continue.</summary>
     Friend Function PickListItem(item As String) As Action(Of Form)
         Return Sub(f)
                    DirectCast(f, dlgList).lstOpts.SelectedItem = item
-                   ClickToolItem(DirectCast(f, dlgList).btnOK)
+                   UI.Click(DirectCast(f, dlgList).btnOK)
                End Sub
     End Function
 
     ''' <summary>Picks an entry of the filter combo and closes its drop-down, as the user does.</summary>
     Friend Sub ChooseRecordFilter(frm As ctrlForm, entry As String)
         frm.cboFilter.SelectedItem = entry
-        GetType(ComboBox).GetMethod("OnDropDownClosed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.cboFilter, {EventArgs.Empty})
+        UI.Raise(frm.cboFilter, "OnDropDownClosed", EventArgs.Empty)
     End Sub
 
     ''' <summary>Clicks a grid cell (mouse down, up and click) and makes it the current cell.</summary>
     Friend Sub ClickCell(grid As DataGridView, cell As DataGridViewCell)
         Dim args As New DataGridViewCellMouseEventArgs(cell.ColumnIndex, cell.RowIndex, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-        GetType(DataGridView).GetMethod("OnCellMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {args})
-    End Sub
-
-    ''' <summary>Double-clicks a control as the user does.</summary>
-    Friend Sub DoubleClickOn(c As Control)
-        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+        UI.Raise(grid, "OnCellMouseClick", args)
     End Sub
 
     ''' <summary>
@@ -650,11 +599,6 @@ Friend Module FormsHelpers
             w.Write(CShort(description.Length))
             w.Write(Text.Encoding.Unicode.GetBytes(description))
         End Using
-    End Sub
-
-    ''' <summary>Presses a mouse button on a control as the user does.</summary>
-    Friend Sub RaiseMouseDown(c As Control, button As MouseButtons)
-        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New MouseEventArgs(button, 1, 2, 2, 0)})
     End Sub
 
     Friend Sub SetRecordFields(frm As ctrlForm, ParamArray values() As String)

@@ -10,22 +10,21 @@ Friend Module SalesHelpers
 
     ''' <summary>The Sales_System form: fMain shown and its Sales label clicked.</summary>
     Friend Function OpenSales() As ctrlFlds
-        Dim main = Global.GalneTec.My.MyProject.Forms.fMain
-        main.Show()
-        UI.Click(main.btnSales)
+        UI.Main().Show()
+        UI.Click(UI.Main().btnSales)
         Application.DoEvents()
-        Return UI.FindControls(Of ctrlFlds)(main.pnlSales).First()
+        Return UI.FindControls(Of ctrlFlds)(UI.Main().pnlSales).First()
     End Function
 
     ''' <summary>The Sales_Settings form, opened by the Sales form's "Open Settings" option.</summary>
     Friend Function OpenSalesSettings() As ctrlFlds
         SalesOption(OpenSales(), "Open Settings")
         Application.DoEvents()
-        Return UI.FindControls(Of ctrlFlds)(Global.GalneTec.My.MyProject.Forms.fMain.pnlSalesSettings).First()
+        Return UI.FindControls(Of ctrlFlds)(UI.Main().pnlSalesSettings).First()
     End Function
 
     Friend Function SalesPanel() As ctrlForm
-        Return UI.FindControls(Of ctrlForm)(Global.GalneTec.My.MyProject.Forms.fMain.pnlSales).First()
+        Return UI.FindControls(Of ctrlForm)(UI.Main().pnlSales).First()
     End Function
 
     Friend Sub SalesOption(form As ctrlFlds, text As String)

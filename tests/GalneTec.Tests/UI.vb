@@ -96,9 +96,9 @@ Friend Module UI
                End Sub
     End Function
 
-    ''' <summary>Clicks any control, a Label too, as the user's click raises its Click event.</summary>
-    Friend Sub Click(c As Control)
-        Raise(c, "OnClick", EventArgs.Empty)
+    ''' <summary>Clicks any control, a Label too, or tool strip item, as the user's click raises its Click event.</summary>
+    Friend Sub Click(target As Object)
+        Raise(target, "OnClick", EventArgs.Empty)
     End Sub
 
     ''' <summary>Raises a control's (or tool strip item's) protected On... method, as the user's mouse or key does.</summary>
