@@ -34,9 +34,9 @@ Friend NotInheritable Class gFileZip
 
         Try
             If File.Exists(zipPath) Then File.Delete(zipPath)
-            Dim root = Path.GetFullPath(folder).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
+            Dim root As String = Path.GetFullPath(folder).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
             Using archive As ZipArchive = ZipFile.Open(zipPath, ZipArchiveMode.Create)
-                For Each filePath In Directory.GetFiles(root, "*", SearchOption.AllDirectories)
+                For Each filePath As String In Directory.GetFiles(root, "*", SearchOption.AllDirectories)
                     Try
                         archive.CreateEntryFromFile(filePath, filePath.Substring(root.Length).Replace(Path.DirectorySeparatorChar, "/"c))
                     Catch ex As IOException
@@ -61,8 +61,8 @@ Friend NotInheritable Class gFileZip
 
         Try
             Using archive As ZipArchive = ZipFile.OpenRead(zipPath)
-                For Each entry In archive.Entries
-                    Dim target = Path.Combine(folder, entry.FullName)
+                For Each entry As ZipArchiveEntry In archive.Entries
+                    Dim target As String = Path.Combine(folder, entry.FullName)
                     Directory.CreateDirectory(Path.GetDirectoryName(target))
                     If entry.Name.Length > 0 Then entry.ExtractToFile(target, True)
                 Next
