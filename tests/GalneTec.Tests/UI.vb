@@ -1,4 +1,4 @@
-Imports System.Threading
+﻿Imports System.Threading
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -108,7 +108,9 @@ Friend Module UI
 
     ''' <summary>The program's main window, as its start makes it.</summary>
     Friend Function Main() As fMain
-        Return Global.GalneTec.My.MyProject.Forms.fMain
+        Dim openMain As fMain = Global.GalneTec.My.MyProject.Forms.fMain
+        TrackPanels(openMain)
+        Return openMain
     End Function
 
     ''' <summary>Shows fMain and presses its side-bar button; returns the control of type T in that panel.</summary>
@@ -177,6 +179,7 @@ Friend Module UI
     ''' </summary>
     Private Sub StopThread(sender As Object, e As EventArgs)
         _invoker.BeginInvoke(New Action(Sub()
+                                            ClosedPanelTimer_Tick(Nothing, EventArgs.Empty)
                                             GC.Collect()
                                             GC.WaitForPendingFinalizers()
                                             Application.ExitThread()
@@ -191,16 +194,19 @@ Friend Module UI
     ''' </summary>
     Private Sub ClosedPanelTimer_Tick(sender As Object, e As EventArgs) Handles _closedPanelTimer.Tick
         For Each openMain As fMain In Application.OpenForms.OfType(Of fMain)().ToList()
-            If _mainForms.Add(openMain) Then
-                For Each formPanel As Panel In openMain.pnlForms.Controls.OfType(Of Panel)()
-                    AddHandler formPanel.ControlRemoved, Sub(s, args) _closedPanels.Add(args.Control)
-                Next
-            End If
+            TrackPanels(openMain)
         Next
         For Each closed As Control In _closedPanels.Where(Function(c) c.Parent Is Nothing AndAlso Not c.IsDisposed).ToList()
             closed.Dispose()
         Next
         _closedPanels.RemoveAll(Function(c) c.IsDisposed)
+    End Sub
+
+    Private Sub TrackPanels(openMain As fMain)
+        If Not _mainForms.Add(openMain) Then Return
+        For Each formPanel As Panel In openMain.pnlForms.Controls.OfType(Of Panel)()
+            AddHandler formPanel.ControlRemoved, Sub(s, args) _closedPanels.Add(args.Control)
+        Next
     End Sub
 
     Private Sub Start()
