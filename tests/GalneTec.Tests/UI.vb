@@ -1,4 +1,4 @@
-﻿Imports System.Threading
+Imports System.Threading
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
