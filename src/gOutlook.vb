@@ -1845,6 +1845,8 @@ Friend NotInheritable Class gOutlook
                 If thisTbl.Rows.Count > 0 Then
                     For rowIdx = 0 To thisTbl.Rows.Count - 1
                         selectedFolderToMoveInto = thisTbl.Rows(rowIdx)("Folder_Name").ToString
+                        ' Search rows carry a "Folder: " prefix before the folder's name.
+                        If selectedFolderToMoveInto.StartsWith("Folder: ") Then selectedFolderToMoveInto = selectedFolderToMoveInto.Substring(8)
                         accountForFolderToMove = thisTbl.Rows(rowIdx)("Email_Account").ToString
                         outlookKeyID = thisTbl.Rows(rowIdx)("Outlook_KeyID").ToString
                         outlookFromAddr = thisTbl.Rows(rowIdx)("Sender_Email_Address").ToString

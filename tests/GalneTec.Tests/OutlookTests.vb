@@ -110,6 +110,28 @@ Public Class OutlookTests
         Assert.Equal(0, UI.PendingAnswers())
         Assert.True(File.Exists(Path.Combine(store, "Junk Email", "lunch.txt")))
         Assert.Equal({"old@junk.example", "carol@test.example"}, File.ReadAllLines(Path.Combine(store, "Junk E-Mail.rule")))
+
+        ' A search of the Junk folder itself: the message already there is skipped.
+        File.WriteAllText(Path.Combine(store, "Junk E-Mail.rule"), "old@junk.example" & vbLf)
+        Dim pickJunk As Action(Of Form) = Sub(f)
+                                              Dim picker = DirectCast(f, dlgList)
+                                              picker.lstOpts.SelectedItem = picker.lstOpts.Items.Cast(Of String).First(Function(i) i.StartsWith("     --- Junk Email ") AndAlso i.EndsWith(mail("work")))
+                                              picker.btnOK.PerformClick()
+                                          End Sub
+        Dim done As String = ""
+        UI.AnswerDialogs(UI.Type("noon"), pickJunk, UI.Press("Yes"), Sub(f)
+                                                                          done = UI.TextOf(f)
+                                                                          UI.Press("OK")(f)
+                                                                      End Sub)
+        UI.Run(Sub()
+                   Dim panel = OutlookHelpers.OpenOutlookPanel()
+                   panel.btnStart.PerformClick()
+                   panel.btnJunk.PerformClick()
+               End Sub)
+
+        Assert.Equal(0, UI.PendingAnswers())
+        Assert.Contains("0 message was moved.", done)
+        Assert.Equal({"old@junk.example"}, File.ReadAllLines(Path.Combine(store, "Junk E-Mail.rule")))
     End Sub
 
     <Fact>
