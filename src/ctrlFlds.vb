@@ -551,7 +551,7 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
     ''' <summary>
     ''' Sets the toolbar buttons and field controls for the current _pageMode. Add and Edit enable
     ''' only Save and Cancel, and not while the timer runs. Every other mode enables New, plus Edit,
-    ''' Delete, Copy and Print when a record is shown.
+    ''' Delete, Copy and Print when a record is shown; New and Edit stay off while the timer runs.
     ''' </summary>
     Friend Sub EnableButtons()
         On Error Resume Next
@@ -592,7 +592,7 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
 
             Case Else
                 btnNew.Enabled = Not _timerIsRunning
-                btnEdit.Enabled = _hasData
+                btnEdit.Enabled = _hasData And Not _timerIsRunning
                 btnDelete.Enabled = _hasData
                 btnSave.Enabled = False
                 btnCancel.Enabled = False
@@ -2923,7 +2923,7 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
     Friend Event _FillListData()
     Friend Shadows Event _ToggleColor()
     ''' <summary>
-    ''' The running flag is set after _TimerStart is raised. EnableButtons then locks New and More
+    ''' The running flag is set after _TimerStart is raised. EnableButtons then locks New, Edit and More
     ''' Options but Stop Timer, or Save and Cancel in add or edit mode, until TimerStop.
     ''' </summary>
     Friend Sub TimerStart(ByVal taskDate As String)

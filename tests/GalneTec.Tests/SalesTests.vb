@@ -300,7 +300,7 @@ Public Class SalesTests
             Threading.Thread.Sleep(200)
         End While
         Dim timerShown = UI.Run(Function() SalesPanel().pnlTimer.Visible)
-        Dim locked = UI.Run(Function() Not sales.btnNew.Enabled And Not sales.btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Check Outlook").Enabled)
+        Dim locked = UI.Run(Function() Not sales.btnNew.Enabled And Not sales.btnEdit.Enabled And Not sales.btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Check Outlook").Enabled)
         UI.Run(Sub() SalesOption(sales, "Stop Timer"))
         WriteOrderMail(store, "Flo Late", "flo" & store("id") & "@buyer.example")
         Threading.Thread.Sleep(1000)
