@@ -8,13 +8,18 @@ Imports System.IO
 ''' </summary>
 Friend NotInheritable Class gCalcs
 
+    ' Stand in for a field value's own "!" and "=", so they are not taken for the formula's separators.
+    Private Const VALUEBANG As Char = ChrW(&HE000)
+    Private Const VALUEEQUAL As Char = ChrW(&HE001)
+
     ''' <summary>
     ''' Replaces every [Field] of the list with that field's value in the row (DBNull gives "").
     ''' With formatValues each value is first shown by its field format (gUtils.FormatDisplayText),
     ''' e.g. a "d" date as a short date and an "n2" number rounded to two places. Without
     ''' groupDigits the thousands separators are taken out of number values again, so they can be
     ''' worked out by @NUMBER. A value that itself holds references, such as the Fee_Formula text
-    ''' "(([Total_Order] * 0.0349) + 0.49)", has them replaced in a second pass. Any error gives "".
+    ''' "(([Total_Order] * 0.0349) + 0.49)", has them replaced in a second pass. A value's "!" and
+    ''' "=" are handed over stood in for; EvaluateFieldFormula gives them back. Any error gives "".
     ''' </summary>
     Friend Shared Function ReplaceFieldNamesWithValues(ByRef dRow As DataRow, ByRef flds As String(), ByRef fmts As String(), ByVal formula As String, ByVal formatValues As Boolean, ByVal groupDigits As Boolean) As String
 
@@ -35,7 +40,7 @@ Friend NotInheritable Class gCalcs
                         If Not groupDigits AndAlso Not TypeOf objVal Is String AndAlso IsNumeric(objVal) Then
                             sVal = sVal.Replace(CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator, "")
                         End If
-                        sRes = sRes.Replace(sTag, sVal)
+                        sRes = sRes.Replace(sTag, sVal.Replace("!"c, VALUEBANG).Replace("="c, VALUEEQUAL))
                     End If
                 Next
                 If Not sRes.Contains("[") Then Exit For
@@ -61,6 +66,7 @@ Friend NotInheritable Class gCalcs
     ''' applies the next operation to the result so far. A date that does not parse gives "".
     ''' A formula that fails is logged with the record key and leaves the field at currentValue.
     ''' The result is converted by the field's type in ValidateRow, so fieldType is not read here.
+    ''' The "!" and "=" of field values are given back in the dates, the path and the result.
     ''' </summary>
     Friend Shared Function EvaluateFieldFormula(ByVal formula As String, ByVal currentValue As String, ByVal recordKeyID As String, ByVal fieldType As String) As String
 
@@ -74,15 +80,14 @@ Friend NotInheritable Class gCalcs
                 Dim iOpen As Integer = formula.IndexOf("(")
                 Dim sName As String = formula.Substring(0, iOpen).Trim().ToUpper()
                 Dim sArgs As String = formula.Substring(iOpen + 1, formula.Length - iOpen - 2)
-                Dim sDate As String = sArgs.Trim()
+                Dim sDate As String = ValueText(sArgs.Trim())
 
                 Select Case sName
 
                     Case "@IF"
-                        ' The condition ends at the first "!" after its "=", so a value before it may hold "!".
-                        Dim iEqual As Integer = sArgs.LastIndexOf("=", sArgs.IndexOf("!", sArgs.IndexOf("=")))
-                        Dim arrParts As String() = sArgs.Substring(iEqual + 1).Split(New Char() {"!"c}, 3)
-                        If FormulaText(sArgs.Substring(0, iEqual)) = FormulaText(arrParts(0)) Then
+                        Dim arrParts As String() = sArgs.Split(New Char() {"!"c}, 3)
+                        Dim iEqual As Integer = arrParts(0).LastIndexOf("=")
+                        If FormulaText(arrParts(0).Substring(0, iEqual)) = FormulaText(arrParts(0).Substring(iEqual + 1)) Then
                             sRes = FormulaText(arrParts(1))
                         Else
                             sRes = FormulaText(arrParts(2))
@@ -111,7 +116,7 @@ Friend NotInheritable Class gCalcs
 
                     Case "@ITEMEXISTS"
                         Dim iComma As Integer = sArgs.LastIndexOf(",")
-                        Dim sPath As String = sArgs.Substring(0, iComma).Trim()
+                        Dim sPath As String = ValueText(sArgs.Substring(0, iComma).Trim())
                         Dim sType As String = sArgs.Substring(iComma + 1).Trim()
                         sRes = "No"
                         If sType = "Internet Link" OrElse File.Exists(sPath) OrElse Directory.Exists(sPath) Then
@@ -130,6 +135,7 @@ Friend NotInheritable Class gCalcs
 
                 End Select
             End If
+            sRes = ValueText(sRes)
 
         Catch ex As Exception
             gLogs.WriteToLog(ex, False, "Record " & recordKeyID & ": " & formula)
@@ -149,6 +155,11 @@ Friend NotInheritable Class gCalcs
         If s = "''" Then s = ""
         If s = gApp.NOTFOUNDTEXT.Trim() Then s = gApp.NOTFOUNDTEXT
         Return s
+    End Function
+
+    ''' <summary>Gives a field value's stood-in "!" and "=" back.</summary>
+    Private Shared Function ValueText(ByVal s As String) As String
+        Return s.Replace(VALUEBANG, "!"c).Replace(VALUEEQUAL, "="c)
     End Function
 
 End Class

@@ -8,7 +8,7 @@ Public Class CalcsTests
     Public Sub AddressBookSaveFillsNameAddressAgeNextBirthdayMonthAndNextAge()
         Dim nextBd As Date = Date.Today.AddDays(10)
         If nextBd.Month = 2 AndAlso nextBd.Day = 29 Then nextBd = nextBd.AddDays(1)
-        Dim company As String = "Calcs Co " & Guid.NewGuid().ToString("N")
+        Dim company As String = "E=MC! Labs " & Guid.NewGuid().ToString("N")
 
         Dim r As DataRow = CalcsHelpers.Validate("Address_Book", Sub(row)
                                                                      row("Contact_Category") = "Friends"
@@ -39,11 +39,11 @@ Public Class CalcsTests
                                                                      row("Contact_Category") = "Friends"
                                                                      row("First_Name") = "Ann"
                                                                      row("Middle_Name") = "Marie"
-                                                                     row("Last_Name") = "Lee"
+                                                                     row("Last_Name") = "Lee!"
                                                                  End Sub)
 
-        Assert.Equal("Lee, Ann Marie", r("Personal_Name"))
-        Assert.Equal("Lee, Ann Marie", r("RecordID"))
+        Assert.Equal("Lee!, Ann Marie", r("Personal_Name"))
+        Assert.Equal("Lee!, Ann Marie", r("RecordID"))
         Assert.Equal(0, r("Contact_Age"))
         Assert.Equal(DBNull.Value, r("Contact_Next_Birthday"))
         Assert.Equal("", r("Next_Birthday_Month"))
@@ -51,7 +51,7 @@ Public Class CalcsTests
 
     <Fact>
     Public Sub DesktopLinkIsNamedWithTheMissingPrefixOnlyWhenItsPathIsMissing()
-        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "calcs, " & Guid.NewGuid().ToString("N"))
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "calcs, a=b! " & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(folder)
         Dim existing As String = IO.Path.Combine(folder, "here.txt")
         IO.File.WriteAllText(existing, "x")
