@@ -64,7 +64,12 @@ Public Class FileSearchTests
             Assert.Equal(0, UI.PendingAnswers())
             Assert.Equal(once, IO.File.ReadAllText(saved))
 
-            UI.Run(Sub() fs.btnClear.PerformClick())
+            ' Clear after picking a later row's second column, which Mono's grid scrolls to.
+            UI.Run(Sub()
+                       fs.DataGridView1.CurrentCell = fs.DataGridView1.Rows(1).Cells("Text_Content")
+                       fs.btnClear.PerformClick()
+                       fs.DataGridView1.Refresh()
+                   End Sub)
             Assert.Equal(0, UI.Run(Function() fs.DataGridView1.Rows.Count))
             Assert.Equal("Count = 0", UI.Run(Function() fs.lblCount.Text))
         Finally

@@ -51,6 +51,22 @@ Public Class OutlookTests
     End Sub
 
     <Fact>
+    Public Sub ClearAfterPickingTheSecondRowEmptiesTheList()
+        Dim mail = OutlookHelpers.MakeMail()
+        UI.AnswerDialogs(UI.Type("invoice"), OutlookHelpers.Pick(mail("work")))
+        Dim count = UI.Run(Function()
+                               Dim panel = OutlookHelpers.OpenOutlookPanel()
+                               panel.btnStart.PerformClick()
+                               panel.DataGridView1.CurrentCell = panel.DataGridView1.Rows(1).Cells("Email_Message")
+                               panel.btnClear.PerformClick()
+                               panel.DataGridView1.Refresh()
+                               Return panel.lblCount.Text
+                           End Function)
+
+        Assert.Equal("Messages Found = 0", count)
+    End Sub
+
+    <Fact>
     Public Sub ImportanceAndDateBoxesNarrowTheSearch()
         Dim mail = OutlookHelpers.MakeMail()
         UI.AnswerDialogs(UI.Type("invoice"), OutlookHelpers.Pick(mail("work")), UI.Type("invoice"), OutlookHelpers.Pick(mail("work")))
