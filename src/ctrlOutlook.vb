@@ -619,12 +619,7 @@ Friend Class ctrlOutlook
     Private Sub ClearCurrentData()
         ClearFilters()
         _dtTbl = Nothing
-        ' Mono's grid keeps the column it scrolled to when its columns go, and then fails to paint;
-        ' making the first column's cell current scrolls it back first.
-        If DataGridView1.Rows.Count > 0 Then
-            DataGridView1.Columns(0).Visible = True
-            DataGridView1.CurrentCell = DataGridView1(0, 0)
-        End If
+        gUtils.ScrollGridToFirstColumn(DataGridView1)
         DataGridView1.DataSource = Nothing
         LoadDataIntoGrid()
     End Sub

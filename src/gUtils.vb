@@ -323,6 +323,15 @@ Partial Friend NotInheritable Class gUtils
 		Return xReturn
 	End Function
 
+	' Called before a grid is unbound: Mono's grid keeps the column it scrolled to when its columns
+	' go, and then fails to paint; making the first column's cell current scrolls it back first.
+	Friend Shared Sub ScrollGridToFirstColumn(ByVal grid As DataGridView)
+		If grid.Rows.Count > 0 Then
+			grid.Columns(0).Visible = True
+			grid.CurrentCell = grid(0, 0)
+		End If
+	End Sub
+
 	Friend Shared Function ShowFontDialog(ByRef txtBox As TextBox) As Boolean
 		Dim xFD As FontDialog = New FontDialog
 		Dim xReturn As Boolean = False
