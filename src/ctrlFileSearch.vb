@@ -279,6 +279,7 @@ Friend Class ctrlFileSearch
                 ' 397.
                 gridWd = CInt(.Width * 0.95)
 
+                gUtils.ScrollGridToFirstColumn(DataGridView1)
                 If _dtTbl IsNot Nothing Then
                     Dim dv As DataView = _dtTbl.DefaultView
                     dv.RowFilter = tmpStr

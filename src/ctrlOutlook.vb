@@ -528,6 +528,7 @@ Friend Class ctrlOutlook
                 ' The message column gets 95 percent of the grid width. For example, a grid 839
                 ' wide gives CInt(797.05) = 797.
                 Dim wSize As Integer = CInt(.Width * 0.95)
+                gUtils.ScrollGridToFirstColumn(DataGridView1)
                 If _dtTbl IsNot Nothing Then
                     Dim dv As DataView = _dtTbl.DefaultView
                     dv.RowFilter = filter

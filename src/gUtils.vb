@@ -323,8 +323,9 @@ Partial Friend NotInheritable Class gUtils
 		Return xReturn
 	End Function
 
-	' Called before a grid is unbound: Mono's grid keeps the column it scrolled to when its columns
-	' go, and then fails to paint; making the first column's cell current scrolls it back first.
+	' Called before a grid's rows are filtered or replaced, or it is unbound: Mono's grid keeps the
+	' column it scrolled to when its columns go, and then fails to paint; making the first column's
+	' cell current scrolls it back while there are still rows.
 	Friend Shared Sub ScrollGridToFirstColumn(ByVal grid As DataGridView)
 		If grid.Rows.Count > 0 Then
 			grid.Columns(0).Visible = True

@@ -64,9 +64,10 @@ Public Class FileSearchTests
             Assert.Equal(0, UI.PendingAnswers())
             Assert.Equal(once, IO.File.ReadAllText(saved))
 
-            ' Clear after picking a later row's second column, which Mono's grid scrolls to.
+            ' Clear after picking a later row's second column, which Mono's grid scrolls to, and a search that finds nothing.
+            UI.Run(Sub() fs.DataGridView1.CurrentCell = fs.DataGridView1.Rows(1).Cells("Text_Content"))
+            Assert.Empty(FileSearchHelpers.Search(fs, folder, "unicornxyz", 1, True))
             UI.Run(Sub()
-                       fs.DataGridView1.CurrentCell = fs.DataGridView1.Rows(1).Cells("Text_Content")
                        fs.btnClear.PerformClick()
                        fs.DataGridView1.Refresh()
                    End Sub)

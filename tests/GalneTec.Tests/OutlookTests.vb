@@ -53,16 +53,24 @@ Public Class OutlookTests
     <Fact>
     Public Sub ClearAfterPickingTheSecondRowEmptiesTheList()
         Dim mail = OutlookHelpers.MakeMail()
-        UI.AnswerDialogs(UI.Type("invoice"), OutlookHelpers.Pick(mail("work")))
+        UI.AnswerDialogs(UI.Type("invoice"), OutlookHelpers.Pick(mail("work")), UI.Type("invoice"), OutlookHelpers.Pick(mail("work")), UI.Type("unicornxyz"), OutlookHelpers.Pick(mail("work")))
         Dim count = UI.Run(Function()
                                Dim panel = OutlookHelpers.OpenOutlookPanel()
                                panel.btnStart.PerformClick()
                                panel.DataGridView1.CurrentCell = panel.DataGridView1.Rows(1).Cells("Email_Message")
                                panel.btnClear.PerformClick()
                                panel.DataGridView1.Refresh()
+                               ' The same after a later search that finds nothing.
+                               panel.btnStart.PerformClick()
+                               panel.DataGridView1.CurrentCell = panel.DataGridView1.Rows(1).Cells("Email_Message")
+                               panel.btnStart.PerformClick()
+                               panel.DataGridView1.Refresh()
+                               panel.btnClear.PerformClick()
+                               panel.DataGridView1.Refresh()
                                Return panel.lblCount.Text
                            End Function)
 
+        Assert.Equal(0, UI.PendingAnswers())
         Assert.Equal("Messages Found = 0", count)
     End Sub
 
