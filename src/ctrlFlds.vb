@@ -715,11 +715,12 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
     Friend Sub EditSelectedRecord(ByVal listWasDoubleClicked As Boolean)
         On Error Resume Next
 
-        ' Double-clicking a row of a link table opens the link instead of starting an edit.
+        ' Double-clicking a row of a link table opens the link instead of starting an edit. While
+        ' the timer runs no edit starts, as Edit is then locked.
         If listWasDoubleClicked And gApp.TableIsLink(_tblName) Then
             RaiseEvent _RequestOpenLink()
 
-        Else
+        ElseIf Not _timerIsRunning Then
             Dim curKeyID As String = ReadKeyID()
 
             _pageMode = gApp.PGModeEdit

@@ -301,11 +301,20 @@ Public Class SalesTests
         End While
         Dim timerShown = UI.Run(Function() SalesPanel().pnlTimer.Visible)
         Dim locked = UI.Run(Function() Not sales.btnNew.Enabled And Not sales.btnEdit.Enabled And Not sales.btnOptions.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = "Check Outlook").Enabled)
+        ' A double-click on a list row starts no edit while the timer runs, and does after Stop Timer.
+        Dim doubleClick = Function() As Boolean
+                              SalesPanel().lstRecords.SelectedIndex = 0
+                              UI.Raise(SalesPanel().lstRecords, "OnDoubleClick", EventArgs.Empty)
+                              Return sales.btnSave.Enabled Or Not sales.btnOptions.Enabled
+                          End Function
+        Dim editedWhileRunning = UI.Run(doubleClick)
         UI.Run(Sub() SalesOption(sales, "Stop Timer"))
+        Assert.True(UI.Run(doubleClick))
+        UI.Run(Sub() sales.btnCancel.PerformClick())
         WriteOrderMail(store, "Flo Late", "flo" & store("id") & "@buyer.example")
         Threading.Thread.Sleep(1000)
 
-        Assert.True(timerShown And locked)
+        Assert.True(timerShown And locked And Not editedWhileRunning)
         Assert.Equal(1, SalesRows(gApp.TBL_SALES, "Main_Email_Address = '" & buyer & "'").Count)
         Assert.False(UI.Run(Function() SalesPanel().pnlTimer.Visible))
         Assert.Equal({"Flo_Late.txt"}, SalesMailIn(store, "Inbox/Orders"))
