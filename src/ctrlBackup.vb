@@ -1403,19 +1403,30 @@ checkName:
                     If idx > 0 Then
                         sCurr = .Items(idx).ToString
                         sNext = .Items(idx - 1).ToString
+                        Dim bCurr As Boolean = .GetItemChecked(idx)
+                        Dim bNext As Boolean = .GetItemChecked(idx - 1)
                         .Items(idx) = sNext
                         .Items(idx - 1) = sCurr
+                        .SetItemChecked(idx, bNext)
+                        .SetItemChecked(idx - 1, bCurr)
                         .SelectedIndex = idx - 1
+                        _isChanged = True
                     End If
                 Else
                     If idx < .Items.Count - 1 Then
                         sCurr = .Items(idx).ToString
                         sNext = .Items(idx + 1).ToString
+                        Dim bCurr As Boolean = .GetItemChecked(idx)
+                        Dim bNext As Boolean = .GetItemChecked(idx + 1)
                         .Items(idx) = sNext
                         .Items(idx + 1) = sCurr
+                        .SetItemChecked(idx, bNext)
+                        .SetItemChecked(idx + 1, bCurr)
                         .SelectedIndex = idx + 1
+                        _isChanged = True
                     End If
                 End If
+                Call EnableSyncButtons()
 
             End With
 
@@ -1448,6 +1459,7 @@ checkName:
         ' The gradient runs left to right across the panel width, which is why Resize repaints.
         Dim lgBrush As Drawing2D.LinearGradientBrush = New Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(pnlForm.Width, 0), _backcolorDark, _backcolorLight)
         gr.FillRectangle(lgBrush, pnlForm.ClientRectangle)
+        lgBrush.Dispose()
 
     End Sub
 

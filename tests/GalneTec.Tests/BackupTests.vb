@@ -128,6 +128,17 @@ Public Class BackupTests
             Assert.Equal({s2 & "\", s1 & "\"}, sources())
             UI.Run(Sub() bk.btnUp.PerformClick())
             Assert.Equal({s1 & "\", s2 & "\"}, sources())
+            ' A moved line takes its check along, and the move is a change to save.
+            UI.Run(Sub()
+                       bk.lstSync.SetItemChecked(1, False)
+                       bk.btnSave.PerformClick()
+                       bk.lstSync.SelectedIndex = 0
+                       bk.btnDown.PerformClick()
+                   End Sub)
+            Assert.Equal({s2 & "\", s1 & "\"}, sources())
+            Assert.Equal({False, True}, UI.Run(Function() {bk.lstSync.GetItemChecked(0), bk.lstSync.GetItemChecked(1)}))
+            Assert.True(UI.Run(Function() bk.btnSave.Enabled))
+            UI.Run(Sub() bk.btnUp.PerformClick())
 
             Dim shown As String = ""
             UI.AnswerDialogs(Sub(f)
