@@ -51,9 +51,9 @@ Partial Class ctrlCalculators
             ' The number is checked only after all three lists are filled, so closing a list while
             ' the number box is empty moves focus to the box.
             If txtNumber.Text.Trim.Length > 0 Then
-                ' Checking with IsNumeric first lets ordinary typing mistakes get a prompt, where
+                ' Checking with TryParse first lets ordinary typing mistakes get a prompt, where
                 ' Parse alone would throw into the catch and only be logged.
-                If Not IsNumeric(txtNumber.Text) Then
+                If Not Double.TryParse(txtNumber.Text, nNumber) Then
                     ' Because the handler also fires when the number box loses focus, this message
                     ' appears each time the user leaves the box while the text is still not
                     ' numeric.
@@ -250,7 +250,7 @@ Partial Class ctrlCalculators
                                 Case "kilometer(s)"
                                     nResult = nNumber * 1e-12
                                 Case "meter(s)"
-                                    nResult = nNumber * 9.999999999e-10
+                                    nResult = nNumber * 1e-9
                                 Case "decimeter(s)"
                                     nResult = nNumber * 1e-8
                                 Case "centimeter(s)"
