@@ -88,9 +88,12 @@ Partial Class ctrlCalculators
                 Dim img As System.Drawing.Image  'create an image object
 
                 img = System.Drawing.Image.FromFile(fileName) 'Load the Image
-                img.Save(newFilename, newFormat) 'Save the Image
-                ' Image.FromFile keeps the source file locked until the image is disposed.
-                img.Dispose()
+                Try
+                    img.Save(newFilename, newFormat) 'Save the Image
+                Finally
+                    ' Image.FromFile keeps the source file locked until the image is disposed.
+                    img.Dispose()
+                End Try
                 img = Nothing
 
                 success = File.Exists(newFilename)
@@ -534,6 +537,7 @@ Partial Class ctrlCalculators
             (New Point(0, 0), New Point(Me.Width, 0), _backcolorDark, _backcolorLight)
 
         g.FillRectangle(gradientBrush, Me.ClientRectangle)
+        gradientBrush.Dispose()
 
     End Sub
 
