@@ -322,6 +322,7 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
             Do Until pnlForm.Controls.Count = 0
                 For Each item As Control In pnlForm.Controls
                     pnlForm.Controls.Remove(item)
+                    item.Dispose()
                 Next
             Loop
         End If
@@ -351,9 +352,9 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
         _grps = Nothing
         _sect = Nothing
         _lens = Nothing
-        _lowerFmt = Nothing
-        _upperFmt = Nothing
-        _properFmt = Nothing
+        _lowerFmt = New List(Of String)
+        _upperFmt = New List(Of String)
+        _properFmt = New List(Of String)
     End Sub
 
 #End Region
@@ -382,6 +383,12 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
                         If firstFld.Length = 0 Then firstFld = _flds(fldX)
                     End If
                     val = dRow.Item(_flds(fldX))
+                    Dim clbCtrl As Control = pnlForm.Controls(_flds(fldX))
+                    If TypeOf clbCtrl Is CheckedListBox Then
+                        For itmX As Integer = 0 To DirectCast(clbCtrl, CheckedListBox).Items.Count - 1
+                            DirectCast(clbCtrl, CheckedListBox).SetItemChecked(itmX, False)
+                        Next
+                    End If
                     SetFieldValue(_flds(fldX), val, _fmts(fldX))
                 Next
                 ' Edit, Delete, Copy and Print are enabled only when RecordID is not empty.
@@ -484,7 +491,7 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
 
                         Case Else
                             If ctrlValue Is Nothing Then ctrlValue = ""
-                            If ctrlValue.ToString.Length > 255 Then ctrlValue = ctrlValue.ToString.Substring(0, 254)
+                            If ctrlValue.ToString.Length > 255 Then ctrlValue = ctrlValue.ToString.Substring(0, 255)
                             dRow.Item(_flds(fldX)) = ctrlValue.ToString
                     End Select
                 Next
@@ -1985,9 +1992,9 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
                     Else
                         Exit Sub
                     End If
-                    ' Example: collapsing a 72-pixel list at Top 100 gives a difference of (4 −
-                    ' 72) + 2 = −66. Every control whose Top is above 104 moves up 66.
-                    diffHeight = (ctrl.Height - ctrlHeight) + 2  'a little extra space
+                    ' Example: collapsing a 72-pixel list at Top 100 gives a difference of 4 −
+                    ' 72 = −68. Every control whose Top is above 104 moves up 68.
+                    diffHeight = (ctrl.Height - ctrlHeight)
                     Dim controlPosition As Integer = 0
                     If ctrl.Height = colapseHeight Then
                         controlPosition = ctrl.Top + colapseHeight
@@ -2292,7 +2299,7 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
             ' Nothing is raised while _pageMode is PGModeNone, so values set outside add or edit
             ' mode are not reported.
             If _pageMode <> gApp.PGModeNone Then
-                If TypeOf (sender) Is ListBox Then
+                If TypeOf (sender) Is ListBox AndAlso Not TypeOf (sender) Is CheckedListBox Then
                     Dim ctrl As ListBox = DirectCast(sender, ListBox)
                     fldName = ctrl.Name
                     If ctrl.SelectedIndex > -1 Then fldValue = ctrl.SelectedItem.ToString
@@ -2709,7 +2716,7 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
                     End If
                 ElseIf TypeOf ctrl Is ListBox Then
                     ' An empty value leaves the list box selection unchanged.
-                    If fldValue.Length > 0 Then
+                    If fldValue.ToString.Length > 0 Then
                         Dim lst As ListBox = DirectCast(ctrl, ListBox)
                         Dim itmValue As String = fldValue.ToString
                         If lst IsNot Nothing Then
@@ -2858,7 +2865,12 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
                         btnList(0) = btns
                     End If
                     Dim lblCtrl As Control = FindMyControl("lbl" & fldName)
-                    If lblCtrl IsNot Nothing Then lblTop = lblCtrl.Top - 6
+                    If lblCtrl IsNot Nothing Then
+                        lblTop = lblCtrl.Top - 6
+                    Else
+                        Dim fldCtrl As Control = FindMyControl(fldName)
+                        If fldCtrl IsNot Nothing Then lblTop = fldCtrl.Top + fldCtrl.Height + 2
+                    End If
                     itmX = btnList.GetUpperBound(0)
                     Dim controlX As Control = FindMyControl(fldName & "_" & itmX.ToString)
                     ' lastBtnTop is the old top of the field's last button, read before any button
