@@ -113,6 +113,7 @@ Friend Class ctrlForm
             ' On failure the control stays hidden and _isLoaded stays False, so change handlers
             ' keep ignoring events.
             If (gData.ValidateTable(_connString, _tableName, _fNames, _fTypes, _fLengths, True) = False) Then
+                msg = "Unable to validate the " & _tableName.Replace("_", " ") & " table."
                 gUtils.ShowMessage(msg, "Data Error")
                 _cFlds.CloseControl()
                 _cFlds.Dispose()
@@ -1820,7 +1821,7 @@ Friend Class ctrlForm
 
                             If (gApp.ValidateRowByTable(dRow, _tableName, _fNames, _fLabels, _fTypes, _fFormats, _fCalcs, _fReqs, True) = True) Then
                                 Dim wasSaved As Integer = gData.SaveDataRow(dRow, _connString, _tableName, _fNames, _fTypes, _isNewRecord, kID, False)
-                                If (wasSaved > -1) Then
+                                If (wasSaved > 0) Then
                                     Dim lastItem As String = dRow(_navFld).ToString
                                     If (_isNewRecord = True) Then
                                         _dtTbl.Rows.Add(dRow.ItemArray)
@@ -2362,6 +2363,7 @@ Friend Class ctrlForm
         ' The gradient runs from the dark color on the left to white across the panel width.
         Dim lineBrush As New LinearGradientBrush(New Point(0, 0), New Point(pnlFields.Width, 0), _backcolorDark, _backcolorLight)
         G.FillRectangle(lineBrush, pnlFields.ClientRectangle)
+        lineBrush.Dispose()
     End Sub
 
     Private Sub Me_Resize(sender As Object, e As EventArgs) Handles Me.Resize
