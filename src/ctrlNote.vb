@@ -231,7 +231,7 @@ Class ctrlNote
             ' MinimumSize keeps it at 172 or more.
             Dim currHt As Integer = _ctrlHt + (e.Y - _mouseY)
             ' Note_Height holds the height so the list can save it.
-            Me.Height = currHt : Note_Height.Text = currHt.ToString
+            Me.Height = currHt : Note_Height.Text = Me.Height.ToString
             Me.ResumeLayout()
 
         End If

@@ -155,6 +155,15 @@ Public Class NotesTests
 
             Assert.Equal("222", StoredNote(card)("Note_Height"))
             Assert.Equal(222, UI.Run(Function() NoteCards(notes, name).Single().Height))
+
+            ' Dragged above its minimum height, the card stops there and that height is stored.
+            card = UI.Run(Function() NoteCards(notes, name).Single())
+            UI.Run(Sub()
+                       UI.Raise(card.btnSize, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 60, 0))
+                       UI.Raise(card.btnSize, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 5, -40, 0))
+                       UI.Raise(card.btnSize, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, -40, 0))
+                   End Sub)
+            Assert.Equal("172", StoredNote(card)("Note_Height"))
         Finally
             UI.CloseMain()
         End Try
