@@ -464,9 +464,9 @@ Friend Class ctrlOutlook
             End If
             If DataGridView1.Rows.Count = 1 Then msg = "Do you want to move this message to your Junk/Spam folder?"
             If gUtils.ShowQuestion(msg, "Move To Junk/Spam Folder?") = True Then
-                ' Receives the whole table, so this includes any rows hidden by the current
-                ' RowFilter, not only the rows counted in the grid.
-                msgCnt = gOutlook.UpdateMessagesAsJunk(_dtTbl)
+                ' Receives only the rows that pass the current RowFilter, the same rows
+                ' counted in the grid.
+                msgCnt = gOutlook.UpdateMessagesAsJunk(_dtTbl.DefaultView.ToTable())
                 msg = FormatNumber(msgCnt, 0) & " message"
                 If msgCnt > 1 Then
                     msg = msg & "s were moved."
@@ -706,7 +706,8 @@ Friend Class ctrlOutlook
                 gPrefs.SaveSetting(_sectionKey, "LastSearchTextGrid", searchText, False)
             End If
         Catch ex As Exception
-
+            gLogs.WriteErrorLog(ex.Message, ex.ToString, False)
+            ShowProgressBar(False)
         End Try
     End Sub
 
@@ -841,8 +842,9 @@ Friend Class ctrlOutlook
     Private Sub PaintBackground(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles pnlForm.Paint
         'On Error Resume Next
         Dim g As Graphics = e.Graphics
-        Dim br As LinearGradientBrush = New LinearGradientBrush(New Point(0, 0), New Point(pnlForm.Width, 0), _backcolorDark, _backcolorLight)
-        g.FillRectangle(br, pnlForm.ClientRectangle)
+        Using br As LinearGradientBrush = New LinearGradientBrush(New Point(0, 0), New Point(pnlForm.Width, 0), _backcolorDark, _backcolorLight)
+            g.FillRectangle(br, pnlForm.ClientRectangle)
+        End Using
     End Sub
     Private Sub Me_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         'On Error Resume Next

@@ -105,17 +105,21 @@ Public Class OutlookTests
     <Fact>
     Public Sub JunkMovesTheListedMessageToTheJunkFolderAndItsSenderIntoTheRule()
         Dim mail = OutlookHelpers.MakeMail()
-        OutlookHelpers.SelectMessages(mail("invoice"))
+        OutlookHelpers.SelectMessages(mail("invoice"), mail("reminder"))
         UI.AnswerDialogs(UI.Press("Yes"), UI.Press("OK"))
         UI.Run(Sub()
                    Dim panel = OutlookHelpers.OpenOutlookPanel()
                    panel.btnSelMsgs.PerformClick()
+                   ' The importance filter hides the reminder, which then stays where it is.
+                   panel.cboImportance.Text = "High"
+                   UI.Raise(panel.cboImportance, "OnDropDownClosed", EventArgs.Empty)
                    panel.btnJunk.PerformClick()
                End Sub)
 
         Dim store As String = Path.Combine(OutlookHelpers.MailRoot(), mail("work"))
         Assert.Equal(0, UI.PendingAnswers())
         Assert.False(File.Exists(mail("invoice")))
+        Assert.True(File.Exists(mail("reminder")))
         Assert.Contains("Unread: No", File.ReadAllText(Path.Combine(store, "Junk Email", "invoice.txt")))
         Assert.Equal({"old@junk.example", mail("sender")}, File.ReadAllLines(Path.Combine(store, "Junk E-Mail.rule")))
     End Sub
