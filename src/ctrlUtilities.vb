@@ -44,8 +44,9 @@ Friend Class ctrlUtilities
         On Error Resume Next
 
         Dim g = e.Graphics
-        Dim useBrush = New System.Drawing.Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(Me.Width, 0), _backcolorDark, _backcolorLight)
-        g.FillRectangle(useBrush, Me.ClientRectangle)
+        Using useBrush = New System.Drawing.Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(Me.Width, 0), _backcolorDark, _backcolorLight)
+            g.FillRectangle(useBrush, Me.ClientRectangle)
+        End Using
     End Sub
     Private Sub Me_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         On Error Resume Next
@@ -186,6 +187,11 @@ Friend Class ctrlUtilities
         If gUtils.ShowQuestion(msgString, msgTitle) Then
             gPrefs.SaveSetting("NetBIOS", "WinBios", "", False)
             gPrefs.SaveSetting("NetBIOS", "UserBios", "", False)
+            If _isConnected Then
+                Dim connString As String = gData.CurrentConnectionString
+                Dim cmdString As String = "UPDATE " & gApp.TBL_SYSTEM & " SET Setting_Value = '' WHERE Setting_Name = 'WinBios' OR Setting_Name = 'UserBios'"
+                gData.ExecuteCommandQuery(connString, gApp.TBL_SYSTEM, cmdString, False)
+            End If
             txtLinkPwd.Text = ""
         End If
 
