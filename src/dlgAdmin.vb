@@ -39,9 +39,9 @@ Friend Class dlgAdmin
                 'Highlight current value
                 If currentItm.Length > 0 Then
                     For ctr = 0 To .Items.Count - 1
-                        ' Matches on substring, so the first entry that merely contains currentItm
-                        ' is highlighted; e.g. "ab" would select "cab" if it comes first.
-                        If .Items.Item(ctr).ToString.Contains(currentItm) Then
+                        ' Matches the whole entry, so only an entry equal to currentItm
+                        ' is highlighted; e.g. "ab" would not select "cab".
+                        If .Items.Item(ctr).ToString = currentItm Then
                             .SelectedItem = .Items(ctr)
                             gUtils.ListboxEnsureVisible(Me.lstOpts, .SelectedIndex)
                             Exit For
@@ -53,6 +53,7 @@ Friend Class dlgAdmin
             gUtils.LocateMe(Me, False, "", False, False)
 
             Me.Show()
+            rtnVal = True
         Catch ex As Exception
             gLogs.WriteToLog(ex, showMessages, "")
         End Try
@@ -103,6 +104,7 @@ Friend Class dlgAdmin
         ' form's outer width.
         Dim brush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(Me.Width, 0), _backcolorDark, _backcolorLight)
         g.FillRectangle(brush, Me.ClientRectangle)
+        brush.Dispose()
     End Sub
 
     Private Sub Me_Resize(sender As Object, e As EventArgs) Handles Me.Resize
