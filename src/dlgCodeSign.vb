@@ -82,7 +82,7 @@ Friend Class dlgCodeSign
         gPrefs.SaveSetting(_locateKey, "SignToolLastApp", txtFileToSign.Text, False)
         ' Clearing the clipboard removes the token password that btnSignIt_Click copied there.
         ' This runs only from the Closing handler.
-        System.Windows.Forms.Clipboard.SetText("")
+        System.Windows.Forms.Clipboard.Clear()
     End Sub
 
     Private Sub btnDefaults_Click(sender As Object, e As EventArgs) Handles btnDefaults.Click
@@ -188,12 +188,15 @@ Friend Class dlgCodeSign
             p.StartInfo.RedirectStandardError = True
             p.StartInfo.UseShellExecute = False
             p.StartInfo.CreateNoWindow = True
-            ' Process.Start returns the running process, which replaces the unstarted one.
-            p = Process.Start(p.StartInfo)
+            ' The process object starts with its own StartInfo.
+            p.Start()
+            ' Standard error is read in the background while standard output is read here, so
+            ' neither pipe can fill up and stall the tool.
+            Dim errTask As System.Threading.Tasks.Task(Of String) = p.StandardError.ReadToEndAsync()
+            output = p.StandardOutput.ReadToEnd
+            standardError = errTask.Result
             ' This blocks the UI thread until the tool exits.
             p.WaitForExit()
-            output = p.StandardOutput.ReadToEnd
-            standardError = p.StandardError.ReadToEnd
             ' The result is standard output followed by an "Error:" section when standard error is
             ' not empty.
             If output.Length > 0 Then
@@ -206,6 +209,8 @@ Friend Class dlgCodeSign
             ' Start failures, such as a bad tool path, come back as text and are shown to the
             ' user.
             errMsg = ex.ToString
+        Finally
+            p.Dispose()
         End Try
         result = errMsg
         Return result
@@ -247,6 +252,7 @@ Friend Class dlgCodeSign
             ' white. It must be repainted whenever the width changes.
             Dim b As New LinearGradientBrush(New Point(0, 0), New Point(Me.Width, 0), _backColorDark, _backColorLight)
             g.FillRectangle(b, Me.ClientRectangle)
+            b.Dispose()
         End If
     End Sub
 
