@@ -140,6 +140,7 @@ Friend Class dlgFolders
             ' white.
             bh = New Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(Me.Width, 0), _backColorDark, _backColorLight)
             .FillRectangle(bh, Me.ClientRectangle)
+            bh.Dispose()
         End With
     End Sub
 
