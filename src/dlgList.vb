@@ -142,6 +142,7 @@ Friend Class dlgList
     With e.Graphics
       Dim br As New Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(Me.Width, 0), _backcolorDark, _backcolorLight)
       .FillRectangle(br, Me.ClientRectangle)
+      br.Dispose()
     End With
 
   End Sub
