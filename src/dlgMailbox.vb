@@ -215,6 +215,7 @@ Friend Class dlgMailbox
         ' window width.
         Dim bckBrush As LinearGradientBrush = New LinearGradientBrush(New Point(0, 0), New Point((Me.Width), 0), (_backcolorDark), (_backcolorLight))
         g.FillRectangle(bckBrush, Me.ClientRectangle)
+        bckBrush.Dispose()
 
     End Sub
 
