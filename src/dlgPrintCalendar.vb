@@ -203,6 +203,7 @@ exitFunction:
                                                     _backcolorLight)
 
         mgraphics.FillRectangle(linearBrush, Me.ClientRectangle)
+        linearBrush.Dispose()
 
     End Sub
 
