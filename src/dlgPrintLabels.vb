@@ -51,6 +51,7 @@ Friend Class dlgPrintLabels
         Dim lgBrush As New Drawing2D.LinearGradientBrush(New Point(0, 0), New Point(Me.Width, 0), _backcolorDark, _backcolorLight)
 
         g.FillRectangle(lgBrush, Me.ClientRectangle)
+        lgBrush.Dispose()
     End Sub
 
     Private Sub Me_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
@@ -742,7 +743,7 @@ Friend Class dlgPrintLabels
             ' This collapses a doubled break so an empty line or blank field leaves no gap. It is
             ' one non-overlapping pass, so three breaks in a row become two and one gap remains.
             s = s.Replace(vbCrLf & vbCrLf, vbCrLf)
-            s = s.TrimEnd(CChar(vbCrLf))
+            s = s.TrimEnd(vbCrLf.ToCharArray())
 
             Me.lblPreview.Text = s.TrimEnd(CChar(vbCrLf))
 
@@ -773,6 +774,7 @@ Friend Class dlgPrintLabels
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, "")
         Finally
+            d.Dispose()
             d = Nothing
         End Try
 
