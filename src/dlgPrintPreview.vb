@@ -208,10 +208,10 @@ Friend Class dlgPrintPreview
             myToolbar.Items.Insert(5, seperator3)
             myToolbar.Items.Insert(6, btnSettings)
             myToolbar.Items.Insert(7, seperator4)
-            ' The next free index after the fixed block. For a "text" report, Word goes to 8, a
+            ' The last index used by the fixed block. For a "text" report, Word goes to 8, a
             ' separator to 9, PDF to 10 and a separator to 11. The mailbox block then takes 12, 13
             ' and 14.
-            Dim count As Integer = 8
+            Dim count As Integer = 7
             ' Word and PDF export are offered only when ReportType is exactly "text", compared
             ' case-sensitively.
             If _reportType = "text" Then
@@ -222,6 +222,7 @@ Friend Class dlgPrintPreview
                 btnWord.Image = GetImage("MSWord")
                 myToolbar.Items.Add(btnWord)
 
+                count += 1
                 myToolbar.Items.Insert(count, btnWord)
                 Dim seperator17 As New ToolStripSeparator
                 count += 1
@@ -307,7 +308,10 @@ Friend Class dlgPrintPreview
                     Dim img As System.Drawing.Image = .Images(iconName)
                     Dim bmp As System.Drawing.Bitmap = CType(img, System.Drawing.Bitmap)
                     Dim hIcon As IntPtr = bmp.GetHicon()
-                    output = System.Drawing.Icon.FromHandle(hIcon)
+                    Using tmpIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+                        output = CType(tmpIcon.Clone(), System.Drawing.Icon)
+                    End Using
+                    DestroyIcon(hIcon)
                 End If
             End With
         Catch ex As Exception
