@@ -268,7 +268,7 @@ Friend Class dlgWorksheet
               ' SelectedRowIDs reads the key cell from each selected row, so these columns must
               ' stay in the grid even though they are never shown.
               dgv.Columns(fldStr).Visible = False
-            ElseIf _hiddenFields.Contains(fldStr) Then
+            ElseIf System.Text.RegularExpressions.Regex.IsMatch(_hiddenFields, "(?<!\w)" & System.Text.RegularExpressions.Regex.Escape(fldStr) & "(?!\w)") Then
               'hide the excluded fields (see parameter)
               dgv.Columns(fldStr).Visible = False
             Else
@@ -532,7 +532,7 @@ Friend Class dlgWorksheet
             If colValue.Length > 0 Then
               If IsNumeric(colValue) Then
                 ' Numbers go into the clause unquoted, e.g. "Qty = 5".
-                clause = colName & " " & calcOperator & " " & colValue
+                clause = colName & " " & calcOperator & " " & Convert.ToString(dgv.Rows(_currentRow).Cells(_currentCol).Value, System.Globalization.CultureInfo.InvariantCulture)
               Else
                 MessageBox.Show(colValue & " is not a number value.", "Invalid Number")
               End If
@@ -722,8 +722,8 @@ Friend Class dlgWorksheet
               'get the name of each column, and ignore the fields we're asked to leave alone:
 
               colName = dgv.Columns(iftPtr).Name
-              ' The exclude list is matched by substring, the same way as the hidden list.
-              If Not _excludeFields.Contains(colName) Then colList.Add(colName.Replace("_", " "))
+              ' The exclude list is matched by whole name, the same way as the hidden list.
+              If Not System.Text.RegularExpressions.Regex.IsMatch(_excludeFields, "(?<!\w)" & System.Text.RegularExpressions.Regex.Escape(colName) & "(?!\w)") Then colList.Add(colName.Replace("_", " "))
             End If
           Next
 
@@ -743,6 +743,7 @@ Friend Class dlgWorksheet
           'create a column list of all used values for this column:
           _dtTbl.DefaultView.RowFilter = ""
           dt = _dtTbl.DefaultView.ToTable(True, colName)
+          _dtTbl.DefaultView.RowFilter = _userFilter
 
           If dt IsNot Nothing Then
             dtChoices = New ArrayList
@@ -780,6 +781,7 @@ Friend Class dlgWorksheet
                       'there is only one row selected since it's a filter on the KeyID
                       If datRows.Length > 0 Then
                         'enter the new value into a dataTable row
+                        Dim oldValue As Object = datRows(0)(colName)
                         datRows(0).BeginEdit()
                         Dim saveOK As Boolean
                         Select Case colCustomType
@@ -810,6 +812,7 @@ Friend Class dlgWorksheet
                         ' handler attached saveOK stays False and the row is not counted.
                         RaiseEvent _RequestSaveRow(saveOK, datRows(0), False)
                         If saveOK Then rowsEdited += 1
+                        If Not saveOK Then datRows(0)(colName) = oldValue
                       End If
                     End If
                   End If
