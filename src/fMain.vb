@@ -986,6 +986,14 @@ Friend Class fMain
             End If
         End If
 
+        If _panelsInit.Contains("pnlSalesSettings") Then
+            If _formSalesSettings IsNot Nothing Then
+                _formSalesSettings.CloseControl()
+                pnlSalesSettings.Controls.Remove(_formSalesSettings)
+                _formSalesSettings = Nothing
+            End If
+        End If
+
         If _panelsInit.Contains("pnlTime") Then
             If _formTime IsNot Nothing Then
                 _formTime.CloseControl()
