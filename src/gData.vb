@@ -134,13 +134,14 @@ ExitFunction:
             If thisDB.Length > 0 Then
                 connStr = CreateConnectionString(thisDB)
                 If connStr.Length > 0 Then
-                    tryOpen = ValidateDatabase(connStr)
+                    tryOpen = ValidateDatabase(thisDB)
                 End If
 
                 ' Assigning CurrentDatabase saves the path to the settings and, when the path
                 ' changes, resets the cached connection string.
-                CurrentDatabase = thisDB
-                tryOpen = True
+                If tryOpen Then
+                    CurrentDatabase = thisDB
+                End If
             End If
 
         Catch ex As Exception
@@ -293,6 +294,8 @@ ExitFunction:
                 ' "Application ID" row, which holds the application title, was saved.
                 If AddUpdateSystemValue(connStr, "Application ID", My.Application.Info.Title, True, False, "", "Yes") Then
                     isValid = gApp.UpdateNewDatabase(connStr, showMessages)
+                Else
+                    isValid = False
                 End If
                 If Not isValid And showMessages Then
                     gUtils.ShowMessage("Unable to create the default System Settings table. Please make sure you have the proper security access to write to this location.", "Error")
@@ -609,7 +612,7 @@ ExitFunction:
 
         Try
             If connString.Length > 0 Then
-                newRecIDs = gDataSQLite.SaveDataTable(thisTbl, connString, sqliteUpdateQry, tableName, fldNames, fldTypes, isNewData, True)
+                newRecIDs = gDataSQLite.SaveDataTable(thisTbl, connString, sqliteUpdateQry, tableName, fldNames, fldTypes, isNewData, showMessages)
             End If
 
         Catch ex As Exception
@@ -788,7 +791,7 @@ ExitFunction:
             If Not flds Is Nothing Then
                 emptyTbl = New DataTable
                 emptyTbl.TableName = tableName
-                AppendFieldsToTable(emptyTbl, flds, typs, tableName, "", False)
+                AppendFieldsToTable(emptyTbl, flds, typs, tableName, "", isXMLTable)
             End If
 
         Catch ex As Exception
@@ -992,6 +995,7 @@ ExitFunction:
                         If fldName.StartsWith("SELECT TOP") Then
                             'trim any whitespaces surrounding the name of the field name which begins with 'SELECT TOP'
                             fldName = arrStr(cnt).Substring(10).Trim()
+                            fldName = fldName.Substring(fldName.IndexOf(" ") + 1).Trim()
                         ElseIf fldName.StartsWith("SELECT") Then
                             'trim any whitespaces surrounding the name of the field name which begins with 'SELECT '
                             fldName = arrStr(cnt).Substring(6).Trim()
@@ -1142,6 +1146,9 @@ ExitFunction:
                         'field name always comes right before an operator
                         If cnt > 0 Then
                             tmpFldName = arrStr(cnt - 1)
+                            If txt = "LIKE" And tmpFldName = "NOT" And cnt > 1 Then
+                                tmpFldName = arrStr(cnt - 2)
+                            End If
                             uBound += 1
                             ReDim Preserve fldNames(uBound)
                             fldNames(uBound) = tmpFldName.Trim()
@@ -1209,7 +1216,7 @@ ExitFunction:
                         ' Orders WHERE x" gives "Orders". The name must be followed by a space. If
                         ' the query ends right after it, IndexOf returns -1, Substring throws and
                         ' the method returns False.
-                        Dim tableName As String = originalDataQry.Substring(originalDataQry.IndexOf(" FROM ")).Trim()
+                        Dim tableName As String = originalDataQry.Substring(originalDataQry.ToUpper().IndexOf(" FROM ")).Trim()
                         tableName = tableName.Substring("FROM".Length + 1).Trim()
                         tableName = tableName.Substring(0, tableName.IndexOf(" ")).Trim()
                         tableNames.Add(tableName)
