@@ -233,9 +233,9 @@ Friend NotInheritable Class gDataSQLite
 				myConnection = New SQLiteConnection(connectionString)
 				myConnection.Open()
 				If (Not myConnection Is Nothing) Then
-					' The index name comes from the field alone, for example KeyID gives
-					' KeyID_IDX.
-					sIndexName = fieldName & "_IDX"
+					' The index name comes from the table and field, for example KeyID on T
+					' gives T_KeyID_IDX.
+					sIndexName = tableName & "_" & fieldName & "_IDX"
 					sSQL = "DROP INDEX IF EXISTS " & sIndexName & ";"
 					' The drop and create each open their own connection through
 					' ExecuteSchemaUpdateQuery. A failed drop leaves -1, so the method returns
@@ -396,8 +396,9 @@ Friend NotInheritable Class gDataSQLite
 								sSQL = "ALTER TABLE " & tableName & " ADD " & fldNames(i) & " " & cmdText & ";"
 								'SQLite does not allow for drop column, so don't include it here.
 								queryResult = gDataSQLite.ExecuteSchemaUpdateQuery(connectionString, sSQL, True)
-								bReturn = (queryResult = 0)
-								If (bReturn) Then
+								Dim bFldAdded As Boolean = (queryResult = 0)
+								If Not bFldAdded Then bReturn = False
+								If (bFldAdded) Then
 									If (bTableAdded = False) Then
 										'We added a new field to an existing table and have to update all records for that field.
 										For jCT As Integer = 0 To 15
@@ -781,7 +782,11 @@ Friend NotInheritable Class gDataSQLite
 						Select Case fldtyp(i)
 							Case gData.FLDTYPE_IMAGE
 								'We might be having an issue with the null / no file thing for a preview image....
-								myCommand.Parameters.AddWithValue(fld(i), dRow(fld(i)))
+								If dRow.Table.Columns.Contains(fld(i)) Then
+									myCommand.Parameters.AddWithValue(fld(i), dRow(fld(i)))
+								Else
+									myCommand.Parameters.AddWithValue(fld(i), "")
+								End If
 							Case Else
 								If dRow.Table.Columns.Contains(fld(i)) Then
 									Select Case fldtyp(i)
@@ -823,6 +828,7 @@ Friend NotInheritable Class gDataSQLite
 				If (recsAffected > -1) Then retryCount = 0
 			Else
 				recsAffected = -1
+				retryCount = 0
 				gLogs.WriteToLog(ex, showMessages, "")
 			End If
 		Finally
@@ -872,7 +878,7 @@ Friend NotInheritable Class gDataSQLite
 							thisTbl.Columns.RemoveAt(i)
 						End If
 					Next
-					fldsql = gDataSQLite.CreateUpdateQuery(tableName, fldNames, isNewData, whereClause)
+					fldsql = gDataSQLite.CreateUpdateQuery(tableName, String.Join("|", fld.Where(Function(f) f.Length > 0).ToArray()), isNewData, whereClause)
 
 					strCT = thisTbl.Rows.Count.ToString
 					For Each tblRow As DataRow In thisTbl.Rows
@@ -1096,8 +1102,9 @@ Friend NotInheritable Class gDataSQLite
 							' The same 9000-row rule applies per query. Each query has its own
 							' transaction, so an exception keeps earlier commits, stops the batch
 							' and returns -1.
-							If resultVal >= 9000 Then testQueryOnly = False
-							If testQueryOnly Then
+							Dim queryTestOnly As Boolean = testQueryOnly
+							If resultVal >= 9000 Then queryTestOnly = False
+							If queryTestOnly Then
 								myTrans.Rollback()
 							Else
 								myTrans.Commit()
