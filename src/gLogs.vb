@@ -192,6 +192,8 @@ Friend NotInheritable Class gLogs
 
     Catch ex As Exception
       WriteToLog(ex, True)
+    Finally
+      proc.Dispose()
     End Try
 
   End Sub
