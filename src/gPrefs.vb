@@ -359,7 +359,7 @@ Friend NotInheritable Class gPrefs
             'Save a value in the local config file ... Sets the value for a setting
             Dim success As Integer = WritePrivateProfileString(section, keyValue, valueToSave, configFilePath)
 
-            If success < 0 Then
+            If success = 0 Then
                 gUtils.ShowMessage("An error occurred trying to write to the configuration file called '" & configFilePath & "'.", "Error")
                 ok = False
             End If
