@@ -85,6 +85,10 @@ Friend Class gPrintCalendar
         Finally
 
             strFldNames = Nothing
+            dataGrid.Dispose()
+            dlgPrintCalendar.Dispose()
+            defaultFont.Dispose()
+            titleFont.Dispose()
             dataGrid = Nothing
             prtSettings = Nothing
             pageSettings = Nothing
@@ -356,7 +360,7 @@ Friend Class gPrintCalendar
                             Dim rows() As DataRow
                             ' Only entries whose stored date equals the cell's day exactly, at
                             ' midnight, are returned. An entry with a time portion does not match.
-                            rows = dtTbl.Select(dateField & " = #" & dateCurrentRowStart.ToString & "#")
+                            rows = dtTbl.Select(dateField & " = #" & dateCurrentRowStart.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & "#")
 
                             If Not (rows Is Nothing) Then
 
@@ -372,7 +376,7 @@ Friend Class gPrintCalendar
                                         If dateIterate = dateCurrentRowStart Then
 
                                             'Get the subject text
-                                            eventText = rows(dayCount).Item(subjectField)
+                                            eventText = rows(dayCount).Item(subjectField).ToString
 
                                             ' An empty subject adds nothing, so the cell keeps
                                             ' only the day number.
