@@ -46,6 +46,8 @@ Friend NotInheritable Class gPrintText
                         rtfText = .Rtf
                     End If
                 End With
+                If textFont Is Nothing Then mainText.Font.Dispose()
+                mainText.Dispose()
                 mainText = Nothing
             Else
                 rtfText = textData
