@@ -338,9 +338,9 @@ FoundMatchingExtension:
             End If
 
             ' This probe runs in Finally with no Catch around it, so a folder that cannot be
-            ' written raises to the caller. Any existing Test.txt in the folder is overwritten and
-            ' then deleted.
-            Dim sTempFile As String = documentFolder & "Test.txt"
+            ' written raises to the caller. The probe uses a randomly named file, which is written
+            ' and then deleted.
+            Dim sTempFile As String = documentFolder & Path.GetRandomFileName()
             File.WriteAllText(sTempFile, "Test")
             If (File.Exists(sTempFile)) Then
                 File.Delete(sTempFile)
@@ -356,14 +356,14 @@ FoundMatchingExtension:
         ' Substring throws unless CreateUniqueID returns at least 10 characters.
         Dim sTempPath As String = GetTempDirectory() & sID.Substring(0, 10)
 
-        Do While Not (Directory.Exists(sTempPath))
+        Do
             If Not (Directory.Exists(sTempPath)) Then
                 Directory.CreateDirectory(sTempPath)
                 Exit Do
             End If
 
             sID = CreateUniqueID()
-            sTempPath = GetTempDirectory() & sID.Substring(0, 10) & "\"
+            sTempPath = GetTempDirectory() & sID.Substring(0, 10)
         Loop
 
         ' This path has no trailing backslash, unlike the result of GetTempDirectory, so add one
