@@ -34,6 +34,8 @@ Partial Friend NotInheritable Class gUtils
          ' second extension. An empty extension always matches.
          If fileName.ToLower.EndsWith(fileExt.ToLower) Then
             tmpFile = tmpDir & fileName
+            fileExt = fileName.Substring(fileName.Length - fileExt.Length)
+            fileName = fileName.Substring(0, fileName.Length - fileExt.Length)
          Else
             tmpFile = tmpDir & fileName & fileExt
          End If
@@ -102,12 +104,12 @@ Partial Friend NotInheritable Class gUtils
       On Error Resume Next
 
       Dim tmpSpec As String = GetTempDirectory()
-      Dim tmpFiles As String() = Directory.GetFiles(tmpSpec)
       Dim ix As Integer = 0
 
       If otherFolder.Length > 0 Then
          If Directory.Exists(otherFolder) Then tmpSpec = otherFolder
       End If
+      Dim tmpFiles As String() = Directory.GetFiles(tmpSpec)
 
       If tmpFiles.Length > 0 Then
          For ix = 0 To tmpFiles.GetUpperBound(0)
@@ -511,6 +513,17 @@ Partial Friend NotInheritable Class gUtils
          End If
 
          fDlg.Location = New Point(iLeft, iTop)
+         If openOnPrimaryScreen Then
+            If Not AmIOnThePrimaryScreen(fDlg) Then
+               Dim primaryRec As New Rectangle
+               MoveToPrimaryScreen(primaryRec, fDlg)
+            End If
+         End If
+
+         sVal = ReadSetting(dName, "Maximize", False)
+         If sVal = "1" Or (sVal.Length = 0 And maximizeByDefault) Then
+            fDlg.WindowState = FormWindowState.Maximized
+         End If
          If showMe Then fDlg.Show()
 
       Catch ex As Exception
@@ -523,8 +536,10 @@ Partial Friend NotInheritable Class gUtils
 
       Try
          If altKey.Length > 0 Then dName = altKey
-         SaveSetting(dName, "Top", fDlg.Top.ToString, False)
-         SaveSetting(dName, "Left", fDlg.Left.ToString, False)
+         Dim saveBounds As Rectangle = fDlg.Bounds
+         If fDlg.WindowState = FormWindowState.Minimized Then saveBounds = fDlg.RestoreBounds
+         SaveSetting(dName, "Top", saveBounds.Top.ToString, False)
+         SaveSetting(dName, "Left", saveBounds.Left.ToString, False)
 
          If fDlg.FormBorderStyle.ToString.Contains("Sizable") Then
             Dim dMax As String = "0"
@@ -573,8 +588,8 @@ Partial Friend NotInheritable Class gUtils
                   thisForm.Location = workRec.Location
                Else
                   ' Position non-MDI child windows in center of primary screen
-                  workWidth = CInt(workRec.Width / 2 - thisForm.Width / 2)
-                  workHeight = CInt(workRec.Height / 2 - thisForm.Height / 2)
+                  workWidth = CInt(workRec.X + workRec.Width / 2 - thisForm.Width / 2)
+                  workHeight = CInt(workRec.Y + workRec.Height / 2 - thisForm.Height / 2)
                   thisForm.Location = New System.Drawing.Point(workWidth, workHeight)
                End If
 
@@ -628,9 +643,9 @@ Partial Friend NotInheritable Class gUtils
                workRec = sc.WorkingArea
                ' Only the form's top-left corner is tested.
                If thisForm.Location.X >= workRec.Location.X _
-                     And thisForm.Location.X <= workRec.Width _
+                     And thisForm.Location.X <= workRec.Right _
                   And thisForm.Location.Y >= workRec.Location.Y _
-                     And thisForm.Location.Y <= workRec.Height Then
+                     And thisForm.Location.Y <= workRec.Bottom Then
                   retFlag = True
                   Exit For
                End If
