@@ -269,8 +269,8 @@ Partial Friend NotInheritable Class gUtils
             If IO.Directory.Exists(folderPath) Then
                 files = IO.Directory.GetFiles(folderPath)
                 For Each ff As String In files
-                    ' EndsWith here is case-sensitive, so only a lowercase ".exe" matches.
-                    If ff.EndsWith(".exe") Then allEXEFiles.Add(ff)
+                    ' EndsWith here ignores case, so ".exe" and ".EXE" both match.
+                    If ff.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then allEXEFiles.Add(ff)
                 Next
                 folders = IO.Directory.GetDirectories(folderPath)
                 If folders IsNot Nothing Then
@@ -457,8 +457,7 @@ Partial Friend NotInheritable Class gUtils
                                         If frmts(col).StartsWith("p") Then
                                             ' The format "p2" gives 2 decimals, so 0.125 shows as
                                             ' 12.50%, because FormatPercent multiplies by 100.
-                                            c = CInt(frmts(col).Replace("p", "").Trim)
-                                            If Not IsNumeric(c) Then c = 4
+                                            c = If(IsNumeric(frmts(col).Replace("p", "").Trim), CInt(frmts(col).Replace("p", "").Trim), 4)
                                             fldData = FormatPercent(fldData, c)
                                         Else
                                             fldData = FormatNumber(fldData, 2)
