@@ -173,8 +173,8 @@ Partial Friend NotInheritable Class gUtils
 
           Else
 
-            ' January wraps to this fixed text rather than a culture-formatted name.
-            result = "December"
+            ' January wraps to December, formatted in the current culture.
+            result = Format(DateSerial(2025, 12, 1), "MMMM")
 
           End If
 
@@ -491,11 +491,11 @@ Partial Friend NotInheritable Class gUtils
 
   Friend Shared Function SaveTextToWord(ByVal textData As String, ByVal docFilePath As String, Optional textFont As Font = Nothing) As Boolean
 
-    ' Every failing statement is skipped silently, so success is judged only by whether the file
-    ' exists at the end. GetObject fails when Word is not running, which leaves wrdApp as Nothing.
+    ' Every failing statement is skipped silently, so success is judged by whether the save raised
+    ' no error and the file exists at the end. GetObject fails when Word is not running, which leaves wrdApp as Nothing.
     On Error Resume Next
 
-    Dim result As Boolean = True
+    Dim result As Boolean = False
     Dim leaveDocIntact As Boolean = False
 
     'NEED AN INSTANCE INTO WHICH TO PRINT TEXT DATA
@@ -556,6 +556,7 @@ Partial Friend NotInheritable Class gUtils
         'NOTE: to find proper file format number, use enum Word.WdSaveFormat, property wdFormatPDF
         If docFilePath.ToLower.Contains(".doc") Then
 
+          Err.Clear()
           wrdDoc.SaveAs2(FileName:=docFilePath,
                          FileFormat:=12,
                          LockComments:=False,
@@ -565,11 +566,13 @@ Partial Friend NotInheritable Class gUtils
                          SaveFormsData:=False,
                          SaveAsAOCELetter:=False,
                          CompatibilityMode:=wordVersion)
+          result = (Err.Number = 0)
 
           wrdDoc.Close()
 
         ElseIf docFilePath.ToLower.EndsWith(".pdf") Then
 
+          Err.Clear()
           wrdDoc.SaveAs2(FileName:=docFilePath,
                          FileFormat:=17,
                          LockComments:=False,
@@ -579,9 +582,14 @@ Partial Friend NotInheritable Class gUtils
                          SaveFormsData:=False,
                          SaveAsAOCELetter:=False,
                          CompatibilityMode:=wordVersion)
+          result = (Err.Number = 0)
 
           ' A PDF export leaves the document itself unsaved, so it is closed without saving to
           ' avoid a save prompt.
+          wrdDoc.Close(SaveChanges:=False)
+
+        Else
+
           wrdDoc.Close(SaveChanges:=False)
 
         End If
@@ -590,8 +598,8 @@ Partial Friend NotInheritable Class gUtils
 
     End If
 
-    ' A file that already existed at this path also counts as success.
-    result = System.IO.File.Exists(docFilePath)
+    ' The save must have raised no error and the file must exist.
+    result = result AndAlso System.IO.File.Exists(docFilePath)
 
     If wrdDoc IsNot Nothing Then
       System.Runtime.InteropServices.Marshal.ReleaseComObject(wrdDoc)
