@@ -14,6 +14,7 @@ Partial Friend NotInheritable Class gUtils
         On Error Resume Next
         Dim ok As Boolean = True
         Dim weOpened As Boolean = False
+        Dim saved As Boolean = False
         ' With no file path, GetObject attaches to a Word that is already running. If none is
         ' running, the error is skipped and objWord stays Nothing.
         Dim objWord As Object = GetObject(, "word.Application") 'early binding confuses with UWPApps; will use late binding
@@ -82,23 +83,26 @@ Partial Friend NotInheritable Class gUtils
 
                 ' This test runs before the .pdf test, so a path containing ".doc" anywhere takes
                 ' this branch. A path matching neither branch is not saved.
+                Err.Clear()
                 If docFilePath.ToLower.Contains(".doc") Then
                     objDoc.SaveAs2(FileName:=docFilePath, FileFormat:=12, LockComments:=False, Password:="", AddToRecentFiles:=False, _
                               SaveNativePictureFormat:=False, SaveFormsData:=False, SaveAsAOCELetter:=False, _
                               CompatibilityMode:=15)
+                    saved = (Err.Number = 0)
                 ElseIf docFilePath.ToLower.EndsWith(".pdf") Then
                     objDoc.SaveAs2(FileName:=docFilePath, FileFormat:=17, LockComments:=False, Password:="", AddToRecentFiles:=False, _
                               SaveNativePictureFormat:=False, SaveFormsData:=False, SaveAsAOCELetter:=False, _
                               CompatibilityMode:=15)
+                    saved = (Err.Number = 0)
                 End If
 
-                objDoc.Close()
+                objDoc.Close(SaveChanges:=0)
             End If
         End If
 
-        ' Returns true whenever the target exists, including a file left from an earlier run. The
+        ' Returns true only when the save succeeded and the target exists. The
         ' source RTF is deleted only in that case.
-        ok = File.Exists(docFilePath)
+        ok = saved AndAlso File.Exists(docFilePath)
         If ok Then
             If File.Exists(rtfFilePath) Then
                 File.Delete(rtfFilePath)
@@ -282,7 +286,7 @@ Partial Friend NotInheritable Class gUtils
                         ' box with 13 px lines gives 8.
                         Dim totalLines As Integer = CInt(boxHt / lineHt)
                         Dim topIndex As Integer = .TopIndex
-                        If topIndex + totalLines > selectedIdx Or topIndex < selectedIdx Then
+                        If selectedIdx >= topIndex + totalLines Or selectedIdx < topIndex Then
                             .TopIndex = selectedIdx
                         End If
                     End If
@@ -334,6 +338,7 @@ Partial Friend NotInheritable Class gUtils
 
         Dim ok As Boolean = True
         Dim proWin As New Process
+        Dim started As Boolean = False
 
         Try
             proWin.StartInfo.FileName = filePath
@@ -362,13 +367,13 @@ Partial Friend NotInheritable Class gUtils
                 proWin.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
                 proWin.StartInfo.Verb = "Print"
             End If
-            proWin.Start()
+            started = proWin.Start()
         Catch ex As Exception
             gLogs.WriteToLog(ex, False, "")
             ' False only when setting up or starting the process throws.
             ok = False
         Finally
-            If intOption = 1 Then
+            If intOption = 1 AndAlso started Then
                 If proWin.HasExited = False Then
                     'Wait until printing has completed.
                     proWin.WaitForInputIdle()
@@ -378,6 +383,7 @@ Partial Friend NotInheritable Class gUtils
                     proWin.Close()
                 End If
             End If
+            proWin.Dispose()
         End Try
 
         Return ok
