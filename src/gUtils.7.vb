@@ -114,7 +114,13 @@ Partial Friend NotInheritable Class gUtils
                         'Don't format system fields here, or duplicate info fields.
                     Case Else
                         If formatText.Length > 0 And itemValue.Length > 0 Then
-                            itemValue = String.Format("{0:" & formatText & "}", itemValue)
+                            If IsNumeric(itemValue) Then
+                                itemValue = String.Format("{0:" & formatText & "}", CDbl(itemValue))
+                            ElseIf IsDate(itemValue) Then
+                                itemValue = String.Format("{0:" & formatText & "}", CDate(itemValue))
+                            Else
+                                itemValue = String.Format("{0:" & formatText & "}", itemValue)
+                            End If
                         End If
                 End Select
                 retStr = itemValue
