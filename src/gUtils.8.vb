@@ -8,6 +8,7 @@ Friend Class CtrlRTFI
 #Region " Component Designer generated code "
 
     Public Sub New()
+        InitializeComponent()
         _isEnabled = True
     End Sub
 
@@ -103,13 +104,18 @@ Friend Class CtrlRTFI
         Dim lp As IntPtr = IntPtr.Zero
         ' The structure is copied to unmanaged memory because SendMessage takes a raw pointer.
         ' SendMessage is synchronous, so the block can be freed as soon as it returns.
-        lp = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(System.Runtime.InteropServices.Marshal.SizeOf(fr))
-        System.Runtime.InteropServices.Marshal.StructureToPtr(fr, lp, False)
-        lresult = SendMessage(Me.Handle, EM_FORMATRANGE, wp, lp)
-        System.Runtime.InteropServices.Marshal.FreeCoTaskMem(lp)
+        Try
+            lp = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(System.Runtime.InteropServices.Marshal.SizeOf(fr))
+            System.Runtime.InteropServices.Marshal.StructureToPtr(fr, lp, False)
+            lresult = SendMessage(Me.Handle, EM_FORMATRANGE, wp, lp)
+        Finally
+            System.Runtime.InteropServices.Marshal.FreeCoTaskMem(lp)
+            ' Free the formatting information cached by the control.
+            SendMessage(Me.Handle, EM_FORMATRANGE, IntPtr.Zero, IntPtr.Zero)
 
-        ' Release the device context handle obtained by a previous call.
-        e.Graphics.ReleaseHdc(hDC)
+            ' Release the device context handle obtained by a previous call.
+            e.Graphics.ReleaseHdc(hDC)
+        End Try
 
         ' Return last character rendered (will be plain-text char count, if the
         ' control contains only plain-text).
@@ -148,9 +154,9 @@ Friend Class CtrlRTFI
 
                 ' Ctrl followed by one of these letters is swallowed, which blocks the
                 ' control's built-in formatting shortcuts. The letter alone types normally
-                ' because the state is not 10.
+                ' because Ctrl is not held.
                 Case Keys.F, Keys.H, Keys.I, Keys.B, Keys.U, Keys.N, Keys.P
-                    If _ctrlKeyState = 10 Then
+                    If e.Control Then
                         e.SuppressKeyPress = True
                     End If
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' STAND-IN for the one user32 call of CtrlRTFI.Print (gUtils.8.vb), SendMessage(hWnd, EM_FORMATRANGE, 1,
+''' STAND-IN for the user32 call of CtrlRTFI.Print (gUtils.8.vb), SendMessage(hWnd, EM_FORMATRANGE, 1,
 ''' FORMATRANGE), in which Windows' rich-edit control draws its text from chrg.cpMin into rc (twips) on the
 ''' page's device context and returns the index of the first character that did not fit. Here the control's
 ''' plain text is drawn in the font and colour of its first character, word-wrapped, whole lines only.
@@ -16,6 +16,8 @@ Friend Module user32FormatRange
     ''' the index of the first character that did not fit.
     ''' </summary>
     Friend Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wp As IntPtr, ByVal lp As IntPtr) As IntPtr
+        ' A null FORMATRANGE only frees the control's cached formatting; nothing is cached here.
+        If lp = IntPtr.Zero Then Return IntPtr.Zero
         Dim box As RichTextBox = CType(Control.FromHandle(hWnd), RichTextBox)
         Dim fr As CtrlRTFI.FORMATRANGE = CType(Runtime.InteropServices.Marshal.PtrToStructure(lp, GetType(CtrlRTFI.FORMATRANGE)), CtrlRTFI.FORMATRANGE)
         Dim lastChar As Integer = If(fr.chrg.cpMax < 0 OrElse fr.chrg.cpMax > box.TextLength, box.TextLength, fr.chrg.cpMax)
