@@ -117,7 +117,7 @@ Friend NotInheritable Class gWindows
                     If beanName.Length > 0 Then
                         If beanName.ToLower.Contains(captionText.ToLower) Then
                             ok = FindWindow(beanName)
-                            Exit For
+                            If ok Then Exit For
                         End If
 
                     End If
