@@ -1449,6 +1449,7 @@ Friend Class ctrlFileSearch
                 New Point(0, 0), New Point(pnlForm.Width, 0), _backcolorDark,
                 _backcolorLight)
         g1.FillRectangle(b, pnlForm.ClientRectangle)
+        b.Dispose()
 
     End Sub
 
