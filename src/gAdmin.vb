@@ -479,10 +479,13 @@ Friend NotInheritable Class gAdmin
         proc.StartInfo.RedirectStandardError = True
         proc.StartInfo.UseShellExecute = False
         proc.StartInfo.CreateNoWindow = True
-        proc = Process.Start(proc.StartInfo)
-        proc.WaitForExit()
+        proc.Start()
+        ' Standard error is read in the background while standard output is read here, so
+        ' neither pipe can fill up and stall PowerShell.
+        Dim errTask As System.Threading.Tasks.Task(Of String) = proc.StandardError.ReadToEndAsync()
         sO = proc.StandardOutput.ReadToEnd
-        sE = proc.StandardError.ReadToEnd
+        sE = errTask.Result
+        proc.WaitForExit()
         If sO.Length > 0 Then
           msg = sO
         End If
@@ -505,6 +508,8 @@ Friend NotInheritable Class gAdmin
 
     Catch ex As Exception
       gLogs.WriteToLog(ex, True, "")
+    Finally
+      proc.Dispose()
     End Try
 
     Return retVal

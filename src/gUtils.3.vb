@@ -715,7 +715,7 @@ Partial Friend NotInheritable Class gUtils
                   webUrl = "http://" & webUrl
                End If
             End If
-            Process.Start(webUrl)
+            Process.Start(webUrl)?.Dispose()
          End If
       Catch ex As Exception
          WriteToLog(ex, True, "")
