@@ -52,9 +52,8 @@ Friend Class dlgList
 
         If currentItm.Length > 0 Then
           For idx = 0 To .Items.Count - 1
-            ' Substring match, first hit wins: with currentItm "Red", "Dark Red" is chosen if it
-            ' is listed before "Red".
-            If .Items(idx).ToString.Contains(currentItm) Then
+            ' Matches the whole entry: with currentItm "Red", "Dark Red" is not chosen.
+            If .Items(idx).ToString = currentItm Then
               .SelectedItem = .Items(idx)
               gUtils.ListboxEnsureVisible(lstOpts, .SelectedIndex)
               Exit For
