@@ -561,7 +561,7 @@ checkName:
             If isNewRecord = False Then sCriteria = "KeyID = '" & rowProject("KeyID").ToString & "'"
             Dim newRowID As Integer = gData.SaveDataRow(rowProject, _connString, _tblName, _fldNames, _fldTypes, isNewRecord, sCriteria, False)
 
-            If newRowID > -1 Then
+            If newRowID > 0 Then
 
                 sProject = rowProject("Project_Name").ToString
                 KeyID.Text = rowProject("KeyID").ToString
