@@ -570,7 +570,7 @@ Friend Class ctrlNotes
                         Dim res As Integer = gData.SaveDataRow(dRow, _connString, _tableName, _fNames, _fTypes, True, False, False)
                         ' The row enters _dtTbl and _navList only after the save succeeds and its
                         ' card is built. The card takes the next layout slot without a rebuild.
-                        If (res > -1) Then
+                        If (res > 0) Then
                             If (Not NoteShowOnForm(dRow)) Then
                             Else
                                 _dtTbl.Rows.Add(dRow)
@@ -737,8 +737,8 @@ Friend Class ctrlNotes
                                 If (ctrl IsNot Nothing) Then
                                     Dim nVal As String = ctrl.Text
                                     If (ctrl.Name = "Note_Memo") Then
-                                        nVal = nVal.TrimStart(CChar(vbCrLf))
-                                        nVal = nVal.TrimEnd(CChar(vbCrLf))
+                                        nVal = nVal.TrimStart(vbCrLf.ToCharArray())
+                                        nVal = nVal.TrimEnd(vbCrLf.ToCharArray())
                                     End If
                                     dRow(0).Item(flds(fNdx)) = nVal
                                 End If
@@ -749,7 +749,7 @@ Friend Class ctrlNotes
 
                             If (gApp.ValidateRowByTable(dRow(0), _tableName, _fNames, _fLabels, _fTypes, _fFormats, _fCalcs, _fReqs, True)) Then
                                 Dim res As Integer = gData.SaveDataRow(dRow(0), _connString, _tableName, _fNames, _fTypes, False, rowFilter, False)
-                                If (res > -1) Then
+                                If (res > 0) Then
                                     recName = dRow(0).Item(_navFld).ToString
                                     ' A save can change the RecordID. The old entry in _navList is
                                     ' renamed so later duplicate checks in NoteUpdateAddNew and
