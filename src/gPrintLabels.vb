@@ -134,7 +134,7 @@ Friend NotInheritable Class gPrintLabels
                 Next
                 ' As in the dialog's preview: an empty line or blank field leaves no gap.
                 s = s.Replace(vbCrLf & vbCrLf, vbCrLf)
-                s = s.TrimEnd(CChar(vbCrLf))
+                s = s.TrimEnd(vbCrLf.ToCharArray())
 
                 If Not (uniqueLabels AndAlso labels.Contains(s)) Then
                     For copy As Integer = 1 To copies
