@@ -1,6 +1,6 @@
 ''' <summary>
-''' Text constants of gUtils.8.vb. It stands in the root namespace, so "Constants." finds it before
-''' Microsoft.VisualBasic.Constants.
+''' Text constants of gUtils.RichTextAndDialogs.vb. It stands in the root namespace, so "Constants." finds
+''' it before Microsoft.VisualBasic.Constants.
 ''' </summary>
 Friend NotInheritable Class Constants
     Friend Const cEmptyString As String = ""

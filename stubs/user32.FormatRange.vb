@@ -1,8 +1,9 @@
 ''' <summary>
-''' STAND-IN for the user32 call of CtrlRTFI.Print (gUtils.8.vb), SendMessage(hWnd, EM_FORMATRANGE, 1,
-''' FORMATRANGE), in which Windows' rich-edit control draws its text from chrg.cpMin into rc (twips) on the
-''' page's device context and returns the index of the first character that did not fit. Here the control's
-''' plain text is drawn in the font and colour of its first character, word-wrapped, whole lines only.
+''' STAND-IN for the user32 call of CtrlRTFI.Print (gUtils.RichTextAndDialogs.vb), SendMessage(hWnd,
+''' EM_FORMATRANGE, 1, FORMATRANGE), in which Windows' rich-edit control draws its text from chrg.cpMin into
+''' rc (twips) on the page's device context and returns the index of the first character that did not fit.
+''' Here the control's plain text is drawn in the font and colour of its first character, word-wrapped, whole
+''' lines only.
 ''' Under Mono the hdc from e.Graphics.GetHdc is the page's libgdiplus Graphics itself, held busy: it is let go
 ''' for the drawing and held again afterwards, so the caller's ReleaseHdc works as written.
 ''' </summary>
