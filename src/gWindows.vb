@@ -90,21 +90,21 @@ Friend NotInheritable Class gWindows
     ''' </summary>
     Friend Shared Function FindWindowByPartialText(ByVal captionText As String) As Boolean
         Dim ok As Boolean = False
-        Dim beanName As String = ""
+        Dim candidateText As String = ""
         Dim arrProcess() As Process
-        Dim p As Process = New Process()
+        Dim p As Process
 
         Try
             arrProcess = Process.GetProcesses
             For Each p In arrProcess
-                beanName = p.ProcessName
-                If beanName.Length > 0 Then
-                    If beanName.ToLower.Contains(captionText.ToLower) Then
-                        beanName = p.MainWindowTitle
-                        If beanName.ToLower.Contains(captionText.ToLower) Then
+                candidateText = p.ProcessName
+                If candidateText.Length > 0 Then
+                    If candidateText.ToLower.Contains(captionText.ToLower) Then
+                        candidateText = p.MainWindowTitle
+                        If candidateText.ToLower.Contains(captionText.ToLower) Then
                             ' The loop stops at the first candidate it tries, whether or not a
                             ' window with that title was then found.
-                            ok = FindWindow(beanName)
+                            ok = FindWindow(candidateText)
                             Exit For
                         End If
 
@@ -113,10 +113,10 @@ Friend NotInheritable Class gWindows
 
                 'Check again on the process text
                 If ok = False Then
-                    beanName = p.ToString
-                    If beanName.Length > 0 Then
-                        If beanName.ToLower.Contains(captionText.ToLower) Then
-                            ok = FindWindow(beanName)
+                    candidateText = p.ToString
+                    If candidateText.Length > 0 Then
+                        If candidateText.ToLower.Contains(captionText.ToLower) Then
+                            ok = FindWindow(candidateText)
                             If ok Then Exit For
                         End If
 
@@ -138,19 +138,19 @@ Friend NotInheritable Class gWindows
     ''' has an empty title, and nothing is focused.
     ''' </summary>
     Friend Shared Sub WindowBringToFront(ByVal captionText As String)
-        Dim message As String = ""
+        Dim candidateText As String = ""
         Dim arrProcess() As Process
-        Dim p As Process = New Process()
+        Dim p As Process
         Dim hWnd As Integer = 0
 
         Try
             arrProcess = Process.GetProcesses
             For Each p In arrProcess
-                message = p.ProcessName
-                If message.Length > 0 Then
-                    If message.ToLower.Contains(captionText.ToLower) Then
-                        message = p.MainWindowTitle
-                        hWnd = CInt(FindWindowByCaption(CType(0, IntPtr), message))
+                candidateText = p.ProcessName
+                If candidateText.Length > 0 Then
+                    If candidateText.ToLower.Contains(captionText.ToLower) Then
+                        candidateText = p.MainWindowTitle
+                        hWnd = CInt(FindWindowByCaption(IntPtr.Zero, candidateText))
                         If hWnd <> 0 Then
                             SetForegroundWindow(hWnd)
                         End If
