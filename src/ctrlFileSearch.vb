@@ -1174,42 +1174,42 @@ Friend Class ctrlFileSearch
 
         Dim returnArr As New List(Of String)
         Dim xlsArray(,) As Object = Nothing
-        Dim objXZL As Object = Nothing
+        Dim objExcel As Object = Nothing
 
-        objXZL = CreateObject("excel.application")
+        objExcel = CreateObject("excel.application")
         ' With errors resumed, a failed CreateObject leaves this Nothing and the function returns
         ' Nothing, not an empty list. In SearchFileForText the Count on it throws, and the Catch
         ' there turns the file into no matches.
-        If objXZL Is Nothing Then
+        If objExcel Is Nothing Then
             Exit Function
         End If
 
         ' Alerts and link-update prompts are off so that opening a workbook never waits on a
         ' dialog. They are turned back on before Quit.
-        objXZL.DisplayAlerts = False
-        objXZL.ScreenUpdating = False
-        objXZL.Visible = False
-        objXZL.AskToUpdateLinks = False
+        objExcel.DisplayAlerts = False
+        objExcel.ScreenUpdating = False
+        objExcel.Visible = False
+        objExcel.AskToUpdateLinks = False
 
         Dim wbkMon As Object
         Dim wshStn As Object
         Dim rngCol As Object
         Dim arrRow, rngRow, arrCol As Object
-        Dim fileName As String = ""
+        Dim sheetName As String = ""
 
         Dim J As Integer = 0
         Dim K As Integer = 0
         Dim rowCount As Integer = 0
         Dim tmpRowStr As String = ""
 
-        wbkMon = objXZL.Workbooks.Open(spreadsheetPath)
+        wbkMon = objExcel.Workbooks.Open(spreadsheetPath)
         For J = 1 To wbkMon.Worksheets.Count
 
             wshStn = wbkMon.Worksheets(J)
             If wshStn IsNot Nothing Then
 
                 wshStn = wbkMon.Worksheets(J)
-                fileName = wshStn.Name
+                sheetName = wshStn.Name
 
                 wshStn.UsedRange.Cells.UnMerg()
                 rngRow = wshStn.UsedRange
@@ -1227,7 +1227,7 @@ Friend Class ctrlFileSearch
                         ' Example: a row holding "Apple", an empty cell and 5 becomes
                         ' "Sheet1|Apple|5". Empty cells are dropped, so the positions of values
                         ' are not kept.
-                        tmpRowStr = fileName & "|"
+                        tmpRowStr = sheetName & "|"
 
                         For M As Integer = 0 To xlsArray.GetUpperBound(1)
                             If xlsArray(L, M) IsNot Nothing Then
@@ -1258,14 +1258,14 @@ Friend Class ctrlFileSearch
             GC.Collect()    'force final cleanup of all released resources
         End If
 
-        If objXZL IsNot Nothing Then
+        If objExcel IsNot Nothing Then
 
-            objXZL.DisplayAlerts = True
-            objXZL.ScreenUpdating = True
-            objXZL.AskToUpdateLinks = True
-            objXZL.Quit()
-            Marshal.ReleaseComObject(objXZL)
-            objXZL = Nothing
+            objExcel.DisplayAlerts = True
+            objExcel.ScreenUpdating = True
+            objExcel.AskToUpdateLinks = True
+            objExcel.Quit()
+            Marshal.ReleaseComObject(objExcel)
+            objExcel = Nothing
             GC.Collect()    'force final cleanup of all released resources
         End If
 
