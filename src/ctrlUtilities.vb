@@ -380,8 +380,8 @@ Friend Class ctrlUtilities
         Try
             If gUtils.ShowQuestion(msgText, msgTitle) Then
                 msgTitle = msgTitle.Replace("?", "")
-                Dim jst = Path.GetFileName(current)
-                newDB = gUtils.ShowSaveDialog(msgTitle + " To...", ext, current, jst, True, ext)
+                Dim currentFileName = Path.GetFileName(current)
+                newDB = gUtils.ShowSaveDialog(msgTitle + " To...", ext, current, currentFileName, True, ext)
                 If newDB.Length > 0 Then
                     File.Copy(current, newDB, True)
                     If File.Exists(newDB) Then
