@@ -529,7 +529,7 @@ Friend Class ctrlFileSearch
 
             With lstTypes
                 For J = 0 To .Items.Count - 1
-                    Dim strVal As String = CStr(.Items(J).ToString)
+                    Dim strVal As String = .Items(J).ToString
                     .SetItemChecked(J, fileExtList.Contains(strVal))
                 Next
 
