@@ -147,11 +147,6 @@ Friend Class CtrlRTFI
 
             Select Case e.KeyCode
 
-                Case Keys.ControlKey
-                    ' The value 10 marks that Ctrl was the last key pressed. It is cleared by
-                    ' any other key.
-                    _ctrlKeyState = 10
-
                 ' Ctrl followed by one of these letters is swallowed, which blocks the
                 ' control's built-in formatting shortcuts. The letter alone types normally
                 ' because Ctrl is not held.
@@ -160,11 +155,8 @@ Friend Class CtrlRTFI
                         e.SuppressKeyPress = True
                     End If
 
-                    _ctrlKeyState = 0
-
                 Case Else
                     e.SuppressKeyPress = False
-                    _ctrlKeyState = 0
 
             End Select
         Else
@@ -177,7 +169,6 @@ Friend Class CtrlRTFI
     End Sub
 
 #End Region
-    Private _ctrlKeyState As Integer
 
 End Class
 
