@@ -745,7 +745,7 @@ Friend Class dlgPrintLabels
             s = s.Replace(vbCrLf & vbCrLf, vbCrLf)
             s = s.TrimEnd(vbCrLf.ToCharArray())
 
-            Me.lblPreview.Text = s.TrimEnd(CChar(vbCrLf))
+            Me.lblPreview.Text = s
 
         Catch ex As Exception
             gLogs.WriteToLog(ex, True, "")
