@@ -268,7 +268,7 @@ Friend Class dlgWorksheet
               ' SelectedRowIDs reads the key cell from each selected row, so these columns must
               ' stay in the grid even though they are never shown.
               dgv.Columns(fldStr).Visible = False
-            ElseIf System.Text.RegularExpressions.Regex.IsMatch(_hiddenFields, "(?<!\w)" & System.Text.RegularExpressions.Regex.Escape(fldStr) & "(?!\w)") Then
+            ElseIf ListHoldsField(_hiddenFields, fldStr) Then
               'hide the excluded fields (see parameter)
               dgv.Columns(fldStr).Visible = False
             Else
@@ -723,7 +723,7 @@ Friend Class dlgWorksheet
 
               colName = dgv.Columns(iftPtr).Name
               ' The exclude list is matched by whole name, the same way as the hidden list.
-              If Not System.Text.RegularExpressions.Regex.IsMatch(_excludeFields, "(?<!\w)" & System.Text.RegularExpressions.Regex.Escape(colName) & "(?!\w)") Then colList.Add(colName.Replace("_", " "))
+              If Not ListHoldsField(_excludeFields, colName) Then colList.Add(colName.Replace("_", " "))
             End If
           Next
 
@@ -848,6 +848,13 @@ Friend Class dlgWorksheet
     End Try
 
   End Sub
+
+  ''' <summary>
+  ''' True when the pipe-joined field list holds fldName as a whole name, not as part of a longer one.
+  ''' </summary>
+  Private Shared Function ListHoldsField(fieldList As String, fldName As String) As Boolean
+    Return System.Text.RegularExpressions.Regex.IsMatch(fieldList, "(?<!\w)" & System.Text.RegularExpressions.Regex.Escape(fldName) & "(?!\w)")
+  End Function
 
   Private Function SelectedRowIDs() As List(Of String)
     Dim rowIDs As New List(Of String)
