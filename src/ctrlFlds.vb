@@ -383,10 +383,10 @@ Friend Class ctrlFlds : Inherits System.Windows.Forms.UserControl
                         If firstFld.Length = 0 Then firstFld = _flds(fldX)
                     End If
                     val = dRow.Item(_flds(fldX))
-                    Dim clbCtrl As Control = pnlForm.Controls(_flds(fldX))
-                    If TypeOf clbCtrl Is CheckedListBox Then
-                        For itmX As Integer = 0 To DirectCast(clbCtrl, CheckedListBox).Items.Count - 1
-                            DirectCast(clbCtrl, CheckedListBox).SetItemChecked(itmX, False)
+                    Dim clb As CheckedListBox = TryCast(pnlForm.Controls(_flds(fldX)), CheckedListBox)
+                    If clb IsNot Nothing Then
+                        For itmX As Integer = 0 To clb.Items.Count - 1
+                            clb.SetItemChecked(itmX, False)
                         Next
                     End If
                     SetFieldValue(_flds(fldX), val, _fmts(fldX))
