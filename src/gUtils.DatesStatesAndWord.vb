@@ -492,7 +492,8 @@ Partial Friend NotInheritable Class gUtils
   Friend Shared Function SaveTextToWord(ByVal textData As String, ByVal docFilePath As String, Optional textFont As Font = Nothing) As Boolean
 
     ' Every failing statement is skipped silently, so success is judged by whether the save raised
-    ' no error and the file exists at the end. GetObject fails when Word is not running, which leaves wrdApp as Nothing.
+    ' no error and the file exists at the end. GetObject fails when Word is not running, which
+    ' leaves wrdApp as Nothing.
     On Error Resume Next
 
     Dim result As Boolean = False
