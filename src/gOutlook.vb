@@ -1903,7 +1903,7 @@ Friend NotInheritable Class gOutlook
 
                                                         ' Add the new email address and save the updated rules
                                                         If senderFoundAlready = False Then
-                                                            uri.Add(outlookFromAddr)
+                                                            uri = CType(uri, IEnumerable).Cast(Of String).Concat({outlookFromAddr}).ToArray()
                                                             junkRuleEmailsFrom.Enabled = True
                                                             foundSpamOrJunkRule.Conditions.SenderAddress.Address = uri
                                                             rulesForFolder.Save()

@@ -448,7 +448,7 @@ Friend Class OutlookRule
 
     Friend Sub New(ByVal ruleFile As String)
         _file = ruleFile
-        Conditions.SenderAddress.Address = File.ReadAllLines(ruleFile).Select(Function(l) l.Trim).Where(Function(l) l.Length > 0).ToList()
+        Conditions.SenderAddress.Address = File.ReadAllLines(ruleFile).Select(Function(l) l.Trim).Where(Function(l) l.Length > 0).ToArray()
     End Sub
 
     Public ReadOnly Property Name As String
@@ -463,7 +463,7 @@ Friend Class OutlookRule
     Public ReadOnly Property Conditions As New OutlookRuleConditions
 
     Friend Sub Save()
-        File.WriteAllLines(_file, If(Conditions.SenderAddress.Address, New List(Of String)))
+        File.WriteAllLines(_file, If(Conditions.SenderAddress.Address, New String() {}))
     End Sub
 
 End Class
@@ -478,13 +478,13 @@ Friend Class OutlookAddressCondition
 
     Public Property Enabled As Boolean = True
 
-    ''' <summary>The addresses; Nothing when there are none, as Outlook gives.</summary>
-    Public Property Address As List(Of String)
+    ''' <summary>The addresses as an array of strings; Nothing when there are none, as Outlook gives.</summary>
+    Public Property Address As String()
         Get
-            Return If(_addresses.Count = 0, Nothing, New List(Of String)(_addresses))
+            Return If(_addresses.Count = 0, Nothing, _addresses.ToArray())
         End Get
-        Set(value As List(Of String))
-            _addresses = If(value, New List(Of String))
+        Set(value As String())
+            _addresses = New List(Of String)(If(value, New String() {}))
         End Set
     End Property
 
