@@ -162,12 +162,15 @@ Friend NotInheritable Class gOutlook
         If InitializeOutTalker(False, True) = False Then Return Nothing
 
         ' Outlook may not already be open, so get an instance and track that here...
-        crtApp = GetObject(, "Outlook.Application")
+        Try
+            crtApp = GetObject(, "Outlook.Application")
+        Catch ex As Exception
+            If Err.Number = 429 Then
+                crtApp = CreateObject("Outlook.application")
+                createdNewOutlookApp = True
+            End If
+        End Try
         If crtApp Is Nothing Then Return Nothing
-        If Err.Number = 429 Then
-            crtApp = CreateObject("Outlook.application")
-            createdNewOutlookApp = True
-        End If
 
         Try
             gUtils.ShowProgressBar("Please wait... reading selected Outlook messages...")
@@ -297,12 +300,15 @@ Friend NotInheritable Class gOutlook
         If InitializeOutTalker(False, True) = False Then Return Nothing
 
         ' Outlook may not already be open, so get an instance and track that here...
-        crtApp = GetObject(, "Outlook.Application")
+        Try
+            crtApp = GetObject(, "Outlook.Application")
+        Catch ex As Exception
+            If Err.Number = 429 Then
+                crtApp = CreateObject("Outlook.application")
+                createdNewOutlookApp = True
+            End If
+        End Try
         If crtApp Is Nothing Then Return Nothing
-        If Err.Number = 429 Then
-            crtApp = CreateObject("Outlook.application")
-            createdNewOutlookApp = True
-        End If
 
         Dim topFolderName As String = ""
         Dim subFolderName As String = ""
@@ -670,12 +676,15 @@ Friend NotInheritable Class gOutlook
         If InitializeOutTalker(False, True) = False Then Return -1
 
         ' Outlook may not already be open, so get an instance and track that here...
-        crtApp = GetObject(, "Outlook.Application")
+        Try
+            crtApp = GetObject(, "Outlook.Application")
+        Catch ex As Exception
+            If Err.Number = 429 Then
+                crtApp = CreateObject("Outlook.application")
+                createdNewOutlookApp = True
+            End If
+        End Try
         If crtApp Is Nothing Then Return 0
-        If Err.Number = 429 Then
-            crtApp = CreateObject("Outlook.application")
-            createdNewOutlookApp = True
-        End If
 
         Dim outlookNameSpace As Object = Nothing
         Dim msgItem As Object = Nothing
@@ -1242,12 +1251,16 @@ Friend NotInheritable Class gOutlook
 
         ' Outlook may not already be open, so get an instance and track that here...
         Dim createdNewOutlookApp As Boolean = False
-        Dim crtApp As Object = GetObject(, "Outlook.Application")  ' Creatable App from GetObject() or CreateObject
+        Dim crtApp As Object = Nothing  ' Creatable App from GetObject() or CreateObject
+        Try
+            crtApp = GetObject(, "Outlook.Application")
+        Catch ex As Exception
+            If Err.Number = 429 Then
+                crtApp = CreateObject("Outlook.application")
+                createdNewOutlookApp = True
+            End If
+        End Try
         If crtApp Is Nothing Then Return False
-        If Err.Number = 429 Then
-            crtApp = CreateObject("Outlook.application")
-            createdNewOutlookApp = True
-        End If
 
         Dim outlookNameSpace As Object = Nothing
         Dim mailItem As Object = Nothing
@@ -1321,12 +1334,15 @@ Friend NotInheritable Class gOutlook
 
         ' Outlook may not already be open, so get an instance and track that here...
         Dim createdNewOutlookApp As Boolean = False
-        crtApp = GetObject(, "Outlook.Application")
+        Try
+            crtApp = GetObject(, "Outlook.Application")
+        Catch ex As Exception
+            If Err.Number = 429 Then
+                crtApp = CreateObject("Outlook.application")
+                createdNewOutlookApp = True
+            End If
+        End Try
         If crtApp Is Nothing Then Return ""
-        If Err.Number = 429 Then
-            crtApp = CreateObject("Outlook.application")
-            createdNewOutlookApp = True
-        End If
 
         Try
             gUtils.ShowProgressBar("Reading Outlook Folders...")
@@ -1407,12 +1423,14 @@ Friend NotInheritable Class gOutlook
 
         ' Outlook may not already be open, so get an instance and track that here...
         Dim createdNewOutlookApp As Boolean = False
-        crtApp = GetObject(, "Outlook.Application")
-        If crtApp Is Nothing Then Return fileNames
-        If Err.Number = 429 Then
-            crtApp = CreateObject("Outlook.application")
-            createdNewOutlookApp = True
-        End If
+        Try
+            crtApp = GetObject(, "Outlook.Application")
+        Catch ex As Exception
+            If Err.Number = 429 Then
+                crtApp = CreateObject("Outlook.application")
+                createdNewOutlookApp = True
+            End If
+        End Try
         If crtApp Is Nothing Then Return fileNames    ' Not found if program outlook.exe not running
 
         ' Get the Mail folder already opened/open namespace
@@ -1543,7 +1561,6 @@ Friend NotInheritable Class gOutlook
 
         Dim createdNewOutlookApp As Boolean = False
         Dim crtApp As Object = GetObject(, "Outlook.Application")
-        If crtApp Is Nothing Then Return ""
         If Err.Number = 429 Then
             crtApp = CreateObject("Outlook.application")
             createdNewOutlookApp = True
@@ -1598,8 +1615,8 @@ Friend NotInheritable Class gOutlook
                           Optional ByVal displayMessage As Boolean = True,
                           Optional ByVal bodyFormat As String = "HTML",
                           Optional ByVal sendFromEmail As String = "") As Boolean
-        ' Errors are skipped and the result is set True up front, so True only means Outlook was
-        ' found and an instance obtained; it does not confirm the message was displayed or sent.
+        ' Errors are skipped, so the result is True only when no step, from making the message to
+        ' displaying or sending it, raised one.
         On Error Resume Next
         ' Get an instance of MS Outlook, possibly already open,
         ' and either Display (view) or Send the message from here.
@@ -1610,10 +1627,10 @@ Friend NotInheritable Class gOutlook
         ' Outlook may not already be open, so get an instance and track that here...
         Dim createdNewOutlookApp As Boolean = False
         Dim crtApp As Object = GetObject(, "Outlook.Application")
-        If crtApp Is Nothing Then Return False
         If Err.Number = 429 Then
             crtApp = CreateObject("Outlook.application")
             createdNewOutlookApp = True
+            Err.Clear()
         End If
         If crtApp Is Nothing Then Return False
 
@@ -1664,7 +1681,7 @@ Friend NotInheritable Class gOutlook
         Else
             mailMessage.Send()
         End If
-        SendEmailMessage = True
+        SendEmailMessage = (Err.Number = 0)
 
         'Release and remove Outlook if it was created by this call
         If createdNewOutlookApp Then
@@ -1735,20 +1752,17 @@ Friend NotInheritable Class gOutlook
         ' Get an instance of MS Outlook, possibly already open,
         ' and find or create the folder from here.
         CreateInboxFolder = -1
-        ' The early exits return 0, the same value as "folder exists", so VerifyFolderExists
-        ' reports those cases as an existing folder.
-        If InitializeOutTalker(False, True) = False Then Return 0
+        If InitializeOutTalker(False, True) = False Then Return -1
 
         Dim keyIdx As Integer = 0
         ' Outlook may not already be open, so get an instance and track that here...
         Dim createdNewOutlookApp As Boolean = False
         Dim crtApp As Object = GetObject(, "Outlook.Application")
-        If crtApp Is Nothing Then Return 0
         If Err.Number = 429 Then
             crtApp = CreateObject("Outlook.application")
             createdNewOutlookApp = True
         End If
-        If crtApp Is Nothing Then Return 0
+        If crtApp Is Nothing Then Return -1
 
         Dim outlookNamespace As Object = Nothing
         Dim customFolders As Object = Nothing
@@ -1808,12 +1822,14 @@ Friend NotInheritable Class gOutlook
         If InitializeOutTalker(False, True) = False Then Return -1
 
         ' Outlook may not already be open, so get an instance and track that here...
-        crtApp = GetObject(, "Outlook.Application")
-        If crtApp Is Nothing Then Return -1
-        If Err.Number = 429 Then
-            crtApp = CreateObject("Outlook.application")
-            createdNewOutlookApp = True
-        End If
+        Try
+            crtApp = GetObject(, "Outlook.Application")
+        Catch ex As Exception
+            If Err.Number = 429 Then
+                crtApp = CreateObject("Outlook.application")
+                createdNewOutlookApp = True
+            End If
+        End Try
         If crtApp Is Nothing Then Return -1
 
         Dim selectedFolderToMoveInto As String = ""
