@@ -1193,7 +1193,7 @@ Friend NotInheritable Class gSales
 				selTBL = objOutlook.GetNamespace("MAPI").GetItemFromID(mailItemID)
 			End If
 
-			If selTBL Is Nothing Then
+			If mailItemID.Length = 0 Then
 				If objOutlook.ActiveExplorer Is Nothing = False Then
 					explorer = objOutlook.ActiveExplorer
 					selectedItems = explorer.Selection
@@ -1262,13 +1262,14 @@ Friend NotInheritable Class gSales
 
 						inspector.Body = bodyTxt
 						inspector.HTMLBody = htmlTxt
-						sentCtr += 1
+						Err.Clear()
 						If displayMessage = True Then
 							inspector.Display()
 							closeOutlook = False
 						Else
 							inspector.Send()
 						End If
+						If Err.Number = 0 Then sentCtr += 1
 				End Select
 			End If
 			SendSelectedMessage = sentCtr

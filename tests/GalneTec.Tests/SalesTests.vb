@@ -270,12 +270,15 @@ Public Class SalesTests
         Dim buyer = "cy" & store("id") & "@buyer.example"
         WriteOrderMail(store, "Cy Young", buyer)
         Dim seen As New List(Of String)
-        UI.AnswerDialogs(Note(seen, "OK"), Note(seen, "OK"))
-        UI.Run(Sub()
-                   Dim sales = OpenSales()
-                   SalesOption(sales, "Check Outlook")
-                   SalesOption(sales, "Email Keys")
-               End Sub)
+        UI.AnswerDialogs(Note(seen, "OK"), Note(seen, "OK"), Note(seen, "OK"))
+        UI.Run(Sub() SalesOption(OpenSales(), "Check Outlook"))
+        ' A template moved away (its ID no longer found) sends nothing, not the mail selected instead.
+        File.Move(store("template"), store("template") & ".old")
+        File.WriteAllText(Path.Combine(OutlookHelpers.MailRoot(), "Selection.txt"), SalesRows(gApp.TBL_SALES, "Main_Email_Address = '" & buyer & "'")(0)("Outlook_Msg_KeyID").ToString & vbLf)
+        UI.Run(Sub() SalesOption(OpenSales(), "Email Keys"))
+        Assert.Equal("No", SalesRows(gApp.TBL_SALES, "Main_Email_Address = '" & buyer & "'")(0)("License_Key_Sent"))
+        File.Move(store("template") & ".old", store("template"))
+        UI.Run(Sub() SalesOption(OpenSales(), "Email Keys"))
 
         Dim row = SalesRows(gApp.TBL_SALES, "Main_Email_Address = '" & buyer & "'")(0)
         Assert.Equal("Yes", row("License_Key_Sent"))
