@@ -828,6 +828,7 @@ Friend Class ctrlNotes
                         Dim ctrlNote As ctrlNote = ctrl
                         ctrlNote._isLoaded = False
                         .Controls.Remove(ctrlNote)
+                        ctrlNote.Dispose()
                         ctrlNote = Nothing
                     End If
                 Next

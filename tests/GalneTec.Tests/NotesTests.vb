@@ -215,9 +215,11 @@ Public Class NotesTests
         Dim tag = "Sorted " & UI.Tag()
         Try
             Dim notes = OpenNotes()
-            NewNote(notes, tag & " b")
+            Dim replaced = NewNote(notes, tag & " b")
             NewNote(notes, tag & " a")
             UI.Run(Sub() notes.cboSort.Text = "Name")
+            ' The rebuild releases the cards it takes off, with their window handles.
+            Assert.True(replaced.IsDisposed)
             Dim order = UI.Run(Function() notes.pnlNotes.Controls.OfType(Of ctrlNote)().
                                    Where(Function(c) c.Note_Name.Text.StartsWith(tag)).
                                    OrderBy(Function(c) c.Left).ThenBy(Function(c) c.Top).
