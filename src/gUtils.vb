@@ -135,13 +135,13 @@ Partial Friend NotInheritable Class gUtils
 
 			If xReturn.Length > 0 Then
 				' The key is the last three characters of the result. "C:\docs\a.pdf" stores
-				' "lastpathopen-pdf". With multiselect this comes from the last file in the joined
-				' string. Two-argument SetEnvironmentVariable affects only this process, so the
-				' path lasts for the session.
+				' "lastpathopen-pdf". With multiselect the key and the path come from the last file in
+				' the joined string. Two-argument SetEnvironmentVariable affects only this process, so
+				' the path lasts for the session.
 				xExt = Right(xReturn, 3)
 				' Save the path of this file into the user environment
 				' to save the user from having to select it again.
-				Environment.SetEnvironmentVariable("lastpathopen-" & xExt, xReturn)
+				Environment.SetEnvironmentVariable("lastpathopen-" & xExt, xReturn.Substring(xReturn.LastIndexOf(_delimPipe) + 1))
 			End If
 
 		Catch ex As Exception
@@ -189,7 +189,7 @@ Partial Friend NotInheritable Class gUtils
 				End If
 				xSaveAsFileType = xSaveAsFileType.Replace(".", "")
 			Else
-				If currentPath.Length > 0 Then
+				If System.IO.Path.HasExtension(currentPath) Then
 					xSaveAsFileType = currentPath.Substring(currentPath.LastIndexOf("."))
 					If xSaveAsFileType.Substring(0, 1) = "." Then
 						xSaveAsFileType = xSaveAsFileType.TrimStart(".")
@@ -216,17 +216,16 @@ Partial Friend NotInheritable Class gUtils
 				.OverwritePrompt = promptToOverwrite
 				.Filter = GetFilterFromExtensions(fileExtensions)
 				.DefaultExt = xSaveAsFileType
-				' IndexOf equals LastIndexOf when the string has no pipe or exactly one.
-				If fileExtensions.IndexOf("|") = fileExtensions.LastIndexOf("|") Then
+				If Not fileExtensions.Contains("|") Then
 					' One or less filter in the list
 				Else
 					' There are at least two filters in the list
 					Dim aExt As String() = fileExtensions.Split("|"c)
-					' Picks the first split entry containing the default type and uses its split
-					' position j as the filter index.
+					' Picks the first split entry containing the default type; the filter index
+					' counts from 1.
 					For j = 0 To aExt.GetUpperBound(0)
 						If aExt(j).Contains(xSaveAsFileType) Then
-							.FilterIndex = j
+							.FilterIndex = j + 1
 							Exit For
 						End If
 					Next

@@ -199,6 +199,14 @@ Public Class UtilitiesTests
             UI.Run(Sub() panel.btnDBCopy.PerformClick())
             Assert.Equal(File.ReadAllBytes(newDB), File.ReadAllBytes(copyDB))
             Assert.Contains("successfully copied", seen(0))
+            ' A database file with no extension, in a folder with no dot in its path, is copied too.
+            Dim plainDB = Path.Combine(folder, "UtilPlain")
+            File.Copy(newDB, plainDB)
+            gData.CurrentDatabase = plainDB
+            UI.AnswerDialogs(UI.Press("Yes"), UI.PickFile(plainDB & "Copy"), Note(seen, "OK"))
+            UI.Run(Sub() panel.btnDBCopy.PerformClick())
+            Assert.Equal(File.ReadAllBytes(newDB), File.ReadAllBytes(plainDB & "Copy"))
+            gData.CurrentDatabase = newDB
 
             ' Under test the folder cannot be opened in a viewer: the attempt is logged.
             Dim launches = Function() File.ReadAllText(gLogs.LogFilePath).Split({"gUtils.LaunchFile"}, StringSplitOptions.None).Length
