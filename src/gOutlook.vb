@@ -123,6 +123,23 @@ Friend NotInheritable Class gOutlook
 
     End Function 'InitializeOutTalker
 
+    ''' <summary>
+    ''' The running Outlook; when none is running (error 429), a new instance, and
+    ''' createdNewOutlookApp is set so the caller releases it. Nothing if neither can be had.
+    ''' </summary>
+    Private Shared Function GetOutlookApp(ByRef createdNewOutlookApp As Boolean) As Object
+        Dim crtApp As Object = Nothing
+        Try
+            crtApp = GetObject(, "Outlook.Application")
+        Catch ex As Exception
+            If Err.Number = 429 Then
+                crtApp = CreateObject("Outlook.application")
+                createdNewOutlookApp = True
+            End If
+        End Try
+        Return crtApp
+    End Function
+
     '****************************************************************************************************
     '   Function:       CreateDataTableFromOutlook
     '   Description:    This function is used to read and gather values from Outlook messages, 
@@ -162,14 +179,7 @@ Friend NotInheritable Class gOutlook
         If InitializeOutTalker(False, True) = False Then Return Nothing
 
         ' Outlook may not already be open, so get an instance and track that here...
-        Try
-            crtApp = GetObject(, "Outlook.Application")
-        Catch ex As Exception
-            If Err.Number = 429 Then
-                crtApp = CreateObject("Outlook.application")
-                createdNewOutlookApp = True
-            End If
-        End Try
+        crtApp = GetOutlookApp(createdNewOutlookApp)
         If crtApp Is Nothing Then Return Nothing
 
         Try
@@ -300,14 +310,7 @@ Friend NotInheritable Class gOutlook
         If InitializeOutTalker(False, True) = False Then Return Nothing
 
         ' Outlook may not already be open, so get an instance and track that here...
-        Try
-            crtApp = GetObject(, "Outlook.Application")
-        Catch ex As Exception
-            If Err.Number = 429 Then
-                crtApp = CreateObject("Outlook.application")
-                createdNewOutlookApp = True
-            End If
-        End Try
+        crtApp = GetOutlookApp(createdNewOutlookApp)
         If crtApp Is Nothing Then Return Nothing
 
         Dim topFolderName As String = ""
@@ -676,14 +679,7 @@ Friend NotInheritable Class gOutlook
         If InitializeOutTalker(False, True) = False Then Return -1
 
         ' Outlook may not already be open, so get an instance and track that here...
-        Try
-            crtApp = GetObject(, "Outlook.Application")
-        Catch ex As Exception
-            If Err.Number = 429 Then
-                crtApp = CreateObject("Outlook.application")
-                createdNewOutlookApp = True
-            End If
-        End Try
+        crtApp = GetOutlookApp(createdNewOutlookApp)
         If crtApp Is Nothing Then Return 0
 
         Dim outlookNameSpace As Object = Nothing
@@ -1251,15 +1247,7 @@ Friend NotInheritable Class gOutlook
 
         ' Outlook may not already be open, so get an instance and track that here...
         Dim createdNewOutlookApp As Boolean = False
-        Dim crtApp As Object = Nothing  ' Creatable App from GetObject() or CreateObject
-        Try
-            crtApp = GetObject(, "Outlook.Application")
-        Catch ex As Exception
-            If Err.Number = 429 Then
-                crtApp = CreateObject("Outlook.application")
-                createdNewOutlookApp = True
-            End If
-        End Try
+        Dim crtApp As Object = GetOutlookApp(createdNewOutlookApp)  ' Creatable App from GetObject() or CreateObject
         If crtApp Is Nothing Then Return False
 
         Dim outlookNameSpace As Object = Nothing
@@ -1334,14 +1322,7 @@ Friend NotInheritable Class gOutlook
 
         ' Outlook may not already be open, so get an instance and track that here...
         Dim createdNewOutlookApp As Boolean = False
-        Try
-            crtApp = GetObject(, "Outlook.Application")
-        Catch ex As Exception
-            If Err.Number = 429 Then
-                crtApp = CreateObject("Outlook.application")
-                createdNewOutlookApp = True
-            End If
-        End Try
+        crtApp = GetOutlookApp(createdNewOutlookApp)
         If crtApp Is Nothing Then Return ""
 
         Try
@@ -1423,14 +1404,7 @@ Friend NotInheritable Class gOutlook
 
         ' Outlook may not already be open, so get an instance and track that here...
         Dim createdNewOutlookApp As Boolean = False
-        Try
-            crtApp = GetObject(, "Outlook.Application")
-        Catch ex As Exception
-            If Err.Number = 429 Then
-                crtApp = CreateObject("Outlook.application")
-                createdNewOutlookApp = True
-            End If
-        End Try
+        crtApp = GetOutlookApp(createdNewOutlookApp)
         If crtApp Is Nothing Then Return fileNames    ' Not found if program outlook.exe not running
 
         ' Get the Mail folder already opened/open namespace
@@ -1560,11 +1534,7 @@ Friend NotInheritable Class gOutlook
         If InitializeOutTalker(False, True) = False Then Return ""
 
         Dim createdNewOutlookApp As Boolean = False
-        Dim crtApp As Object = GetObject(, "Outlook.Application")
-        If Err.Number = 429 Then
-            crtApp = CreateObject("Outlook.application")
-            createdNewOutlookApp = True
-        End If
+        Dim crtApp As Object = GetOutlookApp(createdNewOutlookApp)
         If crtApp Is Nothing Then Return ""
 
         ' Get the instance of the currently running application
@@ -1626,12 +1596,7 @@ Friend NotInheritable Class gOutlook
         Dim keyIdx As Integer = 0
         ' Outlook may not already be open, so get an instance and track that here...
         Dim createdNewOutlookApp As Boolean = False
-        Dim crtApp As Object = GetObject(, "Outlook.Application")
-        If Err.Number = 429 Then
-            crtApp = CreateObject("Outlook.application")
-            createdNewOutlookApp = True
-            Err.Clear()
-        End If
+        Dim crtApp As Object = GetOutlookApp(createdNewOutlookApp)
         If crtApp Is Nothing Then Return False
 
         'Here we  use the OutlookApp object to call the CreateItem method in order to create a mail message.
@@ -1757,11 +1722,7 @@ Friend NotInheritable Class gOutlook
         Dim keyIdx As Integer = 0
         ' Outlook may not already be open, so get an instance and track that here...
         Dim createdNewOutlookApp As Boolean = False
-        Dim crtApp As Object = GetObject(, "Outlook.Application")
-        If Err.Number = 429 Then
-            crtApp = CreateObject("Outlook.application")
-            createdNewOutlookApp = True
-        End If
+        Dim crtApp As Object = GetOutlookApp(createdNewOutlookApp)
         If crtApp Is Nothing Then Return -1
 
         Dim outlookNamespace As Object = Nothing
@@ -1822,14 +1783,7 @@ Friend NotInheritable Class gOutlook
         If InitializeOutTalker(False, True) = False Then Return -1
 
         ' Outlook may not already be open, so get an instance and track that here...
-        Try
-            crtApp = GetObject(, "Outlook.Application")
-        Catch ex As Exception
-            If Err.Number = 429 Then
-                crtApp = CreateObject("Outlook.application")
-                createdNewOutlookApp = True
-            End If
-        End Try
+        crtApp = GetOutlookApp(createdNewOutlookApp)
         If crtApp Is Nothing Then Return -1
 
         Dim selectedFolderToMoveInto As String = ""
